@@ -1,0 +1,54 @@
+Partial Class Form_Main
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents BasicInfo_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Driver_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CO_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Line_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Station_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Abnormal_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Speed_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RPM_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Acc_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Brake_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Idle_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Function_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Curve_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Map_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents System_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents File_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents IO_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Delete_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DrivingAction_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DetailReport_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DetailAbnormal_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TotalReport_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TotalAbnormal_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Update_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents Panel1 As System.Windows.Forms.Panel
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Private WithEvents ilItems1 As System.Windows.Forms.ImageList
+    Friend WithEvents ilItems2 As System.Windows.Forms.ImageList
+    Friend WithEvents Chk_All As System.Windows.Forms.CheckBox
+    Private WithEvents DataItems As System.Windows.Forms.ListView
+    Friend WithEvents Btn_Start As System.Windows.Forms.Button
+    Private WithEvents Txt_Log As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Private WithEvents SourceItems As System.Windows.Forms.ListView
+    Friend WithEvents Btn_Path As System.Windows.Forms.Button
+    Friend WithEvents Txt_Path As System.Windows.Forms.TextBox
+    Friend WithEvents Label6 As System.Windows.Forms.Label
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents Btn_Curve2 As System.Windows.Forms.Button
+    Friend WithEvents Btn_DetailAbnormal As System.Windows.Forms.Button
+    Friend WithEvents Btn_DetailReport As System.Windows.Forms.Button
+    Friend WithEvents Btn_Curve1 As System.Windows.Forms.Button
+    Friend WithEvents Btn_OK As System.Windows.Forms.Button
+    Friend WithEvents CB_Select As System.Windows.Forms.ComboBox
+    Friend WithEvents DTP As System.Windows.Forms.DateTimePicker
+    Friend WithEvents Cars_ToolStrip As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CB_Car As System.Windows.Forms.ComboBox
+End Class
