@@ -407,12 +407,12 @@ Public Class Decoder
         If Data.Count < 86400 Then
             Dim Tmp_Date As Date
             Tmp_Date = Data(Data.Count - 1).Date_Time
-            Dim sIdx As Int64 = DateDiff(DateInterval.Second, Format(Bdate, "yyyy-MM-dd 00:00:00"), Tmp_Date)
+            Dim sIdx As Int64 = DateDiff(DateInterval.Second, CDate(Format(Bdate, "yyyy-MM-dd 00:00:00")), Tmp_Date)
             For m As Integer = sIdx + 1 To 86399
                 Try
                     Tmp = New Decoder.Item(i_Driver_Num)
 
-                    Tmp.Date_Time = DateAdd(DateInterval.Second, m, Format(Bdate, "yyyy-MM-dd 00:00:00")).ToString("yyyy-MM-dd HH:mm:ss")
+                    Tmp.Date_Time = DateAdd(DateInterval.Second, m, CDate(Format(Bdate, "yyyy-MM-dd 00:00:00"))).ToString("yyyy-MM-dd HH:mm:ss")
 
                     Tmp.State = "Null"
                     Tmp.Total_Sum_Speed = Total_Sum_Speed
@@ -642,12 +642,12 @@ Public Class Decoder
         If Data.Count < 86400 Then
             Dim Tmp_Date As Date
             Tmp_Date = Data(Data.Count - 1).Date_Time
-            Dim sIdx As Int64 = DateDiff(DateInterval.Second, Format(Bdate, "yyyy-MM-dd 00:00:00"), Tmp_Date)
+            Dim sIdx As Int64 = DateDiff(DateInterval.Second, CDate(Format(Bdate, "yyyy-MM-dd 00:00:00")), Tmp_Date)
             For m As Integer = sIdx + 1 To 86399
                 Try
                     Tmp = New Decoder.Item(i_Driver_Num)
 
-                    Tmp.Date_Time = DateAdd(DateInterval.Second, m, Format(Bdate, "yyyy-MM-dd 00:00:00")).ToString("yyyy-MM-dd HH:mm:ss")
+                    Tmp.Date_Time = DateAdd(DateInterval.Second, m, CDate(Format(Bdate, "yyyy-MM-dd 00:00:00"))).ToString("yyyy-MM-dd HH:mm:ss")
 
                     Tmp.State = "Null"
                     Tmp.Total_Sum_Speed = Total_Sum_Speed

@@ -53,7 +53,7 @@ Partial Public Class Form_Main
             allDone.Reset()
             GoTo Unload_Library
         End If
-        Dim D_Item As Decoder.Item = Nothing
+        Dim D_Item As BrisaRel.Decoder.Item = Nothing
 
         If Uploads = True Then
             For i As Integer = 0 To 86400 * 2 - 1 Step 2

@@ -6,7 +6,6 @@ Imports Microsoft.Win32
 Imports Evvinix.Analysis_Function
 Imports Evvinix.Trips_Module
 Imports System.IO.BufferedStream
-Imports Interop.PaPaGOSDKR15LIB
 
 Partial Public Class Form_Main
     Inherits System.Windows.Forms.Form
@@ -76,7 +75,7 @@ Partial Public Class Form_Main
                 TripDistanc += Val(DR.Item("Trip_Distance"))
                 TotalTrips += 1
                 ' Abs makes the duration the same whichever of start and end is later.
-                TripTimes += Math.Abs(DateDiff(DateInterval.Second, DR.Item("Start_DateTime").ToString, DR.Item("End_DateTime").ToString))
+                TripTimes += Math.Abs(DateDiff(DateInterval.Second, CDate(DR.Item("Start_DateTime").ToString), CDate(DR.Item("End_DateTime").ToString)))
                 IdleTime += Val(DR.Item("Idle_Time").ToString)
             Next
             ' ".##" rounds to two decimals with no leading zero, e.g. 12.345 gives "12.35" and 0.5
@@ -186,7 +185,7 @@ Partial Public Class Form_Main
             MessageBox.Show("兩個檔案車子必須為同一台。")
             Exit Sub
         End If
-        If Math.Abs(DateDiff(DateInterval.Day, Dates1, Dates2)) <> 1 Then
+        If Math.Abs(DateDiff(DateInterval.Day, CDate(Dates1), CDate(Dates2))) <> 1 Then
             MessageBox.Show("兩個檔案日期必須相鄰。")
             Exit Sub
         End If

@@ -43,30 +43,7 @@ Partial Public Class Form_Main
     Dim _CarID As String
     Dim _CarEngine As String
     Dim Data_Date As Date
-    Dim CarID As String
-    Dim FileOK As Boolean
-    Dim Dates2 As String
-    Dim CarID1 As String
-    Dim CarID2 As String
-    Dim File1OK As Boolean
-    Dim File2OK As Boolean
     Dim m_SortingColumn As ColumnHeader
 
-    ''' <summary>
-    ''' Shell32 import for file information. The structure is passed ByRef so the shell can fill it
-    ''' in, and cbSizeFileInfo must be its marshalled size, e.g.
-    ''' Marshal.SizeOf(GetType(SHFILEINFO)), or the call can fail. What the returned IntPtr means
-    ''' depends on Flags, so callers should read the filled structure or the return value according
-    ''' to the flags they pass.
-    ''' </summary>
-    <DllImport("shell32.dll")> _
-    Public Shared Function SHGetFileInfo( _
-            ByVal pszPath As String, _
-            ByVal dwFileAttribute As UInt32, _
-            ByRef psfi As SHFILEINFO, _
-            ByVal cbSizeFileInfo As UInt32, _
-            ByVal Flags As UInt32) _
-        As IntPtr
-    End Function
 
 End Class
