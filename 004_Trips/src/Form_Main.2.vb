@@ -434,8 +434,8 @@ Partial Public Class Form_Main
                 End If
 
                 Dim strName As String = strExt.ToLower()
-                SHGetFileInfo(filePath, &H80, SFINF, Marshal.SizeOf(SFINF), &H500)
                 Try
+                    SHGetFileInfo(filePath, &H80, SFINF, Marshal.SizeOf(SFINF), &H500)
                     ' Icon.FromHandle does not own the handle, so Clone gives the ImageList its
                     ' own icon. Any failure here only leaves the item without an icon.
                     ImageIcon.Images.Add(fileStruct.Name, CType(Drawing.Icon.FromHandle(SFINF.hIcon).Clone, Drawing.Icon))

@@ -43,14 +43,14 @@ Module Trips_Module
         Private _remoteLoader As RemoteLoader
 
         Public Function Version() As String
-            ' This reads the sixth type from GetTypes. Splitting its assembly-qualified name on
+            ' This reads the decoder type. Splitting its assembly-qualified name on
             ' commas gives "Type, Assembly, Version=..., ...", so index 2 is " Version=..." with a
             ' leading space.
-            Return _remoteLoader.Types(5).AssemblyQualifiedName.Split(","c)(2)
+            Return _remoteLoader.Assembly.GetType("BrisaRel.Decoder").AssemblyQualifiedName.Split(","c)(2)
         End Function
 
         Public Function CreateInstance() As Object
-            Return _remoteLoader.Assembly.CreateInstance(_remoteLoader.Types(5).ToString())
+            Return _remoteLoader.Assembly.CreateInstance("BrisaRel.Decoder")
         End Function
 
         Public Sub New()
