@@ -57,6 +57,7 @@ Public Class Setting_CO
             .Edit_Type = GetFrmType(Names(0).ToString)
             .Owner = Me
             .ShowDialog()
+            .Dispose()
         End With
         ' ShowDialog blocks, so the list refreshes after the dialog closes.
         Call UpdateLV()
@@ -72,6 +73,7 @@ Public Class Setting_CO
             .Edit_Type = GetFrmType(Names(0).ToString)
             .Owner = Me
             .ShowDialog()
+            .Dispose()
         End With
         Call UpdateLV()
     End Sub

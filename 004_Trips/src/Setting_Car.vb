@@ -84,6 +84,7 @@ Public Class Setting_Car
         MC.Edit_Type = GetFrmType(SenderS(0).ToString)
         MC.Owner = Me
         MC.ShowDialog()
+        MC.Dispose()
         ' The list is rebuilt after the dialog closes, whether or not anything was saved.
         UpdateLV()
     End Sub
@@ -97,6 +98,7 @@ Public Class Setting_Car
         MC.Edit_Type = GetFrmType(SenderS(0).ToString)
         MC.Owner = Me
         MC.ShowDialog()
+        MC.Dispose()
         UpdateLV()
     End Sub
 

@@ -58,6 +58,7 @@ Public Class Setting_Car_S
         tmp.Edit_Type = GetFrmType(TempS(0).ToString())
         tmp.Owner = Me
         tmp.ShowDialog()
+        tmp.Dispose()
         ' The list is rebuilt however the dialog was closed.
         UpdateLV()
     End Sub
@@ -77,6 +78,7 @@ Public Class Setting_Car_S
         tmp.Edit_Type = GetFrmType(TempS(0).ToString())
         tmp.Owner = Me
         tmp.ShowDialog()
+        tmp.Dispose()
 
         UpdateLV()
     End Sub

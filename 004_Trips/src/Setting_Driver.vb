@@ -64,6 +64,7 @@ Public Class Setting_Driver
         V.Edit_Type = GetFrmType(Tag_Str(0).ToString)
         V.Owner = Me
         V.ShowDialog()
+        V.Dispose()
         ' The list is rebuilt whenever the editor closes, whatever its result.
         UpdateLV()
     End Sub
@@ -76,6 +77,7 @@ Public Class Setting_Driver
         DR.Edit_Type = GetFrmType(Tag_Str(0).ToString)
         DR.Owner = Me
         DR.ShowDialog()
+        DR.Dispose()
         UpdateLV()
     End Sub
 

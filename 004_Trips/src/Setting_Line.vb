@@ -68,6 +68,7 @@ Public Class Setting_Line
             .Edit_Type = GetFrmType(Names(0).ToString)
             .Owner = Me
             .ShowDialog()
+            .Dispose()
         End With
         UpdateLV()
     End Sub
@@ -84,6 +85,7 @@ Public Class Setting_Line
             .Edit_Type = GetFrmType(Names(0).ToString)
             .Owner = Me
             .ShowDialog()
+            .Dispose()
         End With
         UpdateLV()
     End Sub

@@ -72,6 +72,7 @@ Public Class Setting_Station
             .Edit_Type = GetFrmType(Temp(0).ToString)
             .Owner = Me
             .ShowDialog()
+            .Dispose()
         End With
 
         ' ShowDialog blocks, so the list is rebuilt only after the dialog closes.
@@ -91,6 +92,7 @@ Public Class Setting_Station
 
                 .Owner = Me
                 .ShowDialog()
+                .Dispose()
             End With
 
             UpdateLV()
