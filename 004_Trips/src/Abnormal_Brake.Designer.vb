@@ -200,8 +200,8 @@ Partial Class Abnormal_Brake
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
         Me.BackColor = System.Drawing.SystemColors.ButtonShadow
         Me.ClientSize = New System.Drawing.Size(302, 283)
-        Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Brake_Enable)
+        Me.Controls.Add(Me.Panel1)
         Me.Controls.Add(Me.Brake_Interval)
         Me.Controls.Add(Me.Brake_Endure_Time)
         Me.Controls.Add(Me.Brake_Check_Value)
