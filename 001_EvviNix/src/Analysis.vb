@@ -239,7 +239,7 @@ Public Class Analysis
                             ' Backslash is integer division, so each step drops its remainder
                             ' before the final division by 2000. Example: a sum difference of
                             ' 720000 gives 720000 \ 6 = 120000, \ 6 = 20000, / 2000 = 10.
-                            Temp_Rows("Trip_Distance") = Format(((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6 / 2000, "0.##")
+                            Temp_Rows("Trip_Distance") = Format((((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
                         End If
                         Temp_Rows("Max_Speed") = Max_Speed
                         Temp_Rows("Over_Day") = 0
@@ -266,7 +266,7 @@ Public Class Analysis
                         If FileType = "JAS201" Then
                             Temp_Rows("Trip_Distance") = Format((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) / 10, "0.##")
                         Else
-                            Temp_Rows("Trip_Distance") = Format(((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6 / 2000, "0.##")
+                            Temp_Rows("Trip_Distance") = Format((((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
                         End If
                         Temp_Rows("Max_Speed") = Max_Speed
                         Temp_Rows("Over_Day") = 0
@@ -298,7 +298,7 @@ Public Class Analysis
             If FileType = "JAS201" Then
                 Temp_Rows("Trip_Distance") = Format((Data(86399).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) / 10, "0.##")
             Else
-                Temp_Rows("Trip_Distance") = Format(((Data(86399).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6 / 2000, "0.##")
+                Temp_Rows("Trip_Distance") = Format((((Data(86399).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
             End If
             Temp_Rows("Max_Speed") = Max_Speed
             Temp_Rows("Over_Day") = 1

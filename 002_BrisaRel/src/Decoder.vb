@@ -118,6 +118,7 @@ Public Class Decoder
     ''' </summary>
     Public Function New_Decode(ByVal filename As String) As String
         Data.Clear()
+        TmpData.Clear()
         Dim Bin_Data() As Byte = My.Computer.FileSystem.ReadAllBytes(filename)
         Dim i As Int64 = 0
         Dim j As Integer
@@ -434,6 +435,7 @@ Public Class Decoder
     ''' </summary>
     Public Function Special_Decode(ByVal filename As String) As String
         Data.Clear()
+        TmpData.Clear()
         Dim Bin_Data() As Byte = My.Computer.FileSystem.ReadAllBytes(filename)
         Dim i As Int64 = 0
         Dim j As Integer

@@ -946,8 +946,8 @@ Next_Driver:
         Else
             ' Non-"201" totals scale as \6 \6 /2000. 720000 gives 20000 / 2000 = 10.00 KM. A "201"
             ' total of 1234 gives 123.40 KM.
-            g.DrawString("區段里程 : " & Format(Item.Trip_Sum_Speed \ 6 \ 6 / 2000, "0.00") & " KM", F, Brushes.Black, 350, Curve_Box.Height - 40)
-            g.DrawString("累計里程 : " & Format(Item.Total_Sum_Speed \ 6 \ 6 / 2000, "0.00") & " KM", F, Brushes.Black, 500, Curve_Box.Height - 40)
+            g.DrawString("區段里程 : " & Format((Item.Trip_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", F, Brushes.Black, 350, Curve_Box.Height - 40)
+            g.DrawString("累計里程 : " & Format((Item.Total_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", F, Brushes.Black, 500, Curve_Box.Height - 40)
 
         End If
 
@@ -1398,7 +1398,7 @@ Next_Driver:
         If FormatType = "201" Then
             Lab_Distance.Text = "區段時間查詢的里程為 " & Format(T / 10, "0.00") & " KM"
         Else
-            Lab_Distance.Text = "區段時間查詢的里程為 " & Format(T \ 6 \ 6 / 2000, "0.00") & " KM"
+            Lab_Distance.Text = "區段時間查詢的里程為 " & Format((T \ 6 \ 6) / 2000, "0.00") & " KM"
         End If
 
     End Sub

@@ -967,8 +967,8 @@ Public Class Draw_Curve2
             G.DrawString("區段里程 : " & Format(Ttr.Trip_Sum_Speed / 10, "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
             G.DrawString("累計里程 : " & Format(Ttr.Total_Sum_Speed / 10, "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
         Else
-            G.DrawString("區段里程 : " & Format((Ttr.Trip_Sum_Speed \ 6 \ 6 / 2000), "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
-            G.DrawString("累計里程 : " & Format((Ttr.Total_Sum_Speed \ 6 \ 6 / 2000), "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
+            G.DrawString("區段里程 : " & Format((Ttr.Trip_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
+            G.DrawString("累計里程 : " & Format((Ttr.Total_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
         End If
 
         If TripsTypeName1 = "Trips P2" Then G.DrawString("道路名稱 : " & RP, FF, Brushes.Black, 650, Curve_Box.Height - 40)
@@ -1309,7 +1309,7 @@ Public Class Draw_Curve2
         If FormatType = "201" Then
             Lab_Distance.Text = "區段時間查詢的里程為 " & Format(Dist / 10, "0.00") & " KM"
         Else
-            Lab_Distance.Text = "區段時間查詢的里程為 " & Format(Dist \ 6 \ 6 / 2000, "0.00") & " KM"
+            Lab_Distance.Text = "區段時間查詢的里程為 " & Format((Dist \ 6 \ 6) / 2000, "0.00") & " KM"
         End If
     End Sub
 
