@@ -43,4 +43,27 @@ Public Class StartTests
                                         End Sub))
         Assert.Equal("Trips S", Trips_Module.TripsTypeName1)
     End Sub
+
+    <Fact>
+    Public Sub F11_and_F12_set_the_speed_scale_when_FixCurve_is_1()
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.FixCurve, settings.Speed_Scale}
+        settings.FixCurve = 1
+        Try
+            Dim press = Sub(main As Form_Main, key As Keys)
+                            GetType(Form).GetMethod("OnKeyDown", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(main, {New KeyEventArgs(key)})
+                        End Sub
+            Assert.Equal({"0.92", "1"}, SignIn(5, settings.Password_Admin,
+                                               Sub(main)
+                                                   press(main, Keys.F12)
+                                                   Assert.Equal(0.92, settings.Speed_Scale)
+                                                   press(main, Keys.F11)
+                                               End Sub))
+            Assert.Equal(1.0, settings.Speed_Scale)
+        Finally
+            settings.FixCurve = saved(0)
+            settings.Speed_Scale = saved(1)
+            settings.Save()
+        End Try
+    End Sub
 End Class
