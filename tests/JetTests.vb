@@ -1,0 +1,237 @@
+Imports System.Windows.Forms
+Imports Trips
+
+''' <summary>
+''' The data windows through the database stand-in, each test on a new database: the settings forms
+''' with their Modify_ dialogs, a threshold form, and the reports whose SQL uses Jet's functions.
+''' </summary>
+Public Class JetTests
+    ' Replaces the database beside Trips.exe by a new one made from the schema, as OpenSQLConnection
+    ' opens it, with the seed rows; the edition is Trips P2.
+    Private Shared Sub NewDatabase(ParamArray seed() As String)
+        TripsTypeName1 = "Trips P2"
+        Failure = Nothing
+        If Connection Is Nothing Then OpenSQLConnection()
+        File.Delete(System.Text.RegularExpressions.Regex.Match(Connection.ConnectionString, "Data Source=([^;]*)").Groups(1).Value.Replace("\"c, Path.DirectorySeparatorChar))
+        OpenSQLConnection()
+        For Each statement In seed
+            Execute(statement)
+        Next
+        All_Data()
+    End Sub
+
+    ' The stand-in's OleDb classes, which are Trips' own (System.Data's have the same names).
+    Private Shared Function Jet(name As String, ParamArray args() As Object) As Object
+        Return Activator.CreateInstance(GetType(Trips_Module).Assembly.GetType("System.Data.OleDb." & name), args)
+    End Function
+
+    Private Shared Sub Execute(sql As String, ParamArray values() As String)
+        Dim command = Jet("OleDbCommand", sql, Connection)
+        For Each v In values
+            command.Parameters.AddWithValue("?", v)
+        Next
+        command.ExecuteNonQuery()
+    End Sub
+
+    Private Shared Function Rows(sql As String) As DataRowCollection
+        Dim dt As New DataTable
+        Jet("OleDbDataAdapter", sql, Connection).Fill(dt)
+        Return dt.Rows
+    End Function
+
+    ' Once, on the first open dialog of type T, seen by the UI timer while the code waits in
+    ' ShowDialog: fill fills it in (and may assert), its Btn_Yes is clicked and it is closed. This
+    ' runs after the timer's turn, so that the message box the click shows gets answered, and an
+    ' exception from it is kept in Failure.
+    Private Shared Function OnDialog(Of T As Form)(fill As Action(Of T)) As Action
+        Return Sub()
+                   Dim d = Application.OpenForms.OfType(Of T)().FirstOrDefault()
+                   If d Is Nothing OrElse d.Tag IsNot Nothing Then Return
+                   d.Tag = "done"
+                   d.BeginInvoke(New MethodInvoker(Sub()
+                                                       Try
+                                                           fill(d)
+                                                           CType(d.Controls.Find("Btn_Yes", True)(0), Button).PerformClick()
+                                                       Catch ex As Exception
+                                                           Failure = ex
+                                                       End Try
+                                                       d.Close()
+                                                   End Sub))
+               End Sub
+    End Function
+
+    Private Shared Failure As Exception
+
+    Private Const SeedDepot = "insert into information_station (station_name) values ('Depot A')"
+    Private Const SeedDriver = "insert into information_driver (driver_number, driver_name, driver_birthday, station_id) values ('0012', 'Wang', '1980-05-06', 2)"
+    Private Const SeedCar = "insert into information_car (car_id, car_made_date, manager, car_engine, line_id, co_id, station_id) values ('ABC-123', '2015-03-04', 1, 'E100', 1, 1, 2)"
+
+    <Fact>
+    Public Sub A_new_database_has_the_placeholder_rows()
+        RunUI(Sub()
+                  NewDatabase()
+                  For Each dt In {Station_DT, Line_DT, CO_DT}
+                      Assert.Equal({"1", "不顯示"}, {dt.Rows(0)(0).ToString, dt.Rows(0)(1).ToString})
+                      Assert.Equal(1, dt.Rows.Count)
+                  Next
+                  Assert.Equal({"Speed", "RPM1", "Acc", "Brake", "Idle", "RPM2"}, Event_DT.Rows.Cast(Of DataRow).Select(Function(r) r("Event_Name").ToString))
+                  Assert.Equal(0, Car_DT.Rows.Count + Driver_DT.Rows.Count + Event_Value_DT.Rows.Count)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_station_and_a_car_at_it_are_added()
+        Dim shown = RunUI(Sub()
+                              NewDatabase()
+                              Dim stations As New Setting_Station
+                              stations.Show()
+                              stations.Add.PerformClick()
+                              Assert.Equal("Depot A", stations.Station_ListView.Items(0).Text)
+                              Dim cars As New Setting_Car
+                              cars.Show()
+                              cars.Add.PerformClick()
+                              Assert.Equal("ABC-123", cars.Car_ListView.Items(0).Text)
+                          End Sub,
+                          onTick:=Sub()
+                                      OnDialog(Of Modify_Station)(Sub(d) d.Station_Name.Text = "Depot A")()
+                                      OnDialog(Of Modify_Car)(Sub(d)
+                                                                  d.Car_ID.Text = "ABC-123"
+                                                                  d.Car_Engine.Text = "E100"
+                                                                  d.Station_ID.SelectedIndex = 1
+                                                                  d.Speed_Limit.Text = "90"
+                                                              End Sub)()
+                                  End Sub)
+        Assert.Null(Failure)
+        Assert.Equal({"場站：Depot A 新增完成", "車號：ABC-123 新增完成"}, shown)
+        Dim car = Car_DT.Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"ABC-123", "E100", "Depot A", "90"}, {"Car_ID", "Car_Engine", "Station_Name", "Speed_Limit"}.Select(Function(c) car(c).ToString))
+    End Sub
+
+    <Fact>
+    Public Sub A_car_and_a_driver_are_edited_and_keep_their_station_manager_and_dates()
+        Dim shown = RunUI(Sub()
+                              NewDatabase(SeedDepot, SeedDriver, SeedCar)
+                              Dim cars As New Setting_Car
+                              cars.Show()
+                              cars.Car_ListView.Items(0).Selected = True
+                              cars.Edit.PerformClick()
+                              Dim drivers As New Setting_Driver
+                              drivers.Show()
+                              drivers.Driver_ListView.Items(0).Selected = True
+                              drivers.Edit.PerformClick()
+                          End Sub,
+                          onTick:=Sub()
+                                      OnDialog(Of Modify_Car)(Sub(d)
+                                                                  Assert.Equal({"Depot A", "Wang", "2015-03-04"}, {d.Station_ID.Text, d.Manager.Text, d.Car_Made_Date.Value.ToString("yyyy-MM-dd")})
+                                                                  d.Car_ID.Text = "ABC-999"
+                                                              End Sub)()
+                                      OnDialog(Of Modify_Driver)(Sub(d)
+                                                                     Assert.Equal({"Depot A", "1980-05-06"}, {d.Station_ID.Text, d.Driver_Birthday.Value.ToString("yyyy-MM-dd")})
+                                                                     d.Driver_Phone.Text = "0911"
+                                                                 End Sub)()
+                                  End Sub)
+        Assert.Null(Failure)
+        Assert.Equal({"車號：ABC-999 修改完成", "駕駛：Wang 修改完成"}, shown)
+        Dim car = Rows("select * from information_car")(0)
+        Assert.Equal({"ABC-999", "1", "2", "2015-03-04"}, {car("Car_ID").ToString, car("Manager").ToString, car("Station_ID").ToString, Format(car("Car_Made_Date"), "yyyy-MM-dd")})
+        Dim driver = Rows("select * from information_driver")(0)
+        Assert.Equal({"0911", "2", "1980-05-06"}, {driver("Driver_Phone").ToString, driver("Station_ID").ToString, Format(driver("Driver_Birthday"), "yyyy-MM-dd")})
+    End Sub
+
+    <Fact>
+    Public Sub Deleting_a_station_moves_its_cars_to_row_1_and_a_car_is_deleted()
+        Dim shown = RunUI(Sub()
+                              NewDatabase(SeedDepot, SeedCar)
+                              Dim stations As New Setting_Station
+                              stations.Show()
+                              stations.Station_ListView.Items(0).Selected = True
+                              stations.Del.PerformClick()
+                              Assert.Equal(0, stations.Station_ListView.Items.Count)
+                              Assert.Equal("1", Rows("select station_id from information_car")(0)(0).ToString)
+                              Dim cars As New Setting_Car
+                              cars.Show()
+                              cars.Car_ListView.Items(0).Selected = True
+                              cars.Del.PerformClick()
+                              Assert.Equal(0, cars.Car_ListView.Items.Count)
+                          End Sub, DialogResult.Yes)
+        Assert.Equal({"是否要刪除 場站：Depot A ?", "是否要刪除 車輛：ABC-123 ?"}, shown)
+        Assert.Equal(0, Rows("select * from information_car").Count + Rows("select * from information_station where station_id > 1").Count)
+    End Sub
+
+    <Fact>
+    Public Sub A_speed_threshold_of_zero_is_refused_and_80_is_saved()
+        Dim shown = RunUI(Sub()
+                              NewDatabase()
+                              Dim f As New Abnormal_Speed
+                              f.Show()
+                              f.Speed_Enable.Checked = True
+                              f.Speed_Endure_Time.Text = "10"
+                              f.Speed_Interval.Text = "60"
+                              f.Button1.PerformClick()
+                              Assert.Equal(0, Rows("select * from events_setting").Count)
+                              f.Speed_Check_Value.Text = "80"
+                              f.Button1.PerformClick()
+                          End Sub)
+        Assert.Contains("必須大於零", shown(0))
+        Assert.Equal("參數設定完成", shown(1))
+        Dim row = Event_Value_DT.Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"Speed", "80", "10", "60", "1"}, row.ItemArray.Select(Function(v) v.ToString))
+    End Sub
+
+    ' A 90-minute trip with 10 minutes idle.
+    Private Const Trip = "insert into trips_table values (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
+    Private Shared ReadOnly TripValues() As String = {"ABC-123", "E100", "1", "1", "2020-01-02 08:00:00", "2020-01-02 09:30:00", "600", "12.5", "60", "121.5", "25", "121.5", "25", "2", "0"}
+
+    Private Shared Sub NewDatabaseWithTrip()
+        NewDatabase(SeedCar.Replace(", 2)", ", 1)"))
+        Execute(Trip, TripValues)
+    End Sub
+
+    <Fact>
+    Public Sub Total_Report_gives_the_working_and_running_time_of_a_trip()
+        RunUI(Sub()
+                  NewDatabaseWithTrip()
+                  Dim f As New Total_Report
+                  f.Show()
+                  f.DateTimePicker1.Value = #2020-01-02#
+                  f.DateTimePicker2.Value = #2020-01-02#
+                  f.Target_ListBox.SelectedItem = "ABC-123"
+                  f.Btn_Report.PerformClick()
+                  Dim total = f.DataGridView1.Rows.Cast(Of DataGridViewRow).Last(Function(r) "總計".Equals(r.Cells(0).Value))
+                  Assert.Equal({"01:30", "01:20", "12.5", "2"}, Enumerable.Range(4, 4).Select(Function(i) total.Cells(i).Value.ToString))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Total_Abnormal_gives_the_distance_of_a_day_without_events()
+        RunUI(Sub()
+                  NewDatabaseWithTrip()
+                  Dim f As New Total_Abnormal
+                  f.Show()
+                  f.DateTimePicker1.Value = #2020-01-02#
+                  f.DateTimePicker2.Value = #2020-01-02#
+                  f.Target_ListBox.SelectedItem = "ABC-123"
+                  f.Btn_Report.PerformClick()
+                  Dim day = f.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) "2020-01-02".Equals(r.Cells(0).Value))
+                  Assert.Equal("12.5", day.Cells(11).Value.ToString)
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Setting_DeleteFile_deletes_the_trips_and_events_before_the_date()
+        RunUI(Sub()
+                  NewDatabaseWithTrip()
+                  Execute(Trip, TripValues.Select(Function(v) v.Replace("2020-01-02", "2020-03-01")).ToArray())
+                  ' The events' plate is in another case than the trips'; Jet compares text without case.
+                  For Each day In {"2020-01-02", "2020-03-01"}
+                      Execute("insert into events_table values ('abc-123','E100',1,1,1,'85',80,?,?,121.5,25)", day & " 08:10:00", day & " 08:10:20")
+                  Next
+                  Dim f As New Setting_DeleteFile
+                  f.Show()
+                  f.DateTimePicker1.Value = #2020-02-01#
+                  f.Button4.PerformClick()
+              End Sub)
+        Assert.Equal("2020-03-01", Format(Rows("select start_datetime from trips_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
+        Assert.Equal("2020-03-01", Format(Rows("select start_datetime from events_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
+    End Sub
+End Class
