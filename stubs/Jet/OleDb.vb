@@ -42,10 +42,10 @@ Namespace Global.System.Data.OleDb
     ''' Jet binds '?' markers by position, whatever name a parameter is given.
     ''' </summary>
     Public Class OleDbParameterCollection
-        Inherits List(Of Object)
+        Friend ReadOnly Values As New List(Of Object)
 
         Public Sub AddWithValue(ByVal name As String, ByVal value As Object)
-            Add(value)
+            Values.Add(value)
         End Sub
     End Class
 
@@ -86,7 +86,7 @@ Namespace Global.System.Data.OleDb
 
         Private Function ToSqlite() As SqliteCommand
             Dim command As New SqliteCommand(JetToSqlite(CommandText), Connection.Sqlite)
-            For Each value As Object In Parameters
+            For Each value As Object In Parameters.Values
                 command.Parameters.Add(New SqliteParameter With {.Value = value})
             Next
             Return command
@@ -97,7 +97,7 @@ Namespace Global.System.Data.OleDb
         ''' the same select list, which gets the aliased expression in its place. Quoted literals are
         ''' set aside first, so that nothing inside them is rewritten.
         ''' </summary>
-        Friend Shared Function JetToSqlite(ByVal sql As String) As String
+        Private Shared Function JetToSqlite(ByVal sql As String) As String
             Dim quoted As New List(Of String)
             sql = Regex.Replace(sql, "'(?:[^']|'')*'", Function(m)
                                                            quoted.Add(m.Value)
