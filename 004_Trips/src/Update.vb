@@ -63,11 +63,17 @@ Public Class Update
         Else
 
             Dim VersionNewTempFile As String = My.Application.Info.DirectoryPath & "\Update_Temp\version_temp.txt"
+            System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\Update_Temp")
             If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Update_Temp\version_temp.txt") = True Then
                 System.IO.File.Delete(VersionNewTempFile)
             End If
 
-            My.Computer.Network.DownloadFile("http://" & My.Settings.UpdateIP & ":" & My.Settings.UpdatePort & "/Trips/Bralanor_Trips/version.txt", VersionNewTempFile)
+            Try
+                My.Computer.Network.DownloadFile("http://" & My.Settings.UpdateIP & ":" & My.Settings.UpdatePort & "/Trips/Bralanor_Trips/version.txt", VersionNewTempFile)
+            Catch ex As Exception
+                MsgBox("無法更新, 遠端忙碌中。")
+                Exit Sub
+            End Try
             Dim NewMyLogFile As String() = System.IO.Directory.GetFiles(My.Application.Info.DirectoryPath & "\Update_Temp\", "version_temp.txt")
 
 
