@@ -2,7 +2,7 @@ Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.Drawing.Drawing2D
 ''' <summary>
-''' Builds speed and RPM charts as metafiles from logged samples, one set with every sample (_01)
+''' Builds speed and RPM charts as MTF_Curve recordings from logged samples, one set with every sample (_01)
 ''' and one set sampled every MTF_Interval (_60). Each element of Data must expose Speed and RPM
 ''' members. The two Graphics passed to New are disposed by Draw_01 and Draw_60.
 ''' </summary>
@@ -10,26 +10,26 @@ Public Class MTF_Maker
     Implements IDisposable 'PROPERLY CLEANS UP BITMAP MEMORY 
     'DRAW MTF from PO CLASS
     Protected disposed As Boolean = False
-    Private Speed_MetaFile_01 As Imaging.Metafile
-    Private Speed_MetaFile_60 As Imaging.Metafile
-    Private RPM_MetaFile_01 As Imaging.Metafile
-    Private RPM_MetaFile_60 As Imaging.Metafile
+    Private Speed_MetaFile_01 As MTF_Curve
+    Private Speed_MetaFile_60 As MTF_Curve
+    Private RPM_MetaFile_01 As MTF_Curve
+    Private RPM_MetaFile_60 As MTF_Curve
     Private Max_Speed As Short = 150
     Private Max_RPM As Short = 15000
     Private _Gap As Short
     Private grfx_01 As Graphics
     Private grfx_60 As Graphics
 
-    Public Function Get_Speed_MetaFile_For_01() As Imaging.Metafile
+    Public Function Get_Speed_MetaFile_For_01() As MTF_Curve
         Return Speed_MetaFile_01
     End Function
-    Public Function Get_RPM_MetaFile_For_01() As Imaging.Metafile
+    Public Function Get_RPM_MetaFile_For_01() As MTF_Curve
         Return RPM_MetaFile_01
     End Function
-    Public Function Get_Speed_MetaFile_For_60() As Imaging.Metafile
+    Public Function Get_Speed_MetaFile_For_60() As MTF_Curve
         Return Speed_MetaFile_60
     End Function
-    Public Function Get_RPM_MetaFile_For_60() As Imaging.Metafile
+    Public Function Get_RPM_MetaFile_For_60() As MTF_Curve
         Return RPM_MetaFile_60
     End Function
     ''' <summary>
@@ -62,21 +62,18 @@ Public Class MTF_Maker
         Dim prev_A As Drawing.Point = New Drawing.Point(0, 0)
 
         Dim r As New Rectangle(0, 0, Data.Count, Max_Speed)
-        Me.Speed_MetaFile_01 = New Imaging.Metafile(strm, hDC, r, Imaging.MetafileFrameUnit.Pixel)
+        Me.Speed_MetaFile_01 = New MTF_Curve(r)
         r = New Rectangle(0, 0, Data.Count, Max_RPM)
-        Me.RPM_MetaFile_01 = New Imaging.Metafile(strm, hDC, r, Imaging.MetafileFrameUnit.Pixel)
+        Me.RPM_MetaFile_01 = New MTF_Curve(r)
 
         ' Get rid of the now unneeded device context handle and graphics object.
         Me.grfx_01.ReleaseHdc(hDC)
         ' grfx_01 is disposed here and never replaced, so each instance supports only one Draw_01
         ' call.
         Me.grfx_01.Dispose()
-        ' Get a new Graphics object from the metafile and set the Compositing Quality.
-        Dim grfx_Metafile_Speed As Graphics = Graphics.FromImage(Me.Speed_MetaFile_01)
-        Dim grfx_Metafile_RPM As Graphics = Graphics.FromImage(Me.RPM_MetaFile_01)
-
-        grfx_Metafile_Speed.CompositingQuality = CompositingQuality.GammaCorrected
-        grfx_Metafile_RPM.CompositingQuality = CompositingQuality.GammaCorrected
+        ' The curves are recorded into the MTF_Curve objects in place of metafiles.
+        Dim grfx_Metafile_Speed As MTF_Curve = Me.Speed_MetaFile_01
+        Dim grfx_Metafile_RPM As MTF_Curve = Me.RPM_MetaFile_01
 
         
         org_A.X = 0
@@ -165,10 +162,6 @@ Public Class MTF_Maker
         ' default tension.
         grfx_Metafile_Speed.DrawCurve(bluePen, parr_ptrAccl, 0)
         grfx_Metafile_RPM.DrawCurve(blackpen, parr_ptr, 0)
-        grfx_Metafile_Speed.Flush()
-        grfx_Metafile_Speed.Dispose()
-        grfx_Metafile_RPM.Flush()
-        grfx_Metafile_RPM.Dispose()
 
 
     End Sub
@@ -193,21 +186,18 @@ Public Class MTF_Maker
 
         ' Width is fixed at 86400 whatever Data.Count is.
         Dim r As New Rectangle(0, 0, 86400, Max_Speed)
-        Me.Speed_MetaFile_60 = New Imaging.Metafile(strm, hDC, r, Imaging.MetafileFrameUnit.Pixel)
+        Me.Speed_MetaFile_60 = New MTF_Curve(r)
         r = New Rectangle(0, 0, 86400, Max_RPM)
-        Me.RPM_MetaFile_60 = New Imaging.Metafile(strm, hDC, r, Imaging.MetafileFrameUnit.Pixel)
+        Me.RPM_MetaFile_60 = New MTF_Curve(r)
 
         ' Get rid of the now unneeded device context handle and graphics object.
         Me.grfx_60.ReleaseHdc(hDC)
         ' grfx_60 is disposed here and never replaced, so each instance supports only one Draw_60
         ' call.
         Me.grfx_60.Dispose()
-        ' Get a new Graphics object from the metafile and set the Compositing Quality.
-        Dim grfx_Metafile_Speed As Graphics = Graphics.FromImage(Me.Speed_MetaFile_60)
-        Dim grfx_Metafile_RPM As Graphics = Graphics.FromImage(Me.RPM_MetaFile_60)
-
-        grfx_Metafile_Speed.CompositingQuality = CompositingQuality.GammaCorrected
-        grfx_Metafile_RPM.CompositingQuality = CompositingQuality.GammaCorrected
+        ' The curves are recorded into the MTF_Curve objects in place of metafiles.
+        Dim grfx_Metafile_Speed As MTF_Curve = Me.Speed_MetaFile_60
+        Dim grfx_Metafile_RPM As MTF_Curve = Me.RPM_MetaFile_60
 
         org_A.X = 0
         org_A.Y = Max_Speed
@@ -272,10 +262,6 @@ Public Class MTF_Maker
         Next i
         grfx_Metafile_Speed.DrawCurve(Pens.Blue, parr_ptrAccl, 0)
         grfx_Metafile_RPM.DrawCurve(Pens.Black, parr_ptr, 0)
-        grfx_Metafile_Speed.Flush()
-        grfx_Metafile_Speed.Dispose()
-        grfx_Metafile_RPM.Flush()
-        grfx_Metafile_RPM.Dispose()
     End Sub
     Public Sub New(ByVal grxf1 As Graphics, ByVal grxf2 As Graphics)
         grfx_01 = grxf1

@@ -20,10 +20,10 @@ Public Class Draw_Curve1
     Dim Curve2Start As Integer = 0
     Dim Draw_Speed As Boolean = True
     Dim Draw_RPM As Boolean = True
-    Dim Speed_MF_01 As Imaging.Metafile
-    Dim RPM_MF_01 As Imaging.Metafile
-    Dim Speed_MF_60 As Imaging.Metafile
-    Dim RPM_MF_60 As Imaging.Metafile
+    Dim Speed_MF_01 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_01 As MTF_Maker.MTF_Curve
+    Dim Speed_MF_60 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_60 As MTF_Maker.MTF_Curve
     Dim Speed_Limit As Short = 150
     Dim RPM_Limit As Short = 15000
     Dim Datas As ArrayList
@@ -487,22 +487,22 @@ Next_Driver:
             If Draw_RPM = True Then
                 ' The source rectangle selects seconds Value to Value + span horizontally and 0 to
                 ' RPM_Limit vertically, in the metafile's units.
-                G1.DrawImage(RPM_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit), GraphicsUnit.Pixel)
+                RPM_MF_60.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit))
             End If
 
             If Draw_Speed = True Then
 
-                G1.DrawImage(Speed_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit), GraphicsUnit.Pixel)
+                Speed_MF_60.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit))
             End If
 
         Else
 
             If Draw_RPM = True Then
-                G1.DrawImage(RPM_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit), GraphicsUnit.Pixel)
+                RPM_MF_01.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit))
             End If
 
             If Draw_Speed = True Then
-                G1.DrawImage(Speed_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit), GraphicsUnit.Pixel)
+                Speed_MF_01.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit))
             End If
 
 
@@ -524,11 +524,11 @@ Next_Driver:
         G1 = Graphics.FromImage(Curve_Layer2)
         Dim Span As Integer = 86400
         If Draw_RPM = True Then
-            G1.DrawImage(RPM_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, RPM_Limit), GraphicsUnit.Pixel)
+            RPM_MF_60.Draw(G1, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, RPM_Limit))
         End If
 
         If Draw_Speed = True Then
-            G1.DrawImage(Speed_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, Speed_Limit), GraphicsUnit.Pixel)
+            Speed_MF_60.Draw(G1, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, Speed_Limit))
         End If
 
         G1.Dispose()

@@ -15,10 +15,10 @@ Public Class Draw_Curve2
     Dim Draw_Speed As Boolean = True
     Dim Draw_RPM As Boolean = True
 
-    Dim Speed_MF_01 As System.Drawing.Imaging.Metafile
-    Dim RPM_MF_01 As System.Drawing.Imaging.Metafile
-    Dim Speed_MF_60 As System.Drawing.Imaging.Metafile
-    Dim RPM_MF_60 As System.Drawing.Imaging.Metafile
+    Dim Speed_MF_01 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_01 As MTF_Maker.MTF_Curve
+    Dim Speed_MF_60 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_60 As MTF_Maker.MTF_Curve
     Dim Speed_Limit As Int16 = 150
     Dim RPM_Limit As Int16 = 15000
 
@@ -612,11 +612,11 @@ Public Class Draw_Curve2
         Dim G As Graphics = Graphics.FromImage(Curve_Layer1)
 
         If Zoom_Value = 0 Then
-            If Draw_RPM = True Then G.DrawImage(RPM_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit), GraphicsUnit.Pixel)
-            If Draw_Speed = True Then G.DrawImage(Speed_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit), GraphicsUnit.Pixel)
+            If Draw_RPM = True Then RPM_MF_60.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit))
+            If Draw_Speed = True Then Speed_MF_60.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit))
         Else
-            If Draw_RPM = True Then G.DrawImage(RPM_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit), GraphicsUnit.Pixel)
-            If Draw_Speed = True Then G.DrawImage(Speed_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit), GraphicsUnit.Pixel)
+            If Draw_RPM = True Then RPM_MF_01.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit))
+            If Draw_Speed = True Then Speed_MF_01.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit))
         End If
         G.Dispose()
     End Sub
@@ -629,8 +629,8 @@ Public Class Draw_Curve2
 
         ' The overview always shows both days in full, whatever the zoom.
         Dim Tick As Int32 = 86400 * 2
-        If Draw_RPM = True Then G.DrawImage(RPM_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, RPM_Limit), GraphicsUnit.Pixel)
-        If Draw_Speed = True Then G.DrawImage(Speed_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, Speed_Limit), GraphicsUnit.Pixel)
+        If Draw_RPM = True Then RPM_MF_60.Draw(G, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, RPM_Limit))
+        If Draw_Speed = True Then Speed_MF_60.Draw(G, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, Speed_Limit))
 
         G.Dispose()
     End Sub
