@@ -1468,6 +1468,7 @@ Next_Driver:
 
         PrintDocument1.DefaultPageSettings.Landscape = True
         PrintPreviewDialog1.Document = PrintDocument1
+        Set_Preview_Print(PrintPreviewDialog1)
         PrintPreviewDialog1.ShowDialog()
     End Sub
 

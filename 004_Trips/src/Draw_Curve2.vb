@@ -1368,6 +1368,7 @@ Public Class Draw_Curve2
     Public Sub Print()
         PrintDocument1.DefaultPageSettings.Landscape = True
         PrintPreviewDialog1.Document = PrintDocument1
+        Set_Preview_Print(PrintPreviewDialog1)
         PrintPreviewDialog1.ShowDialog()
     End Sub
 

@@ -268,6 +268,27 @@ Module Trips_Module
         End Select
     End Function
 
+    ''' <summary>
+    ''' Mono's PrintPreviewDialog shows a print button on its ToolBar that prints nothing: this makes
+    ''' it print the dialog's document, without the status dialog, which under Mono stops the job
+    ''' while the preview is open. The .NET dialog has no ToolBar, so there nothing changes.
+    ''' </summary>
+    Public Sub Set_Preview_Print(ByVal Dialog As PrintPreviewDialog)
+        For Each C As Control In Dialog.Controls
+            If TypeOf C Is ToolBar Then
+                RemoveHandler CType(C, ToolBar).ButtonClick, AddressOf Preview_Print
+                AddHandler CType(C, ToolBar).ButtonClick, AddressOf Preview_Print
+            End If
+        Next
+    End Sub
+
+    Private Sub Preview_Print(ByVal sender As Object, ByVal e As ToolBarButtonClickEventArgs)
+        If e.Button IsNot sender.Buttons(0) Then Exit Sub
+        Dim Document As System.Drawing.Printing.PrintDocument = CType(sender.FindForm, PrintPreviewDialog).Document
+        Document.PrintController = New System.Drawing.Printing.StandardPrintController
+        Document.Print()
+    End Sub
+
     Public Sub Fill_Line_Data()
         Line_DT.Clear()
         Dim da As OleDbDataAdapter
