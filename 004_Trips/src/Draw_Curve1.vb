@@ -153,6 +153,8 @@ Public Class Draw_Curve1
     Private Sub Draw_Curve1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
         DrawCurve1 = Nothing
+        ' Mono leaves the owned map window open when its owner closes, so it is closed here.
+        If FormGIS IsNot Nothing AndAlso FormGIS.Owner Is Me Then FormGIS.Close()
 
         Data.Clear()
 

@@ -179,6 +179,8 @@ Public Class Draw_Curve2
         ' Lets every Dispose below run even when a field was never created.
         On Error Resume Next
         DrawCurve2 = Nothing
+        ' Mono leaves the owned map window open when its owner closes, so it is closed here.
+        If FormGIS IsNot Nothing AndAlso FormGIS.Owner Is Me Then FormGIS.Close()
         Data.Clear()
         Datas.Clear()
         DV.Dispose()
