@@ -1,0 +1,84 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+Imports Trips
+
+Public Class CurveTests
+    Private Const Car As String = "CRV-801"
+
+    ' An archived day of Car: 60 km/h at 1500 RPM from 08:00 for 20 minutes, then 80 km/h at
+    ' 2000 RPM for 20 minutes. Runs check with the database open, File_SavePath on the archive and
+    ' the curve interval that signing in sets, as the main window leaves them.
+    Private Shared Sub WithArchive(check As Action)
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.File_SavePath, CStr(settings.MTF_Interval)}
+        Dim dir = NewDir()
+        Dim samples = Secs(DecoderTests.T0, 1200, 60, 1500)
+        samples.AddRange(Secs(DecoderTests.T0 + 1200, 1200, 80, 2000))
+        WriteD0(Path.Combine(dir, "20240305_" & Car & ".jas"), DecoderTests.Day, Car, samples)
+        settings.File_SavePath = dir
+        settings.MTF_Interval = 30
+        Try
+            RunUI(Sub()
+                      If Trips_Module.Connection Is Nothing Then OpenSQLConnection()
+                      check()
+                  End Sub)
+        Finally
+            settings.File_SavePath = saved(0)
+            settings.MTF_Interval = saved(1)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub Day_curve_draws_the_speed_of_each_second_of_the_archived_log()
+        WithArchive(Sub()
+                        Dim f As New Draw_Curve1
+                        f.Show()
+                        f.DTP_Date.Value = DecoderTests.Day
+                        f.Target_Combo.Text = Car
+                        f.OK.PerformClick()
+                        Dim img = CType(f.Curve_Box.Image, Bitmap)
+                        ' The day's 86400 s span the plot's width; 0 to 150 km/h its height.
+                        Dim w = f.Curve_Box.Right - 60, h = f.Curve_Box.Bottom - 105
+                        Dim blue = Function(sec As Integer, speed As Integer)
+                                       Dim x = 30 + sec * w \ 86400, y = 40 + (150 - speed) * h \ 150
+                                       For dx = -1 To 1
+                                           For dy = -2 To 2
+                                               Dim c = img.GetPixel(x + dx, y + dy)
+                                               If c.B > 150 AndAlso c.R < 100 AndAlso c.G < 100 Then Return True
+                                           Next
+                                       Next
+                                       Return False
+                                   End Function
+                        Assert.True(blue(DecoderTests.T0 + 600, 60))
+                        Assert.False(blue(DecoderTests.T0 + 600, 80))
+                        Assert.True(blue(DecoderTests.T0 + 1800, 80))
+                        Assert.False(blue(DecoderTests.T0 + 1800, 60))
+                        Assert.False(blue(3 * 3600, 60))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Driving_action_lists_each_second_of_the_time_range()
+        WithArchive(Sub()
+                        Dim r = Car_DT.NewRow()
+                        r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
+                        Car_DT.Rows.Add(r)
+                        Try
+                            Dim f As New Driving_Action
+                            f.Show()
+                            f.DateTimePicker1.Value = DecoderTests.Day
+                            f.DateTimePicker2.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 900)
+                            f.DateTimePicker3.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 1500)
+                            f.Target_ListBox.SelectedItem = Car
+                            f.Btn_Report.PerformClick()
+                            Assert.Equal(601, f.DataGridView1.Rows.Count)
+                            Dim row = f.DataGridView1.Rows.Cast(Of DataGridViewRow).Single(Function(x) CStr(x.Cells(0).Value) = "08:19:59")
+                            Assert.Equal({"60", "1500", "ON"}, {CStr(row.Cells(1).Value), CStr(row.Cells(2).Value), CStr(row.Cells(3).Value)})
+                            row = f.DataGridView1.Rows(300)
+                            Assert.Equal({"08:20:00", "80", "2000"}, {CStr(row.Cells(0).Value), CStr(row.Cells(1).Value), CStr(row.Cells(2).Value)})
+                        Finally
+                            Car_DT.Rows.Remove(r)
+                        End Try
+                    End Sub)
+    End Sub
+End Class
