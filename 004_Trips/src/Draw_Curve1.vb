@@ -20,10 +20,10 @@ Public Class Draw_Curve1
     Dim Curve2Start As Integer = 0
     Dim Draw_Speed As Boolean = True
     Dim Draw_RPM As Boolean = True
-    Dim Speed_MF_01 As Imaging.Metafile
-    Dim RPM_MF_01 As Imaging.Metafile
-    Dim Speed_MF_60 As Imaging.Metafile
-    Dim RPM_MF_60 As Imaging.Metafile
+    Dim Speed_MF_01 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_01 As MTF_Maker.MTF_Curve
+    Dim Speed_MF_60 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_60 As MTF_Maker.MTF_Curve
     Dim Speed_Limit As Short = 150
     Dim RPM_Limit As Short = 15000
     Dim Datas As ArrayList
@@ -153,6 +153,8 @@ Public Class Draw_Curve1
     Private Sub Draw_Curve1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         On Error Resume Next
         DrawCurve1 = Nothing
+        ' Mono leaves the owned map window open when its owner closes, so it is closed here.
+        If FormGIS IsNot Nothing AndAlso FormGIS.Owner Is Me Then FormGIS.Close()
 
         Data.Clear()
 
@@ -193,7 +195,7 @@ Public Class Draw_Curve1
         If R.Length > 0 Then
             Dim R1() As DataRow = Station_DT.Select("station_id = '" & R(0)("station_id").ToString & "'")
             If R1.Length > 0 Then
-                Station_Combo.SelectedValue = R1(0)("station_id").ToString
+                Station_Combo.SelectedValue = R1(0)("station_id")
                 Target_Combo.Text = CarID
             Else
                 Station_Combo.Text = "無對應資料"
@@ -487,22 +489,22 @@ Next_Driver:
             If Draw_RPM = True Then
                 ' The source rectangle selects seconds Value to Value + span horizontally and 0 to
                 ' RPM_Limit vertically, in the metafile's units.
-                G1.DrawImage(RPM_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit), GraphicsUnit.Pixel)
+                RPM_MF_60.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit))
             End If
 
             If Draw_Speed = True Then
 
-                G1.DrawImage(Speed_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit), GraphicsUnit.Pixel)
+                Speed_MF_60.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit))
             End If
 
         Else
 
             If Draw_RPM = True Then
-                G1.DrawImage(RPM_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit), GraphicsUnit.Pixel)
+                RPM_MF_01.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, RPM_Limit))
             End If
 
             If Draw_Speed = True Then
-                G1.DrawImage(Speed_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit), GraphicsUnit.Pixel)
+                Speed_MF_01.Draw(G1, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick, Speed_Limit))
             End If
 
 
@@ -524,11 +526,11 @@ Next_Driver:
         G1 = Graphics.FromImage(Curve_Layer2)
         Dim Span As Integer = 86400
         If Draw_RPM = True Then
-            G1.DrawImage(RPM_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, RPM_Limit), GraphicsUnit.Pixel)
+            RPM_MF_60.Draw(G1, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, RPM_Limit))
         End If
 
         If Draw_Speed = True Then
-            G1.DrawImage(Speed_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, Speed_Limit), GraphicsUnit.Pixel)
+            Speed_MF_60.Draw(G1, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Span, Speed_Limit))
         End If
 
         G1.Dispose()
@@ -946,8 +948,8 @@ Next_Driver:
         Else
             ' Non-"201" totals scale as \6 \6 /2000. 720000 gives 20000 / 2000 = 10.00 KM. A "201"
             ' total of 1234 gives 123.40 KM.
-            g.DrawString("區段里程 : " & Format(Item.Trip_Sum_Speed \ 6 \ 6 / 2000, "0.00") & " KM", F, Brushes.Black, 350, Curve_Box.Height - 40)
-            g.DrawString("累計里程 : " & Format(Item.Total_Sum_Speed \ 6 \ 6 / 2000, "0.00") & " KM", F, Brushes.Black, 500, Curve_Box.Height - 40)
+            g.DrawString("區段里程 : " & Format((Item.Trip_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", F, Brushes.Black, 350, Curve_Box.Height - 40)
+            g.DrawString("累計里程 : " & Format((Item.Total_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", F, Brushes.Black, 500, Curve_Box.Height - 40)
 
         End If
 
@@ -1398,7 +1400,7 @@ Next_Driver:
         If FormatType = "201" Then
             Lab_Distance.Text = "區段時間查詢的里程為 " & Format(T / 10, "0.00") & " KM"
         Else
-            Lab_Distance.Text = "區段時間查詢的里程為 " & Format(T \ 6 \ 6 / 2000, "0.00") & " KM"
+            Lab_Distance.Text = "區段時間查詢的里程為 " & Format((T \ 6 \ 6) / 2000, "0.00") & " KM"
         End If
 
     End Sub
@@ -1468,6 +1470,7 @@ Next_Driver:
 
         PrintDocument1.DefaultPageSettings.Landscape = True
         PrintPreviewDialog1.Document = PrintDocument1
+        Set_Preview_Print(PrintPreviewDialog1)
         PrintPreviewDialog1.ShowDialog()
     End Sub
 

@@ -15,10 +15,10 @@ Public Class Draw_Curve2
     Dim Draw_Speed As Boolean = True
     Dim Draw_RPM As Boolean = True
 
-    Dim Speed_MF_01 As System.Drawing.Imaging.Metafile
-    Dim RPM_MF_01 As System.Drawing.Imaging.Metafile
-    Dim Speed_MF_60 As System.Drawing.Imaging.Metafile
-    Dim RPM_MF_60 As System.Drawing.Imaging.Metafile
+    Dim Speed_MF_01 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_01 As MTF_Maker.MTF_Curve
+    Dim Speed_MF_60 As MTF_Maker.MTF_Curve
+    Dim RPM_MF_60 As MTF_Maker.MTF_Curve
     Dim Speed_Limit As Int16 = 150
     Dim RPM_Limit As Int16 = 15000
 
@@ -179,6 +179,8 @@ Public Class Draw_Curve2
         ' Lets every Dispose below run even when a field was never created.
         On Error Resume Next
         DrawCurve2 = Nothing
+        ' Mono leaves the owned map window open when its owner closes, so it is closed here.
+        If FormGIS IsNot Nothing AndAlso FormGIS.Owner Is Me Then FormGIS.Close()
         Data.Clear()
         Datas.Clear()
         DV.Dispose()
@@ -214,7 +216,7 @@ Public Class Draw_Curve2
         If Car.Length > 0 Then
             Dim Find As DataRow() = Station_DT.Select("station_id = '" & Car(0)("station_id").ToString & "'")
             If Find.Length > 0 Then
-                Station_Combo.SelectedValue = Find(0)("station_id").ToString
+                Station_Combo.SelectedValue = Find(0)("station_id")
                 Target_Combo.Text = CarID
             Else
                 Station_Combo.Text = "無對應資料"
@@ -612,11 +614,11 @@ Public Class Draw_Curve2
         Dim G As Graphics = Graphics.FromImage(Curve_Layer1)
 
         If Zoom_Value = 0 Then
-            If Draw_RPM = True Then G.DrawImage(RPM_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit), GraphicsUnit.Pixel)
-            If Draw_Speed = True Then G.DrawImage(Speed_MF_60, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit), GraphicsUnit.Pixel)
+            If Draw_RPM = True Then RPM_MF_60.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit))
+            If Draw_Speed = True Then Speed_MF_60.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit))
         Else
-            If Draw_RPM = True Then G.DrawImage(RPM_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit), GraphicsUnit.Pixel)
-            If Draw_Speed = True Then G.DrawImage(Speed_MF_01, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit), GraphicsUnit.Pixel)
+            If Draw_RPM = True Then RPM_MF_01.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 40 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), RPM_Limit))
+            If Draw_Speed = True Then Speed_MF_01.Draw(G, New Rectangle(30, 20 + Top_Offset, Curve_Box.Right - 60, Curve_Box.Bottom - 41 - Top_Offset - 44), New Rectangle(HScrollBar1.Value, 0, Get_Span_Tick(), Speed_Limit))
         End If
         G.Dispose()
     End Sub
@@ -629,8 +631,8 @@ Public Class Draw_Curve2
 
         ' The overview always shows both days in full, whatever the zoom.
         Dim Tick As Int32 = 86400 * 2
-        If Draw_RPM = True Then G.DrawImage(RPM_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, RPM_Limit), GraphicsUnit.Pixel)
-        If Draw_Speed = True Then G.DrawImage(Speed_MF_60, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, Speed_Limit), GraphicsUnit.Pixel)
+        If Draw_RPM = True Then RPM_MF_60.Draw(G, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, RPM_Limit))
+        If Draw_Speed = True Then Speed_MF_60.Draw(G, New Rectangle(2, 0, Curve_Box2.Width, Curve_Box2.Height), New Rectangle(0, 0, Tick, Speed_Limit))
 
         G.Dispose()
     End Sub
@@ -967,8 +969,8 @@ Public Class Draw_Curve2
             G.DrawString("區段里程 : " & Format(Ttr.Trip_Sum_Speed / 10, "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
             G.DrawString("累計里程 : " & Format(Ttr.Total_Sum_Speed / 10, "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
         Else
-            G.DrawString("區段里程 : " & Format((Ttr.Trip_Sum_Speed \ 6 \ 6 / 2000), "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
-            G.DrawString("累計里程 : " & Format((Ttr.Total_Sum_Speed \ 6 \ 6 / 2000), "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
+            G.DrawString("區段里程 : " & Format((Ttr.Trip_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", FF, Brushes.Black, 350, Curve_Box.Height - 40)
+            G.DrawString("累計里程 : " & Format((Ttr.Total_Sum_Speed \ 6 \ 6) / 2000, "0.00") & " KM", FF, Brushes.Black, 500, Curve_Box.Height - 40)
         End If
 
         If TripsTypeName1 = "Trips P2" Then G.DrawString("道路名稱 : " & RP, FF, Brushes.Black, 650, Curve_Box.Height - 40)
@@ -1309,7 +1311,7 @@ Public Class Draw_Curve2
         If FormatType = "201" Then
             Lab_Distance.Text = "區段時間查詢的里程為 " & Format(Dist / 10, "0.00") & " KM"
         Else
-            Lab_Distance.Text = "區段時間查詢的里程為 " & Format(Dist \ 6 \ 6 / 2000, "0.00") & " KM"
+            Lab_Distance.Text = "區段時間查詢的里程為 " & Format((Dist \ 6 \ 6) / 2000, "0.00") & " KM"
         End If
     End Sub
 
@@ -1368,6 +1370,7 @@ Public Class Draw_Curve2
     Public Sub Print()
         PrintDocument1.DefaultPageSettings.Landscape = True
         PrintPreviewDialog1.Document = PrintDocument1
+        Set_Preview_Print(PrintPreviewDialog1)
         PrintPreviewDialog1.ShowDialog()
     End Sub
 
