@@ -119,7 +119,7 @@ Public Class Detail_Abnormal
 
             ' The station is chosen first because changing it clears and refills the target list.
             ' Only then can the vehicle be selected.
-            Com_Station.SelectedValue = "Station_" & Station_ID
+            Com_Station.SelectedValue = "station_" & Station_ID
 
             Target_ListBox.SelectedItem = TargetID
 

@@ -99,7 +99,7 @@ Public Class Detail_Report
 
         If Target_DR.Length > 0 Then
             Station_ID = Target_DR(0)("Station_ID").ToString
-            Com_Station.SelectedValue = "Station_" & Station_ID
+            Com_Station.SelectedValue = "station_" & Station_ID
             ' Selects the vehicle if the station change above listed it. With nothing selected,
             ' Btn_Report_Click returns without querying.
             Target_ListBox.SelectedItem = TargetID

@@ -193,7 +193,7 @@ Public Class Draw_Curve1
         If R.Length > 0 Then
             Dim R1() As DataRow = Station_DT.Select("station_id = '" & R(0)("station_id").ToString & "'")
             If R1.Length > 0 Then
-                Station_Combo.SelectedValue = R1(0)("station_id").ToString
+                Station_Combo.SelectedValue = R1(0)("station_id")
                 Target_Combo.Text = CarID
             Else
                 Station_Combo.Text = "無對應資料"

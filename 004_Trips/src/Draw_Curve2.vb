@@ -214,7 +214,7 @@ Public Class Draw_Curve2
         If Car.Length > 0 Then
             Dim Find As DataRow() = Station_DT.Select("station_id = '" & Car(0)("station_id").ToString & "'")
             If Find.Length > 0 Then
-                Station_Combo.SelectedValue = Find(0)("station_id").ToString
+                Station_Combo.SelectedValue = Find(0)("station_id")
                 Target_Combo.Text = CarID
             Else
                 Station_Combo.Text = "無對應資料"

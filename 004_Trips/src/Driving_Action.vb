@@ -86,7 +86,7 @@ Public Class Driving_Action
          Selected_Station = Rows(0)("Station_ID").ToString
          ' Setting SelectedValue fires SelectedIndexChanged, which refills Target_ListBox. The
          ' listbox selection must come after this line.
-         Com_Station.SelectedValue = Selected_Station
+         Com_Station.SelectedValue = Rows(0)("Station_ID")
          Target_ListBox.SelectedItem = TargetID
          Call Btn_Report_Click(sender, e)
       Else

@@ -44,17 +44,17 @@ Public Class Modify_Car
             ' Set Station_ID before Manager. Its SelectedIndexChanged handler rebuilds the Manager
             ' list, so the driver set at 515 must come after it or the driver list will not match
             ' the station.
-            Station_ID.SelectedValue = DT.Rows(0).Item("Station_ID").ToString
-            CO_ID.SelectedValue = DT.Rows(0).Item("CO_ID").ToString
-            Line_ID.SelectedValue = DT.Rows(0).Item("Line_ID").ToString
+            Station_ID.SelectedValue = DT.Rows(0).Item("Station_ID")
+            CO_ID.SelectedValue = DT.Rows(0).Item("CO_ID")
+            Line_ID.SelectedValue = DT.Rows(0).Item("Line_ID")
             If DT.Rows(0).Item("Car_Made_Date").ToString <> "" Then
-                Car_Made_Date.Text = DT.Rows(0).Item("Car_Made_Date").ToString
+                Car_Made_Date.Value = DT.Rows(0).Item("Car_Made_Date")
             End If
             If DT.Rows(0).Item("Manager").ToString <> "" Then
-                Manager.SelectedValue = DT.Rows(0).Item("Manager").ToString
+                Manager.SelectedValue = DT.Rows(0).Item("Manager")
             End If
             If DT.Rows(0).Item("Car_Examine").ToString <> "" Then
-                Car_Examine.Text = DT.Rows(0).Item("Car_Examine").ToString
+                Car_Examine.Value = DT.Rows(0).Item("Car_Examine")
             End If
             Car_Engine.Text = DT.Rows(0).Item("Car_Engine").ToString
             ' car_power is stored as the position in Power_ID (see 626). Changing the order of the

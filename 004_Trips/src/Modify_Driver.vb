@@ -41,11 +41,11 @@ Public Class Modify_Driver
                 Me.Driver_Number.Text = Output.Rows(0)("Driver_Number").ToString
                 Me.Driver_Name.Text = Output.Rows(0)("Driver_Name").ToString
                 ' An empty database date leaves the picker at today.
-                If Not Output.Rows(0)("Driver_Birthday").ToString = "" Then Driver_Birthday.Text = Output.Rows(0)("Driver_Birthday").ToString
+                If Not Output.Rows(0)("Driver_Birthday").ToString = "" Then Driver_Birthday.Value = Output.Rows(0)("Driver_Birthday")
                 Me.Driver_Address.Text = Output.Rows(0)("Driver_Address").ToString
                 Me.Driver_Phone.Text = Output.Rows(0)("Driver_Phone").ToString
-                If Not Output.Rows(0)("Driver_Work_Date").ToString = "" Then Driver_Work_Date.Text = Output.Rows(0)("Driver_Work_Date").ToString
-                Station_ID.SelectedValue = Output.Rows(0)("Station_ID").ToString
+                If Not Output.Rows(0)("Driver_Work_Date").ToString = "" Then Driver_Work_Date.Value = Output.Rows(0)("Driver_Work_Date")
+                Station_ID.SelectedValue = Output.Rows(0)("Station_ID")
             End If
         End If
     End Sub
