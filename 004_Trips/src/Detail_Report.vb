@@ -132,7 +132,7 @@ Public Class Detail_Report
     Sub Cal_Data()
         Dim Myda As OleDb.OleDbDataAdapter, T_DT As DataTable, n As Integer
         Dim NDR As DataRow, Show_Dgv As Boolean = True
-        Dim Total_Second As Integer = 0, Total_Idle As Integer = 0, Total_Distance As Integer = 0, Total_Event As Integer = 0
+        Dim Total_Second As Integer = 0, Total_Idle As Integer = 0, Total_Distance As Double = 0, Total_Event As Integer = 0
 
         ' Recreates the grid columns and empties Detail_DT and Abridge_DT, so each query starts
         ' with no rows and the column order of the current query type.
@@ -219,11 +219,11 @@ Public Class Detail_Report
 
 
         For Each Target In Target_ListBox.SelectedItems
-            Dim SubT_Second As Integer = 0, SubT_Idle As Integer = 0, SubT_Distance As Integer = 0, SubT_Event As Integer = 0
+            Dim SubT_Second As Integer = 0, SubT_Idle As Integer = 0, SubT_Distance As Double = 0, SubT_Event As Integer = 0
 
             ' Inclusive day count, so a three-day range runs D2 = 0, 1, 2.
             For D2 As Integer = 0 To DateDiff(DateInterval.Day, DateTimePicker1.Value, DateTimePicker2.Value)
-                Dim Day_Second As Integer = 0, Day_Idle As Integer = 0, Day_Distance As Integer = 0, Day_Event As Integer = 0
+                Dim Day_Second As Integer = 0, Day_Idle As Integer = 0, Day_Distance As Double = 0, Day_Event As Integer = 0
 
                 Dim A As Date = DateAdd(DateInterval.Day, D2, DateTimePicker1.Value)
                 Dim Target_DR() As DataRow = Nothing, CDT_DR() As DataRow = Nothing
@@ -323,9 +323,8 @@ Public Class Detail_Report
                             End With
                             Detail_DT.Rows.Add(NDR)
 
-                            ' Each value goes into three Integer sums: grand total, per-item total
-                            ' and this day. Val returns Double, so every += rounds the running sum
-                            ' to a whole number; distances 2.4 and 2.4 give 2 and then 4.
+                            ' Each value goes into three sums: grand total, per-item total and
+                            ' this day.
                             Total_Second += DateDiff(DateInterval.Second, CDate(DR("Start_DateTime")), CDate(DR("End_DateTime")))
                             SubT_Second += DateDiff(DateInterval.Second, CDate(DR("Start_DateTime")), CDate(DR("End_DateTime")))
                             Day_Second += DateDiff(DateInterval.Second, CDate(DR("Start_DateTime")), CDate(DR("End_DateTime")))
