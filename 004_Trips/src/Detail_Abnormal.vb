@@ -94,16 +94,16 @@ Public Class Detail_Abnormal
             Com_Target.Items.Remove(Com_Target.Items(1))
         End If
 
+        Initial_DataGrid()
+
+        DataGridView1.Columns(0).Visible = False
+        DataGridView1.Columns(8).Visible = False
+
         ' A caller sets TargetID and CheckDate before showing the form, which opens the report
         ' directly for one vehicle.
         If TargetID <> "" Then
             Run_Query(sender, e)
         End If
-
-        Initial_DataGrid()
-
-        DataGridView1.Columns(0).Visible = False
-        DataGridView1.Columns(8).Visible = False
 
     End Sub
 
