@@ -387,6 +387,8 @@ Partial Class Detail_Abnormal
         Me.ClientSize = New System.Drawing.Size(992, 523)
         Me.Controls.Add(Me.SplitContainer1)
         Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(1000, 550)
+        Me.MinimumSize = New System.Drawing.Size(1000, 550)
         Me.Name = "Detail_Abnormal"
         Me.Text = "Detail_Abnormal"
         Me.SplitContainer1.Panel1.ResumeLayout(False)

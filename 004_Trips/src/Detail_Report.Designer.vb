@@ -385,6 +385,8 @@ Partial Class Detail_Report
         Me.ClientSize = New System.Drawing.Size(992, 523)
         Me.Controls.Add(Me.SplitContainer1)
         Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(1000, 550)
+        Me.MinimumSize = New System.Drawing.Size(1000, 550)
         Me.Name = "Detail_Report"
         Me.Text = "Detail_Report"
         Me.SplitContainer1.Panel1.ResumeLayout(False)

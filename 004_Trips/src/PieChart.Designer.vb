@@ -53,7 +53,9 @@ Partial Class PieChart
         Me.ClientSize = New System.Drawing.Size(500, 500)
         Me.Controls.Add(Me.Panel1)
         Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(508, 527)
         Me.MinimizeBox = False
+        Me.MinimumSize = New System.Drawing.Size(508, 527)
         Me.Name = "PieChart"
         Me.Text = "PieChart"
         Me.Panel1.ResumeLayout(False)

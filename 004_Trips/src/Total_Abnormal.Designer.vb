@@ -469,6 +469,8 @@ Partial Class Total_Abnormal
         Me.ClientSize = New System.Drawing.Size(992, 523)
         Me.Controls.Add(Me.SplitContainer1)
         Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(1000, 550)
+        Me.MinimumSize = New System.Drawing.Size(1000, 550)
         Me.Name = "Total_Abnormal"
         Me.Text = "Total_Abnormal"
         Me.ContextMenuStrip1.ResumeLayout(False)

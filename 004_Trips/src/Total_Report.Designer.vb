@@ -390,6 +390,8 @@ Partial Class Total_Report
         Me.ClientSize = New System.Drawing.Size(992, 523)
         Me.Controls.Add(Me.SplitContainer1)
         Me.MaximizeBox = False
+        Me.MaximumSize = New System.Drawing.Size(1000, 550)
+        Me.MinimumSize = New System.Drawing.Size(1000, 550)
         Me.Name = "Total_Report"
         Me.Text = "Total_Report"
         Me.SplitContainer1.Panel1.ResumeLayout(False)
