@@ -686,6 +686,8 @@ Public Class Detail_Report
         DataGridView1.Columns(13).Visible = False
         DataGridView1.Columns(14).Visible = False
         DataGridView1.Columns(15).Visible = False
+        ' Mono shares the width among the Fill columns again only on a layout, not when some are hidden.
+        DataGridView1.PerformLayout()
 
         ' Zebra colours, with even rows using Color2 and odd rows Color1.
         Dim Color1 As String = "#FEFFEF"
