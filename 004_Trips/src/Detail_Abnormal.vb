@@ -94,16 +94,16 @@ Public Class Detail_Abnormal
             Com_Target.Items.Remove(Com_Target.Items(1))
         End If
 
+        Initial_DataGrid()
+
+        DataGridView1.Columns(0).Visible = False
+        DataGridView1.Columns(8).Visible = False
+
         ' A caller sets TargetID and CheckDate before showing the form, which opens the report
         ' directly for one vehicle.
         If TargetID <> "" Then
             Run_Query(sender, e)
         End If
-
-        Initial_DataGrid()
-
-        DataGridView1.Columns(0).Visible = False
-        DataGridView1.Columns(8).Visible = False
 
     End Sub
 
@@ -119,7 +119,7 @@ Public Class Detail_Abnormal
 
             ' The station is chosen first because changing it clears and refills the target list.
             ' Only then can the vehicle be selected.
-            Com_Station.SelectedValue = "Station_" & Station_ID
+            Com_Station.SelectedValue = "station_" & Station_ID
 
             Target_ListBox.SelectedItem = TargetID
 
