@@ -75,6 +75,7 @@ Public Class FormsTests
         table.Columns.Add("日期")
         table.Columns.Add("里程")
         table.Rows.Add("2024-03-05", "10")
+        If Trips_Module.Print_Table.Tables.Contains(table.TableName) Then Trips_Module.Print_Table.Tables.Remove(table.TableName)
         Trips_Module.Print_Table.Tables.Add(table)
         Trips_Module.Print_Title = "行車明細報表"
         Trips_Module.Print_Forms = "Detail_Report"
