@@ -98,7 +98,8 @@ Partial Class Analysis_Line
         Me.Btn_Yes.Anchor = System.Windows.Forms.AnchorStyles.None
         Me.Btn_Yes.BackColor = System.Drawing.Color.Transparent
         Me.Btn_Yes.BackgroundImageLayout = System.Windows.Forms.ImageLayout.Center
-        Me.Btn_Yes.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        ' No DialogResult: under Mono setting it closes the dialog before Btn_Yes_Click has run.
+        Me.Btn_Yes.DialogResult = System.Windows.Forms.DialogResult.None
         Me.Btn_Yes.FlatAppearance.BorderSize = 0
         Me.Btn_Yes.FlatAppearance.CheckedBackColor = System.Drawing.Color.Transparent
         Me.Btn_Yes.FlatAppearance.MouseDownBackColor = System.Drawing.Color.Transparent

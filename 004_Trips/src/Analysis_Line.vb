@@ -87,6 +87,27 @@ Public Class Analysis_Line
         cells.DataSource = TmpLine_DT
         cells.Value = LineID
     End Sub
+    ' Mono's combo box cell shows its Line_ID rather than the line's name, opens on the first line
+    ' and cannot commit a pick (it parses the name as a Line_ID): here the name is shown, the editor
+    ' opens on the trip's line and a pick goes straight into the cell, leaving edit mode unparsed.
+    Private Sub DataGridView1_CellFormatting(ByVal sender As Object, ByVal e As DataGridViewCellFormattingEventArgs) Handles DataGridView1.CellFormatting
+        If e.ColumnIndex <> 4 OrElse Not TypeOf e.Value Is Integer Then Exit Sub
+        Dim Found() As DataRow = TmpLine_DT.Select("Line_ID = " & e.Value)
+        If Found.Length > 0 Then e.Value = Found(0)("Line_Name") : e.FormattingApplied = True
+    End Sub
+    Private Sub DataGridView1_EditingControlShowing(ByVal sender As Object, ByVal e As DataGridViewEditingControlShowingEventArgs) Handles DataGridView1.EditingControlShowing
+        Dim Combo As ComboBox = TryCast(e.Control, ComboBox)
+        If Combo Is Nothing Then Exit Sub
+        ' Its own binding context, or the editor and ComboBox1 move together over TmpLine_DT.
+        If Combo.BindingContext Is BindingContext Then Combo.BindingContext = New BindingContext
+        Combo.SelectedValue = DataGridView1.CurrentCell.Value
+        RemoveHandler Combo.SelectionChangeCommitted, AddressOf Line_Picked
+        AddHandler Combo.SelectionChangeCommitted, AddressOf Line_Picked
+    End Sub
+    Private Sub Line_Picked(ByVal sender As Object, ByVal e As EventArgs)
+        DataGridView1.CurrentCell.Value = CType(sender, ComboBox).SelectedValue
+        DataGridView1.CancelEdit()
+    End Sub
     Private Sub ComboBox1_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ComboBox1.SelectedIndexChanged
         ' Binding the DataSource raises this event during load, and that call must not overwrite
         ' the routes.

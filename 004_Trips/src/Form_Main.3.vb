@@ -45,6 +45,12 @@ Partial Public Class Form_Main
             Data = JAS_Local.CreateInstance
             JAS_Local.Version()
             Try
+                ' Each stage of the file gets its words in Txt_Log: Decode, Analysis, Over, or Error.
+                Analysis_Invoke.Event_Type = "Decode"
+                Analysis_Invoke.Event_Msg = My.Computer.FileSystem.GetFileInfo(File).Name
+                allDone.Reset()
+                BeginInvoke(New Del_Analysis_Invoke(AddressOf Me.Analysis_Invoke), Analysis_Invoke)
+                allDone.WaitOne()
                 Try
                     ' The decoder's result is prefixed with "JAS" and later passed to
                     ' Main_Analysis as the file type. A decode exception marks the file as
@@ -159,6 +165,10 @@ Partial Public Class Form_Main
 
                 RPM_Check_OK = Data.Check_RPM
 
+                Analysis_Invoke.Event_Type = "Analysis"
+                allDone.Reset()
+                BeginInvoke(New Del_Analysis_Invoke(AddressOf Me.Analysis_Invoke), Analysis_Invoke)
+                allDone.WaitOne()
                 JAS_Analysis = New EvviNix.Analysis
 
                 For Each r As DataRow In Trips_Module.Event_Value_DT.Rows
@@ -434,8 +444,17 @@ D4:                 If My.Settings.Save_File = False Then My.Computer.FileSystem
                     file_trans_command.ExecuteNonQuery()
                 Catch ex As Exception
                 End Try
+                Analysis_Invoke.Event_Type = "Over"
+                allDone.Reset()
+                BeginInvoke(New Del_Analysis_Invoke(AddressOf Me.Analysis_Invoke), Analysis_Invoke)
+                allDone.WaitOne()
 
             Catch ex As Exception
+                Analysis_Invoke.Event_Type = "Error"
+                Analysis_Invoke.Event_Msg = My.Computer.FileSystem.GetFileInfo(File).Name
+                allDone.Reset()
+                BeginInvoke(New Del_Analysis_Invoke(AddressOf Me.Analysis_Invoke), Analysis_Invoke)
+                allDone.WaitOne()
             End Try
         Next
 
@@ -447,8 +466,11 @@ D4:                 If My.Settings.Save_File = False Then My.Computer.FileSystem
         BeginInvoke(New Del_Analysis_Invoke(AddressOf Me.Analysis_Invoke), Analysis_Invoke)
         BeginInvoke(New Del_Show_Data(AddressOf Show_Data), Nothing, Nothing, 1)
 
-        Enabled = True
-        GetListViewItem(1, SICnum)
-        GetListViewItem(2, 0)
+        ' The form and its lists are the UI thread's: touched from here, Mono's ListView breaks.
+        BeginInvoke(Sub()
+                        Enabled = True
+                        GetListViewItem(1, SICnum)
+                        GetListViewItem(2, 0)
+                    End Sub)
     End Sub
 End Class

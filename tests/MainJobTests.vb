@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Trips
+
+Public Class MainJobTests
+    Private Const Flags = BindingFlags.NonPublic Or BindingFlags.Instance
+
+    ' SQL through the program's own Jet stand-in on its open connection (its OleDb classes live in
+    ' Trips.exe, so they are reached by name).
+    Private Shared Function Sql(text As String, ParamArray values() As Object) As DataTable
+        Dim adapter As Object = Activator.CreateInstance(GetType(Trips_Module).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), text, Trips_Module.Connection)
+        For Each v In values
+            adapter.SelectCommand.Parameters.AddWithValue("?", v)
+        Next
+        Dim t As New DataTable
+        adapter.Fill(t)
+        Return t
+    End Function
+
+    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
+        target.GetType().GetMethod(method, Flags).Invoke(target, {args})
+    End Sub
+
+    ' Transfers two logs as a user does (選取全部, ＞＞轉檔＞＞): a D0 log of a known car whose
+    ' Speed_Limit of 50 km/h overrides the enabled 70 km/h Speed rule, and an FA log of a car that
+    ' Setting_Car doesn't know. In the summary window the known car's trip is set to a new line.
+    <Fact>
+    Public Sub Known_car_is_analysed_stored_and_archived_and_an_unknown_car_is_only_reported()
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
+        Dim car = "K" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper(), stranger = "U" & car.Substring(1)
+        Dim source = NewDir(), archive = NewDir()
+        Dim known = Path.Combine(source, "20240305_" & car & ".log"), unknown = Path.Combine(source, "20240305_" & stranger & ".log")
+        WriteD0(known, DecoderTests.Day, car, Trip(DecoderTests.T0))
+        WriteFA(unknown, DecoderTests.Day, stranger, Trip(DecoderTests.T0))
+        settings.File_OpenPath = source
+        settings.File_SavePath = archive
+        settings.Save_File = False
+        ' The code's default; a user.config that Mono saved for the test host may hold it blank.
+        settings.Times_Rule = "Auto"
+        Dim main As Form_Main = Nothing, clicked = False, lineSet = False, log = ""
+        Try
+            If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+            Sql("insert into Information_Car (Car_ID, Car_Engine, Speed_Limit) values (?, ?, ?)", car, car, 50)
+            Sql("insert into Information_Line (Line_Name) values (?)", car)
+            Dim line = CInt(Sql("select Line_ID from Information_Line where Line_Name = ?", car).Rows(0)(0))
+            Sql("delete from Events_Setting")
+            Sql("insert into Events_Setting values (?, ?, ?, ?, ?)", "Speed", 70, 3, 0, 1)
+            Trips_Module.All_Data()
+            RunUI(Sub()
+                      main = New Form_Main
+                      main.Show()
+                      main.Chk_All.Checked = True
+                      main.Btn_Start.PerformClick()
+                      Dim deadline = Now.AddSeconds(60)
+                      Do Until (lineSet AndAlso main.Enabled AndAlso Not Application.OpenForms.OfType(Of Analysis_Message).Any()) OrElse Now > deadline
+                          Application.DoEvents()
+                          Threading.Thread.Sleep(20)
+                      Loop
+                      log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
+                  End Sub,
+                  onTick:=Sub()
+                              ' Modal windows are opened through BeginInvoke, so that this tick returns;
+                              ' on a failure they are closed, so that the run ends.
+                              Dim choose = Application.OpenForms.OfType(Of Analysis_Line).FirstOrDefault()
+                              Dim summary = Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault()
+                              Try
+                                  If choose IsNot Nothing AndAlso choose.Visible Then
+                                      Dim cell = choose.DataGridView1.Rows(0).Cells(4)
+                                      Assert.Equal("不顯示", cell.FormattedValue)
+                                      choose.DataGridView1.CurrentCell = cell
+                                      choose.DataGridView1.BeginEdit(True)
+                                      Dim combo = CType(choose.DataGridView1.EditingControl, ComboBox)
+                                      Assert.Equal(1, combo.SelectedValue)
+                                      combo.SelectedValue = line
+                                      Raise(combo, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                      lineSet = True
+                                      choose.Btn_Yes.PerformClick()
+                                  ElseIf summary IsNot Nothing AndAlso summary.Visible AndAlso Not clicked Then
+                                      clicked = True
+                                      Assert.Equal({"2024-03-05", car, "10", "1", "1"}, {0, 1, 3, 4, 7}.Select(Function(i) CStr(summary.DataGridView1.Rows(0).Cells(i).Value)))
+                                      summary.BeginInvoke(Sub() Raise(summary.DataGridView1, "OnCellClick", New DataGridViewCellEventArgs(8, 0)))
+                                  ElseIf summary IsNot Nothing AndAlso lineSet AndAlso choose Is Nothing Then
+                                      summary.Close()
+                                  End If
+                              Catch
+                                  lineSet = True
+                                  choose?.Close()
+                                  summary?.Close()
+                                  Throw
+                              End Try
+                          End Sub)
+            Assert.Contains("開始傳輸檔案: " & Path.GetFileName(known) & "。 資料分析... 。 分析完成... 。", log)
+            Assert.Contains("車牌編號為 " & stranger & ", 並無相對應之車號", log)
+            Dim trip = Sql("select Line_ID, Start_DateTime, Trip_Distance, Abnormal_Count from Trips_Table where Car_ID = ?", car)
+            Assert.Equal({CLng(line), "2024-03-05 08:00:00", 10.0, 1L}, {trip.Rows(0)(0), Format(trip.Rows(0)(1), "yyyy-MM-dd HH:mm:ss"), trip.Rows(0)(2), trip.Rows(0)(3)})
+            Dim speeding = Assert.Single(Sql("select Line_ID, Event_ID, Check_Value from Events_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
+            Assert.Equal({CLng(line), 1L, 50.0}, speeding.ItemArray)
+            Assert.Equal(1, Sql("select * from File_Trans where Car_ID = ? and Data_Date = ?", car, "2024-03-05").Rows.Count)
+            Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
+            Assert.Equal({unknown}, Directory.GetFiles(source))
+            For Each table In {"Trips_Table", "Events_Table", "File_Trans"}
+                Assert.Empty(Sql("select * from " & table & " where Car_Engine = ?", stranger).Rows)
+            Next
+        Finally
+            settings.File_OpenPath = saved(0)
+            settings.File_SavePath = saved(1)
+            settings.Save_File = saved(2)
+            settings.Times_Rule = saved(3)
+        End Try
+    End Sub
+End Class
