@@ -253,6 +253,7 @@ Partial Class Form_Main
         '
         'DTP
         '
+        Me.DTP.CustomFormat = "yyyy-MM-dd"
         Me.DTP.Format = System.Windows.Forms.DateTimePickerFormat.Custom
         Me.DTP.Location = New System.Drawing.Point(779, 65)
         Me.DTP.Name = "DTP"
