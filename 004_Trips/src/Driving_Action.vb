@@ -65,8 +65,8 @@ Public Class Driving_Action
       ' fires SelectedIndexChanged and fills the car list.
       Com_Station.ValueMember = "Station_ID"
       Com_Station.DataSource = Station_DT
-      If TargetID <> "" Then Call Run_Query(sender, e)
       Call Initial_DataGrid()
+      If TargetID <> "" Then Call Run_Query(sender, e)
    End Sub
 
 
