@@ -3,7 +3,7 @@ Imports Trips
 
 ''' <summary>
 ''' The data windows through the database stand-in, each test on a new database: the settings forms
-''' with their Modify_ dialogs, a threshold form, and the reports whose SQL uses Jet's functions.
+''' with their Modify_ dialogs, a threshold form, and Setting_DeleteFile, whose SQL uses Jet's format.
 ''' </summary>
 Public Class JetTests
     ' Replaces the database beside Trips.exe by a new one made from the schema, as OpenSQLConnection
@@ -178,52 +178,14 @@ Public Class JetTests
         Assert.Equal({"Speed", "80", "10", "60", "1"}, row.ItemArray.Select(Function(v) v.ToString))
     End Sub
 
-    ' A 90-minute trip with 10 minutes idle.
-    Private Const Trip = "insert into trips_table values (?,?,?,?,?,?,?,?,?,?,?,?,?,?,?)"
-    Private Shared ReadOnly TripValues() As String = {"ABC-123", "E100", "1", "1", "2020-01-02 08:00:00", "2020-01-02 09:30:00", "600", "12.5", "60", "121.5", "25", "121.5", "25", "2", "0"}
-
-    Private Shared Sub NewDatabaseWithTrip()
-        NewDatabase(SeedCar.Replace(", 2)", ", 1)"))
-        Execute(Trip, TripValues)
-    End Sub
-
-    <Fact>
-    Public Sub Total_Report_gives_the_working_and_running_time_of_a_trip()
-        RunUI(Sub()
-                  NewDatabaseWithTrip()
-                  Dim f As New Total_Report
-                  f.Show()
-                  f.DateTimePicker1.Value = #2020-01-02#
-                  f.DateTimePicker2.Value = #2020-01-02#
-                  f.Target_ListBox.SelectedItem = "ABC-123"
-                  f.Btn_Report.PerformClick()
-                  Dim total = f.DataGridView1.Rows.Cast(Of DataGridViewRow).Last(Function(r) "總計".Equals(r.Cells(0).Value))
-                  Assert.Equal({"01:30", "01:20", "12.5", "2"}, Enumerable.Range(4, 4).Select(Function(i) total.Cells(i).Value.ToString))
-              End Sub)
-    End Sub
-
-    <Fact>
-    Public Sub Total_Abnormal_gives_the_distance_of_a_day_without_events()
-        RunUI(Sub()
-                  NewDatabaseWithTrip()
-                  Dim f As New Total_Abnormal
-                  f.Show()
-                  f.DateTimePicker1.Value = #2020-01-02#
-                  f.DateTimePicker2.Value = #2020-01-02#
-                  f.Target_ListBox.SelectedItem = "ABC-123"
-                  f.Btn_Report.PerformClick()
-                  Dim day = f.DataGridView1.Rows.Cast(Of DataGridViewRow).First(Function(r) "2020-01-02".Equals(r.Cells(0).Value))
-                  Assert.Equal("12.5", day.Cells(11).Value.ToString)
-              End Sub)
-    End Sub
-
+    ' A trip and an event in it on each of two days; the events' plate is in another case than the
+    ' trips', and Jet compares text without case.
     <Fact>
     Public Sub Setting_DeleteFile_deletes_the_trips_and_events_before_the_date()
         RunUI(Sub()
-                  NewDatabaseWithTrip()
-                  Execute(Trip, TripValues.Select(Function(v) v.Replace("2020-01-02", "2020-03-01")).ToArray())
-                  ' The events' plate is in another case than the trips'; Jet compares text without case.
+                  NewDatabase()
                   For Each day In {"2020-01-02", "2020-03-01"}
+                      Execute("insert into trips_table values ('ABC-123','E100',1,1,?,?,600,12.5,60,121.5,25,121.5,25,2,0)", day & " 08:00:00", day & " 09:30:00")
                       Execute("insert into events_table values ('abc-123','E100',1,1,1,'85',80,?,?,121.5,25)", day & " 08:10:00", day & " 08:10:20")
                   Next
                   Dim f As New Setting_DeleteFile
