@@ -1304,6 +1304,7 @@ Next_Driver:
             Draw()
 
         End If
+        Curve_Nots.Dispose()
     End Sub
 
 

@@ -1207,6 +1207,7 @@ Public Class Draw_Curve2
             Set_ScrollBar()
             Draw()
         End If
+        FCT.Dispose()
     End Sub
 
     ''' <summary>
