@@ -196,4 +196,67 @@ Public Class JetTests
         Assert.Equal("2020-03-01", Format(Rows("select start_datetime from trips_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
         Assert.Equal("2020-03-01", Format(Rows("select start_datetime from events_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
     End Sub
+
+    <Fact>
+    Public Sub A_company_and_a_line_are_added_and_edited()
+        Dim shown = RunUI(Sub()
+                              NewDatabase()
+                              Dim cos As New Setting_CO
+                              cos.Show()
+                              cos.Add.PerformClick()
+                              cos.CO_ListView.Items(0).Selected = True
+                              cos.Edit.PerformClick()
+                              Dim lines As New Setting_Line
+                              lines.Show()
+                              lines.Add.PerformClick()
+                              lines.Line_ListView.Items(0).Selected = True
+                              lines.Edit.PerformClick()
+                              Assert.Equal({"Line 5", "East"}, {lines.Line_ListView.Items(0).Text, lines.Line_ListView.Items(0).SubItems(1).Text})
+                          End Sub,
+                          onTick:=Sub()
+                                      OnDialog(Of Modify_CO)(Sub(d)
+                                                                 If d.Edit_Type = "Update" Then Assert.Equal("City", d.CO_Name.Text) : d.CO_Desc.Text = "Buses" Else d.CO_Name.Text = "City"
+                                                             End Sub)()
+                                      OnDialog(Of Modify_Line)(Sub(d)
+                                                                   If d.Edit_Type = "Update" Then Assert.Equal("Line 5", d.Line_Name.Text) : d.Line_Desc.Text = "East" Else d.Line_Name.Text = "Line 5"
+                                                               End Sub)()
+                                  End Sub)
+        Assert.Null(Failure)
+        Assert.Equal({"路線：City 新增完成", "路線：City 修改完成", "路線：Line 5 新增完成", "路線：Line 5 修改完成"}, shown)
+        Assert.Equal({"City", "Buses"}, {CO_DT.Rows(1)("CO_Name").ToString, CO_DT.Rows(1)("CO_Desc").ToString})
+        Assert.Equal({2, 2}, {CO_DT.Rows.Count, Line_DT.Rows.Count})
+    End Sub
+
+    <Fact>
+    Public Sub Mapping_lists_a_car_with_its_station_and_driver()
+        RunUI(Sub()
+                  NewDatabase(SeedDepot, SeedDriver, SeedCar)
+                  Dim f As New Setting_Mapping
+                  f.Show()
+                  Assert.Equal({"Depot A", "ABC-123", "Wang"}, f.Map_ListView.Items.Cast(Of ListViewItem).Single().SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(3).Select(Function(x) x.Text))
+              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub S_edition_adds_and_deletes_a_car()
+        Dim shown = RunUI(Sub()
+                              NewDatabase()
+                              TripsTypeName1 = "Trips S"
+                              Dim cars As New Setting_Car_S
+                              cars.Show()
+                              cars.Add.PerformClick()
+                              Assert.Equal({"XYZ-1", "E9"}, {cars.Car_ListView.Items(0).Text, cars.Car_ListView.Items(0).SubItems(2).Text})
+                              cars.Car_ListView.Items(0).Selected = True
+                              cars.Del.PerformClick()
+                              Assert.Equal(0, cars.Car_ListView.Items.Count)
+                          End Sub, DialogResult.Yes,
+                          onTick:=OnDialog(Of Modify_Car)(Sub(d)
+                                                              d.Car_ID.Text = "XYZ-1"
+                                                              d.Car_Engine.Text = "E9"
+                                                          End Sub))
+        TripsTypeName1 = "Trips P2"
+        Assert.Null(Failure)
+        Assert.Equal({"車號：XYZ-1 新增完成", "是否要刪除 車輛：XYZ-1 ?"}, shown)
+        Assert.Equal(0, Rows("select * from information_car").Count)
+    End Sub
 End Class
