@@ -109,4 +109,45 @@ Public Class MainJobTests
             settings.Times_Rule = saved(3)
         End Try
     End Sub
+
+    ' The archived-data list shows only the .sor/.jas files of the chosen day or car; a second click
+    ' on the size column sorts it by size, largest first.
+    <Fact>
+    Public Sub Archived_list_is_filtered_by_date_and_by_car_and_sorted_by_size()
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.File_SavePath, CStr(settings.Analysis_List)}
+        Dim archive = NewDir()
+        For Each f In {"20240305_AAA-1.jas", "20240305_BBB-2.sor", "20240306_AAA-1.jas", "20240305_AAA-1.txt"}
+            File.WriteAllBytes(Path.Combine(archive, f), New Byte(If(f.Contains("BBB"), 3000, 10)) {})
+        Next
+        settings.File_SavePath = archive
+        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+        Dim car = Car_DT.NewRow()
+        car!Car_ID = "AAA-1" : car!Car_Engine = "AAA-1" : car!Station_ID = 1
+        Car_DT.Rows.Add(car)
+        Try
+            RunUI(Sub()
+                      Dim main As New Form_Main
+                      main.Show()
+                      Dim items = CType(GetType(Form_Main).GetProperty("DataItems", Flags).GetValue(main), ListView)
+                      Dim names = Function() items.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
+                      main.CB_Select.SelectedIndex = 0
+                      main.DTP.Value = #2024-03-05#
+                      main.Btn_OK.PerformClick()
+                      Assert.Equal({"20240305_AAA-1.jas", "20240305_BBB-2.sor"}, names().OrderBy(Function(n) n))
+                      Raise(items, "OnColumnClick", New ColumnClickEventArgs(1))
+                      Raise(items, "OnColumnClick", New ColumnClickEventArgs(1))
+                      Assert.Equal({"20240305_BBB-2.sor", "20240305_AAA-1.jas"}, names())
+                      main.CB_Select.SelectedIndex = 1
+                      main.CB_Car.SelectedItem = "AAA-1"
+                      main.Btn_OK.PerformClick()
+                      Assert.Equal({"20240305_AAA-1.jas", "20240306_AAA-1.jas"}, names().OrderBy(Function(n) n))
+                  End Sub)
+        Finally
+            Car_DT.Rows.Remove(car)
+            settings.File_SavePath = saved(0)
+            settings.Analysis_List = saved(1)
+            settings.Save()
+        End Try
+    End Sub
 End Class
