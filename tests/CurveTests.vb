@@ -6,14 +6,16 @@ Public Class CurveTests
     Private Const Car As String = "CRV-801"
 
     ' An archived day of Car: 60 km/h at 1500 RPM from 08:00 for 20 minutes, then 80 km/h at
-    ' 2000 RPM for 20 minutes. Runs check with the database open, File_SavePath on the archive and
-    ' the curve interval that signing in sets, as the main window leaves them.
+    ' 2000 RPM for 20 minutes, and 50 km/h in the day's last 10 minutes. Runs check with the
+    ' database open, File_SavePath on the archive and the curve interval that signing in sets, as
+    ' the main window leaves them.
     Private Shared Sub WithArchive(check As Action)
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {settings.File_SavePath, CStr(settings.MTF_Interval)}
         Dim dir = NewDir()
         Dim samples = Secs(DecoderTests.T0, 1200, 60, 1500)
         samples.AddRange(Secs(DecoderTests.T0 + 1200, 1200, 80, 2000))
+        samples.AddRange(Secs(86400 - 600, 600, 50, 1200))
         WriteD0(Path.Combine(dir, "20240305_" & Car & ".jas"), DecoderTests.Day, Car, samples)
         settings.File_SavePath = dir
         settings.MTF_Interval = 30
@@ -36,25 +38,73 @@ Public Class CurveTests
                         f.DTP_Date.Value = DecoderTests.Day
                         f.Target_Combo.Text = Car
                         f.OK.PerformClick()
-                        Dim img = CType(f.Curve_Box.Image, Bitmap)
-                        ' The day's 86400 s span the plot's width; 0 to 150 km/h its height.
-                        Dim w = f.Curve_Box.Right - 60, h = f.Curve_Box.Bottom - 105
-                        Dim blue = Function(sec As Integer, speed As Integer)
-                                       Dim x = 30 + sec * w \ 86400, y = 40 + (150 - speed) * h \ 150
-                                       For dx = -1 To 1
-                                           For dy = -2 To 2
-                                               Dim c = img.GetPixel(x + dx, y + dy)
-                                               If c.B > 150 AndAlso c.R < 100 AndAlso c.G < 100 Then Return True
-                                           Next
-                                       Next
-                                       Return False
-                                   End Function
+                        Dim blue = Function(sec As Integer, speed As Integer) Blue_At(f.Curve_Box, 86400, sec, speed)
                         Assert.True(blue(DecoderTests.T0 + 600, 60))
                         Assert.False(blue(DecoderTests.T0 + 600, 80))
                         Assert.True(blue(DecoderTests.T0 + 1800, 80))
                         Assert.False(blue(DecoderTests.T0 + 1800, 60))
                         Assert.False(blue(3 * 3600, 60))
                     End Sub)
+    End Sub
+
+    ' Whether the speed curve in box, whose plot spans seconds across its width and 0 to 150 km/h
+    ' its height, is blue near second sec and speed.
+    Private Shared Function Blue_At(box As PictureBox, seconds As Integer, sec As Integer, speed As Integer) As Boolean
+        Dim img = CType(box.Image, Bitmap)
+        Dim x = 30 + CLng(sec) * (box.Right - 60) \ seconds, y = 40 + (150 - speed) * (box.Bottom - 105) \ 150
+        For dx = -1 To 1
+            For dy = -2 To 2
+                Dim c = img.GetPixel(x + dx, y + dy)
+                If c.B > 150 AndAlso c.R < 100 AndAlso c.G < 100 Then Return True
+            Next
+        Next
+        Return False
+    End Function
+
+    ' The next day's log, chosen with the first in the archived-data list for Btn_Curve2: under the
+    ' Acc rule it is drawn while the car runs on past midnight, and is blanked from the ignition's
+    ' first OFF on.
+    <Fact>
+    Public Sub Two_day_curve_draws_the_second_day_until_the_ignition_goes_off()
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {CStr(settings.Analysis_List), settings.Times_Rule}
+        settings.Times_Rule = "Acc"
+        ' The S edition hides Btn_Curve2.
+        TripsTypeName1 = "Trips P2"
+        Try
+            WithArchive(Sub()
+                            Dim samples = Secs(0, 3600, 95, 2500)
+                            samples.AddRange(Secs(3600, 60, 0, 0, 0))
+                            samples.AddRange(Secs(DecoderTests.T0, 1200, 95, 2500))
+                            WriteD0(Path.Combine(settings.File_SavePath, "20240306_" & Car & ".jas"), DecoderTests.Day.AddDays(1), Car, samples)
+                            Dim r = Car_DT.NewRow()
+                            r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
+                            Car_DT.Rows.Add(r)
+                            Try
+                                Dim main As New Form_Main
+                                main.Show()
+                                main.CB_Select.SelectedIndex = 1
+                                main.CB_Car.SelectedItem = Car
+                                main.Btn_OK.PerformClick()
+                                Dim items = CType(GetType(Form_Main).GetProperty("DataItems", MainJobTests.Flags).GetValue(main), ListView)
+                                Assert.Equal(2, items.Items.Count)
+                                items.Items(0).Selected = True
+                                items.Items(1).Selected = True
+                                MainJobTests.Raise(items, "OnGotFocus", EventArgs.Empty)
+                                main.Btn_Curve2.PerformClick()
+                                Dim f = Application.OpenForms.OfType(Of Draw_Curve2).Single()
+                                Assert.True(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 95))
+                                Assert.False(Blue_At(f.Curve_Box, 172800, 86400 + DecoderTests.T0 + 600, 95))
+                                Assert.True(Blue_At(f.Curve_Box, 172800, DecoderTests.T0 + 600, 60))
+                            Finally
+                                Car_DT.Rows.Remove(r)
+                            End Try
+                        End Sub)
+        Finally
+            settings.Analysis_List = saved(0)
+            settings.Times_Rule = saved(1)
+            settings.Save()
+        End Try
     End Sub
 
     <Fact>

@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports Trips
 
 Public Class MainJobTests
-    Private Const Flags = BindingFlags.NonPublic Or BindingFlags.Instance
+    Friend Const Flags = BindingFlags.NonPublic Or BindingFlags.Instance
 
     ' SQL through the program's own Jet stand-in on its open connection (its OleDb classes live in
     ' Trips.exe, so they are reached by name).
@@ -17,7 +17,7 @@ Public Class MainJobTests
         Return t
     End Function
 
-    Private Shared Sub Raise(target As Object, method As String, args As EventArgs)
+    Friend Shared Sub Raise(target As Object, method As String, args As EventArgs)
         target.GetType().GetMethod(method, Flags).Invoke(target, {args})
     End Sub
 
