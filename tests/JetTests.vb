@@ -79,10 +79,11 @@ Public Class JetTests
               End Sub)
     End Sub
 
+    ' One 新增 dialog takes two entries: the lists it was opened with stay filled for the second.
     <Fact>
-    Public Sub A_station_and_a_car_at_it_are_added()
+    Public Sub A_station_then_two_cars_and_two_drivers_in_one_add_dialog_each()
         Dim shown = RunUI(Sub()
-                              NewDatabase()
+                              NewDatabase("insert into information_line (line_name) values ('Line 5')", "insert into information_co (co_name) values ('City')")
                               Dim stations As New Setting_Station
                               stations.Show()
                               stations.Add.PerformClick()
@@ -90,7 +91,10 @@ Public Class JetTests
                               Dim cars As New Setting_Car
                               cars.Show()
                               cars.Add.PerformClick()
-                              Assert.Equal("ABC-123", cars.Car_ListView.Items(0).Text)
+                              Assert.Equal(2, cars.Car_ListView.Items.Count)
+                              Dim drivers As New Setting_Driver
+                              drivers.Show()
+                              drivers.Add.PerformClick()
                           End Sub,
                           onTick:=Sub()
                                       OnDialog(Of Modify_Station)(Sub(d) d.Station_Name.Text = "Depot A")()
@@ -99,12 +103,27 @@ Public Class JetTests
                                                                   d.Car_Engine.Text = "E100"
                                                                   d.Station_ID.SelectedIndex = 1
                                                                   d.Speed_Limit.Text = "90"
+                                                                  d.Btn_Yes.PerformClick()
+                                                                  d.Car_ID.Text = "ABC-456"
+                                                                  d.Car_Engine.Text = "E200"
+                                                                  d.Station_ID.SelectedIndex = 0
+                                                                  d.Line_ID.SelectedIndex = 1
+                                                                  d.CO_ID.SelectedIndex = 1
                                                               End Sub)()
+                                      OnDialog(Of Modify_Driver)(Sub(d)
+                                                                     d.Driver_Name.Text = "Wang"
+                                                                     d.Station_ID.SelectedIndex = 1
+                                                                     d.Btn_Yes.PerformClick()
+                                                                     d.Driver_Name.Text = "Lee"
+                                                                     d.Station_ID.SelectedIndex = 0
+                                                                 End Sub)()
                                   End Sub)
         Assert.Null(Failure)
-        Assert.Equal({"場站：Depot A 新增完成", "車號：ABC-123 新增完成"}, shown)
-        Dim car = Car_DT.Rows.Cast(Of DataRow).Single()
+        Assert.Equal({"場站：Depot A 新增完成", "車號：ABC-123 新增完成", "車號：ABC-456 新增完成", "駕駛：Wang 新增完成", "駕駛：Lee 新增完成"}, shown)
+        Dim car = Car_DT.Rows(0)
         Assert.Equal({"ABC-123", "E100", "Depot A", "90"}, {"Car_ID", "Car_Engine", "Station_Name", "Speed_Limit"}.Select(Function(c) car(c).ToString))
+        Assert.Equal({"ABC-123 2 1 1", "ABC-456 1 2 2"}, Rows("select car_id, station_id, line_id, co_id from information_car order by car_id").Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal({"Wang 2", "Lee 1"}, Rows("select driver_name, station_id from information_driver order by driver_id").Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
     End Sub
 
     <Fact>

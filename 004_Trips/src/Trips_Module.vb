@@ -290,7 +290,6 @@ Module Trips_Module
     End Sub
 
     Public Sub Fill_Line_Data()
-        Line_DT.Clear()
         Dim da As OleDbDataAdapter
         da = New OleDbDataAdapter("Select * from information_Line order by Line_ID", Connection)
         Line_DT = New DataTable
@@ -314,14 +313,12 @@ Module Trips_Module
         da.Fill(Driver_DT)
     End Sub
     Public Sub Fill_Station_Data()
-        Station_DT.Clear()
         Dim da As OleDbDataAdapter
         da = New OleDbDataAdapter("Select * from information_Station order by Station_ID", Connection)
         Station_DT = New DataTable
         da.Fill(Station_DT)
     End Sub
     Public Sub Fill_CO_Data()
-        CO_DT.Clear()
         Dim da As OleDbDataAdapter
         da = New OleDbDataAdapter("Select * from information_CO order by CO_ID", Connection)
         CO_DT = New DataTable
