@@ -31,8 +31,8 @@ Public Class ReportTests
     End Sub
 
     ' Runs fill (which adds rows) and then check with the database open and Car in it, as the main
-    ' window leaves them, and removes the rows afterwards.
-    Private Shared Sub WithRows(fill As Action, check As Action)
+    ' window leaves them, and removes the rows afterwards; onTick as in RunUI.
+    Private Shared Sub WithRows(fill As Action, check As Action, Optional onTick As Action = Nothing)
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {settings.Trip_Min_Time, settings.Trip_Min_Distance}
         settings.Trip_Min_Time = 1
@@ -52,7 +52,7 @@ Public Class ReportTests
                           Exec("delete from Events_Setting where Check_Value = 7.25")
                           Fill_Data()
                       End Try
-                  End Sub)
+                  End Sub, onTick:=onTick)
         Finally
             settings.Trip_Min_Time = saved(0)
             settings.Trip_Min_Distance = saved(1)
@@ -140,5 +140,34 @@ Public Class ReportTests
                                    ({"總計", "", "", "", "2", "1", "1", "1", "1", "6", ""})},
                                   Query(New Total_Abnormal, "Total_Abnormal_1"))
                  End Sub)
+    End Sub
+
+    ' The pie from the report's menu: 3 speeding (red) and 1 braking (green) events from twelve
+    ' o'clock clockwise, three quarters and one quarter; the next day, with no event, no slice.
+    <Fact>
+    Public Sub Total_abnormal_pie_shows_the_share_of_each_event_type()
+        Dim pies As New List(Of Drawing.Bitmap)
+        WithRows(Sub()
+                     For Each e In {1, 1, 1, 4}
+                         Evt(e, "1", "08:05:00", "08:05:05")
+                     Next
+                 End Sub,
+                 Sub()
+                     Dim f As New Total_Abnormal
+                     Query(f, "Total_Abnormal_1")
+                     f.PieChart_ToolStrip.PerformClick()
+                     f.DateTimePicker1.Value = DecoderTests.Day.AddDays(1)
+                     f.DateTimePicker2.Value = DecoderTests.Day.AddDays(1)
+                     f.Btn_Report.PerformClick()
+                     f.PieChart_ToolStrip.PerformClick()
+                 End Sub,
+                 Sub()
+                     For Each pie In Application.OpenForms.OfType(Of PieChart)().ToList()
+                         pies.Add(New Drawing.Bitmap(pie.PictureBox1.Image))
+                         pie.Close()
+                     Next
+                 End Sub)
+        Dim colours = pies.Select(Function(b) String.Join(" ", {b.GetPixel(335, 165), b.GetPixel(335, 335), b.GetPixel(165, 335), b.GetPixel(165, 165)}.Select(Function(c) c.Name))).ToArray()
+        Assert.Equal({"ffff0000 ffff0000 ffff0000 ff008000", "ff808080 ff808080 ff808080 ff808080"}, colours)
     End Sub
 End Class

@@ -1,4 +1,6 @@
 Public Class PieChart
+    ' The caller (Total_Abnormal) hands in its counts by event type in place of this sample.
+    Public pieProducts() As Integer = {34, 19, 16, 10, 9, 7, 5}    'define a Product array
 
     Private Sub PieChart_Load(sender As System.Object, e As System.EventArgs) Handles MyBase.Load
         Dim bm As New Bitmap(PictureBox1.Width, PictureBox1.Height)
@@ -9,7 +11,6 @@ Public Class PieChart
         Dim pieColors() As Brush = _
             {Brushes.Red, Brushes.Orange, Brushes.Yellow, Brushes.Green, _
              Brushes.Blue, Brushes.Indigo, Brushes.Purple} 'define a color array
-        Dim pieProducts() As Integer = {34, 19, 16, 10, 9, 7, 5}    'define a Product array
 
         Dim pieLeft As Integer = 10      'define the left size of the ellipse
         Dim pieTop As Integer = 10          'define the top size of the ellipse
@@ -30,9 +31,10 @@ Public Class PieChart
             j = LBound(colors)          'set the lower bound of color 
 
             For i = LBound(slices) To UBound(slices) 'detect the slices
-                ' Each value is a percentage of a full turn and the result is stored as whole
-                ' degrees, so 34 gives 122.4 and draws 122, and 16 gives 57.6 and draws 58.
-                pieSlice = (slices(i) * 360 / 100) 'cacluate each products in 360 degree
+                ' Each value takes its share of the sum of a full turn and the result is stored as
+                ' whole degrees: of 100, 34 gives 122.4 and draws 122, and 16 gives 57.6 and draws 58.
+                ' A sum of 0 draws no slice.
+                pieSlice = (slices(i) * 360 / slices.Sum()) 'cacluate each products in 360 degree
                 g.FillPie(colors(j), pieLeft, pieTop, pieWidth, pieHeight, flag_pieAngle, pieSlice) 'fill the ellipse with different brush
                 g.DrawPie(mypen, pieLeft, pieTop, pieWidth, pieHeight, flag_pieAngle, pieSlice) 'draw the edge color
                 ' Each slice starts where the previous one ended.

@@ -1159,6 +1159,15 @@ Public Class Total_Abnormal
             Exit Sub
         End If
         Dim showForm As New PieChart
+        ' The slices are the 總計 row's six event types; with no such row shown, all are 0.
+        showForm.pieProducts = New Integer(5) {}
+        For Each Row As DataGridViewRow In DataGridView1.Rows
+            If Row.Cells(0).Value = Msg_5 Then
+                For i As Integer = 0 To 5
+                    showForm.pieProducts(i) = Val(Row.Cells(i + 4).Value)
+                Next
+            End If
+        Next
         showForm.ShowDialog()
     End Sub
 
