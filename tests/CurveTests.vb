@@ -9,7 +9,7 @@ Public Class CurveTests
     ' 2000 RPM for 20 minutes, and 50 km/h in the day's last 10 minutes. Runs check with the
     ' database open, File_SavePath on the archive and the curve interval that signing in sets, as
     ' the main window leaves them.
-    Private Shared Sub WithArchive(check As Action)
+    Private Shared Sub WithArchive(check As Action, Optional onTick As Action = Nothing)
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {settings.File_SavePath, CStr(settings.MTF_Interval)}
         Dim dir = NewDir()
@@ -23,7 +23,7 @@ Public Class CurveTests
             RunUI(Sub()
                       If Trips_Module.Connection Is Nothing Then OpenSQLConnection()
                       check()
-                  End Sub)
+                  End Sub, onTick:=onTick)
         Finally
             settings.File_SavePath = saved(0)
             settings.MTF_Interval = saved(1)
@@ -61,21 +61,22 @@ Public Class CurveTests
         Return False
     End Function
 
-    ' The next day's log, chosen with the first in the archived-data list for Btn_Curve2: under the
-    ' Acc rule it is drawn while the car runs on past midnight, and is blanked from the ignition's
-    ' first OFF on.
-    <Fact>
-    Public Sub Two_day_curve_draws_the_second_day_until_the_ignition_goes_off()
+    ' The next day's log beside the first in the archive (95 km/h from midnight to 01:00, a stop,
+    ' 25 km/h from 08:00), both listed in the main window's
+    ' archived-data list for check, with the speed scale of F12's FixCurve 1 and the default rule.
+    Private Shared Sub WithTwoDays(check As Action(Of Form_Main, ListView))
         Dim settings = Global.Trips.My.MySettings.Default
-        Dim saved = {CStr(settings.Analysis_List), settings.Times_Rule}
-        settings.Times_Rule = "Acc"
-        ' The S edition hides Btn_Curve2.
+        Dim saved = {CStr(settings.Analysis_List), settings.Times_Rule, CStr(settings.FixCurve), CStr(settings.Speed_Scale)}
+        settings.Times_Rule = "Auto"
+        settings.FixCurve = 1
+        settings.Speed_Scale = 0.92
+        ' The S edition hides Btn_Curve2 and opens a window for each file.
         TripsTypeName1 = "Trips P2"
         Try
             WithArchive(Sub()
                             Dim samples = Secs(0, 3600, 95, 2500)
                             samples.AddRange(Secs(3600, 60, 0, 0, 0))
-                            samples.AddRange(Secs(DecoderTests.T0, 1200, 95, 2500))
+                            samples.AddRange(Secs(DecoderTests.T0, 1200, 25, 1500))
                             WriteD0(Path.Combine(settings.File_SavePath, "20240306_" & Car & ".jas"), DecoderTests.Day.AddDays(1), Car, samples)
                             Dim r = Car_DT.NewRow()
                             r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
@@ -88,23 +89,64 @@ Public Class CurveTests
                                 main.Btn_OK.PerformClick()
                                 Dim items = CType(GetType(Form_Main).GetProperty("DataItems", MainJobTests.Flags).GetValue(main), ListView)
                                 Assert.Equal(2, items.Items.Count)
-                                items.Items(0).Selected = True
-                                items.Items(1).Selected = True
                                 MainJobTests.Raise(items, "OnGotFocus", EventArgs.Empty)
-                                main.Btn_Curve2.PerformClick()
-                                Dim f = Application.OpenForms.OfType(Of Draw_Curve2).Single()
-                                Assert.True(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 95))
-                                Assert.False(Blue_At(f.Curve_Box, 172800, 86400 + DecoderTests.T0 + 600, 95))
-                                Assert.True(Blue_At(f.Curve_Box, 172800, DecoderTests.T0 + 600, 60))
+                                check(main, items)
                             Finally
                                 Car_DT.Rows.Remove(r)
                             End Try
-                        End Sub)
+                        End Sub, AddressOf Title_OK)
         Finally
             settings.Analysis_List = saved(0)
             settings.Times_Rule = saved(1)
+            settings.FixCurve = saved(2)
+            settings.Speed_Scale = saved(3)
             settings.Save()
         End Try
+    End Sub
+
+    ' Answers 編輯註解 with 確認.
+    Private Shared Sub Title_OK()
+        For Each t In Application.OpenForms.OfType(Of Curve_Change_Title)().ToList()
+            t.Btn_Yes.PerformClick()
+        Next
+    End Sub
+
+    ' In Trips P2 one day-curve window takes each file pressed into it; the speed scale (here
+    ' 0.92) holds when 編輯註解 redraws it.
+    <Fact>
+    Public Sub Day_curve_window_draws_the_next_file_pressed_into_it_at_the_speed_scale()
+        WithTwoDays(Sub(main, items)
+                        Dim byDay = items.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.Text).ToArray()
+                        byDay(0).Selected = True
+                        main.Btn_Curve1.PerformClick()
+                        byDay(0).Selected = False
+                        byDay(1).Selected = True
+                        main.Btn_Curve1.PerformClick()
+                        Dim f = Application.OpenForms.OfType(Of Draw_Curve1).Single()
+                        Assert.Equal(DecoderTests.Day.AddDays(1), f.DTP_Date.Value.Date)
+                        f.Change_Title.PerformClick()
+                        Assert.True(Blue_At(f.Curve_Box, 86400, 1800, 87))
+                        Assert.False(Blue_At(f.Curve_Box, 86400, 1800, 95))
+                    End Sub)
+    End Sub
+
+    ' Under the default rule (Auto: RPM, as the log carries it) the two-day curve (Btn_Curve2)
+    ' draws the second day while the car runs on past midnight and blanks it from the first
+    ' stop on; the speed scale holds there too.
+    <Fact>
+    Public Sub Two_day_curve_draws_the_second_day_until_the_car_stops()
+        WithTwoDays(Sub(main, items)
+                        items.Items(0).Selected = True
+                        items.Items(1).Selected = True
+                        main.Btn_Curve2.PerformClick()
+                        Dim f = Application.OpenForms.OfType(Of Draw_Curve2).Single()
+                        Assert.True(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 87))
+                        Assert.False(Blue_At(f.Curve_Box, 172800, 86400 + DecoderTests.T0 + 600, 23))
+                        Assert.True(Blue_At(f.Curve_Box, 172800, DecoderTests.T0 + 600, 55))
+                        Assert.False(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 95))
+                        f.Change_Title.PerformClick()
+                        Assert.True(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 87))
+                    End Sub)
     End Sub
 
     <Fact>

@@ -1275,7 +1275,7 @@ Next_Driver:
             End If
 
             Dim MMaker As New MTF_Maker.MTF_Maker(Me.CreateGraphics(), Me.CreateGraphics)
-            Dim Scale As Integer = 1
+            Dim Scale As String = "1"
             If TripsTypeName1 = "Trips S" OrElse My.Settings.FixCurve <> 1 Then
             Else
                 Scale = My.Settings.Speed_Scale

@@ -384,12 +384,12 @@ Public Class Draw_Curve2
         ' the engine off (D0 "0" or RPM 0) stores its position and distance counters and ends the
         ' carry-over. Every record after that is replaced by a stationary record with that
         ' position, zero speed and RPM, and all D flags "0". That is every record of the day if
-        ' the vehicle was already off at midnight. This Select has no "Auto" case, so under "Auto"
-        ' a True Check_Spee keeps the whole second day.
+        ' the vehicle was already off at midnight. "Auto" is read as above: "RPM" when FileRPM,
+        ' else "Acc".
         For S As Integer = 0 To 86399 '第二天
             Dim Ttr As BrisaRel.Decoder.Item = Datas2(S)
             If Check_Spee = True Then
-                Select Case Times_Rule
+                Select Case If(Times_Rule = "Auto", If(FileRPM, "RPM", "Acc"), Times_Rule)
                     Case "Acc"
                         If Ttr.D0 = "0" Then
                             Point_Lon = Ttr.Lon
@@ -479,7 +479,7 @@ Public Class Draw_Curve2
         Dim AA As New MTF_Maker.MTF_Maker(Me.CreateGraphics, Me.CreateGraphics)
         ' SpeedScale stays 1 for "Trips S" or when FixCurve is not 1; only otherwise does the
         ' Speed_Scale setting apply. The Then branch is empty.
-        Dim SpeedScale As Integer = "1"
+        Dim SpeedScale As String = "1"
         If TripsTypeName1 = "Trips S" OrElse My.Settings.FixCurve <> 1 Then Else SpeedScale = My.Settings.Speed_Scale
         AA.Draw_Curve(Data, My.Settings.MTF_Interval, SpeedScale, My.Settings.P2P)
 
@@ -777,7 +777,7 @@ Public Class Draw_Curve2
                     EndTimeInt = 172800
                 Else
 
-                    G.DrawString((TimeSpan.FromSeconds(S * TimeLines).ToString).Remove(5), Font10, Brushes.Black, X, Curve_Box.Bottom - 20 - 44, SF)
+                    G.DrawString((TimeSpan.FromSeconds(S * TimeLines Mod 86400).ToString).Remove(5), Font10, Brushes.Black, X, Curve_Box.Bottom - 20 - 44, SF)
                     If FirstCheck = False Then
                         StartTimeInt = S * TimeLines
                         FirstCheck = True
@@ -1182,7 +1182,7 @@ Public Class Draw_Curve2
             End If
 
             Dim AA As New MTF_Maker.MTF_Maker(Me.CreateGraphics, Me.CreateGraphics)
-            Dim SpeedScale As Integer = 1
+            Dim SpeedScale As String = "1"
             If TripsTypeName1 = "Trips S" OrElse My.Settings.FixCurve <> 1 Then Else SpeedScale = My.Settings.Speed_Scale
             AA.Draw_Curve(Data, My.Settings.MTF_Interval, SpeedScale, My.Settings.P2P)
 

@@ -133,7 +133,10 @@ Partial Public Class Form_Main
                     DrawCurve1.Dates = Dates
                     DrawCurve1.OtherCall = True
                     DrawCurve1.FilePath = ITM.Tag.ToString
+                    ' Load reads these fields once: a window already open loads the new file here.
+                    If DrawCurve1.Visible Then DrawCurve1.Other_Call()
                     DrawCurve1.Show()
+                    DrawCurve1.Activate()
                 End If
             Else
 
