@@ -15,29 +15,10 @@ Public Class JetTests
         File.Delete(System.Text.RegularExpressions.Regex.Match(Connection.ConnectionString, "Data Source=([^;]*)").Groups(1).Value.Replace("\"c, Path.DirectorySeparatorChar))
         OpenSQLConnection()
         For Each statement In seed
-            Execute(statement)
+            MainJobTests.Sql(statement)
         Next
         All_Data()
     End Sub
-
-    ' The stand-in's OleDb classes, which are Trips' own (System.Data's have the same names).
-    Private Shared Function Jet(name As String, ParamArray args() As Object) As Object
-        Return Activator.CreateInstance(GetType(Trips_Module).Assembly.GetType("System.Data.OleDb." & name), args)
-    End Function
-
-    Private Shared Sub Execute(sql As String, ParamArray values() As String)
-        Dim command = Jet("OleDbCommand", sql, Connection)
-        For Each v In values
-            command.Parameters.AddWithValue("?", v)
-        Next
-        command.ExecuteNonQuery()
-    End Sub
-
-    Private Shared Function Rows(sql As String) As DataRowCollection
-        Dim dt As New DataTable
-        Jet("OleDbDataAdapter", sql, Connection).Fill(dt)
-        Return dt.Rows
-    End Function
 
     ' Once, on the first open dialog of type T, seen by the UI timer while the code waits in
     ' ShowDialog: fill fills it in (and may assert), its Btn_Yes is clicked and it is closed. This
@@ -122,8 +103,8 @@ Public Class JetTests
         Assert.Equal({"場站：Depot A 新增完成", "車號：ABC-123 新增完成", "車號：ABC-456 新增完成", "駕駛：Wang 新增完成", "駕駛：Lee 新增完成"}, shown)
         Dim car = Car_DT.Rows(0)
         Assert.Equal({"ABC-123", "E100", "Depot A", "90"}, {"Car_ID", "Car_Engine", "Station_Name", "Speed_Limit"}.Select(Function(c) car(c).ToString))
-        Assert.Equal({"ABC-123 2 1 1", "ABC-456 1 2 2"}, Rows("select car_id, station_id, line_id, co_id from information_car order by car_id").Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
-        Assert.Equal({"Wang 2", "Lee 1"}, Rows("select driver_name, station_id from information_driver order by driver_id").Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal({"ABC-123 2 1 1", "ABC-456 1 2 2"}, MainJobTests.Sql("select car_id, station_id, line_id, co_id from information_car order by car_id").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
+        Assert.Equal({"Wang 2", "Lee 1"}, MainJobTests.Sql("select driver_name, station_id from information_driver order by driver_id").Rows.Cast(Of DataRow).Select(Function(r) String.Join(" ", r.ItemArray)))
     End Sub
 
     <Fact>
@@ -151,9 +132,9 @@ Public Class JetTests
                                   End Sub)
         Assert.Null(Failure)
         Assert.Equal({"車號：ABC-999 修改完成", "駕駛：Wang 修改完成"}, shown)
-        Dim car = Rows("select * from information_car")(0)
+        Dim car = MainJobTests.Sql("select * from information_car").Rows(0)
         Assert.Equal({"ABC-999", "1", "2", "2015-03-04"}, {car("Car_ID").ToString, car("Manager").ToString, car("Station_ID").ToString, Format(car("Car_Made_Date"), "yyyy-MM-dd")})
-        Dim driver = Rows("select * from information_driver")(0)
+        Dim driver = MainJobTests.Sql("select * from information_driver").Rows(0)
         Assert.Equal({"0911", "2", "1980-05-06"}, {driver("Driver_Phone").ToString, driver("Station_ID").ToString, Format(driver("Driver_Birthday"), "yyyy-MM-dd")})
     End Sub
 
@@ -166,7 +147,7 @@ Public Class JetTests
                               stations.Station_ListView.Items(0).Selected = True
                               stations.Del.PerformClick()
                               Assert.Equal(0, stations.Station_ListView.Items.Count)
-                              Assert.Equal("1", Rows("select station_id from information_car")(0)(0).ToString)
+                              Assert.Equal("1", MainJobTests.Sql("select station_id from information_car").Rows(0)(0).ToString)
                               Dim cars As New Setting_Car
                               cars.Show()
                               cars.Car_ListView.Items(0).Selected = True
@@ -174,7 +155,7 @@ Public Class JetTests
                               Assert.Equal(0, cars.Car_ListView.Items.Count)
                           End Sub, DialogResult.Yes)
         Assert.Equal({"是否要刪除 場站：Depot A ?", "是否要刪除 車輛：ABC-123 ?"}, shown)
-        Assert.Equal(0, Rows("select * from information_car").Count + Rows("select * from information_station where station_id > 1").Count)
+        Assert.Equal(0, MainJobTests.Sql("select * from information_car").Rows.Count + MainJobTests.Sql("select * from information_station where station_id > 1").Rows.Count)
     End Sub
 
     <Fact>
@@ -187,7 +168,7 @@ Public Class JetTests
                               f.Speed_Endure_Time.Text = "10"
                               f.Speed_Interval.Text = "60"
                               f.Button1.PerformClick()
-                              Assert.Equal(0, Rows("select * from events_setting").Count)
+                              Assert.Equal(0, MainJobTests.Sql("select * from events_setting").Rows.Count)
                               f.Speed_Check_Value.Text = "80"
                               f.Button1.PerformClick()
                           End Sub)
@@ -204,16 +185,16 @@ Public Class JetTests
         RunUI(Sub()
                   NewDatabase()
                   For Each day In {"2020-01-02", "2020-03-01"}
-                      Execute("insert into trips_table values ('ABC-123','E100',1,1,?,?,600,12.5,60,121.5,25,121.5,25,2,0)", day & " 08:00:00", day & " 09:30:00")
-                      Execute("insert into events_table values ('abc-123','E100',1,1,1,'85',80,?,?,121.5,25)", day & " 08:10:00", day & " 08:10:20")
+                      MainJobTests.Sql("insert into trips_table values ('ABC-123','E100',1,1,?,?,600,12.5,60,121.5,25,121.5,25,2,0)", day & " 08:00:00", day & " 09:30:00")
+                      MainJobTests.Sql("insert into events_table values ('abc-123','E100',1,1,1,'85',80,?,?,121.5,25)", day & " 08:10:00", day & " 08:10:20")
                   Next
                   Dim f As New Setting_DeleteFile
                   f.Show()
                   f.DateTimePicker1.Value = #2020-02-01#
                   f.Button4.PerformClick()
               End Sub)
-        Assert.Equal("2020-03-01", Format(Rows("select start_datetime from trips_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
-        Assert.Equal("2020-03-01", Format(Rows("select start_datetime from events_table").Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
+        Assert.Equal("2020-03-01", Format(MainJobTests.Sql("select start_datetime from trips_table").Rows.Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
+        Assert.Equal("2020-03-01", Format(MainJobTests.Sql("select start_datetime from events_table").Rows.Cast(Of DataRow).Single()(0), "yyyy-MM-dd"))
     End Sub
 
     <Fact>
@@ -276,6 +257,6 @@ Public Class JetTests
         TripsTypeName1 = "Trips P2"
         Assert.Null(Failure)
         Assert.Equal({"車號：XYZ-1 新增完成", "是否要刪除 車輛：XYZ-1 ?"}, shown)
-        Assert.Equal(0, Rows("select * from information_car").Count)
+        Assert.Equal(0, MainJobTests.Sql("select * from information_car").Rows.Count)
     End Sub
 End Class

@@ -7,7 +7,7 @@ Public Class MainJobTests
 
     ' SQL through the program's own Jet stand-in on its open connection (its OleDb classes live in
     ' Trips.exe, so they are reached by name).
-    Private Shared Function Sql(text As String, ParamArray values() As Object) As DataTable
+    Friend Shared Function Sql(text As String, ParamArray values() As Object) As DataTable
         Dim adapter As Object = Activator.CreateInstance(GetType(Trips_Module).Assembly.GetType("System.Data.OleDb.OleDbDataAdapter"), text, Trips_Module.Connection)
         For Each v In values
             adapter.SelectCommand.Parameters.AddWithValue("?", v)

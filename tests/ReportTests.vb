@@ -10,23 +10,13 @@ Public Class ReportTests
     Private Const Car As String = "RPT-901"
     Private Shared ReadOnly D As String = DecoderTests.Day.ToString("yyyy-MM-dd ")
 
-    ' System.Data's OleDbCommand has the name of the one in Trips, so the command is made from
-    ' the type of the connection.
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Dim c As Object = Activator.CreateInstance(Trips_Module.Connection.GetType().Assembly.GetType("System.Data.OleDb.OleDbCommand"), sql, Trips_Module.Connection)
-        For Each v In values
-            c.Parameters.AddWithValue("?", v)
-        Next
-        c.ExecuteNonQuery()
-    End Sub
-
     Private Shared Sub Trip(start As String, [end] As String, idle As Integer, km As Double, events As Integer)
-        Exec("insert into Trips_Table (Car_ID, Car_Engine, Line_ID, Start_DateTime, End_DateTime, Idle_Time, Trip_Distance, Abnormal_Count, Over_Day) values (?, ?, 1, ?, ?, ?, ?, ?, 0)",
+        MainJobTests.Sql("insert into Trips_Table (Car_ID, Car_Engine, Line_ID, Start_DateTime, End_DateTime, Idle_Time, Trip_Distance, Abnormal_Count, Over_Day) values (?, ?, 1, ?, ?, ?, ?, ?, 0)",
              Car, Car, D & start, D & [end], idle, km, events)
     End Sub
 
     Private Shared Sub Evt(eventId As Object, value As String, start As String, [end] As String)
-        Exec("insert into Events_Table (Car_ID, Car_Engine, Line_ID, Event_ID, Event_Value, Start_DateTime, End_DateTime) values (?, ?, 1, ?, ?, ?, ?)",
+        MainJobTests.Sql("insert into Events_Table (Car_ID, Car_Engine, Line_ID, Event_ID, Event_Value, Start_DateTime, End_DateTime) values (?, ?, 1, ?, ?, ?, ?)",
              Car, Car, eventId, value, D & start, D & [end])
     End Sub
 
@@ -40,16 +30,16 @@ Public Class ReportTests
         Try
             RunUI(Sub()
                       If Trips_Module.Connection Is Nothing Then OpenSQLConnection()
-                      Exec("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", Car, Car)
+                      MainJobTests.Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", Car, Car)
                       Try
                           fill()
                           Fill_Data()
                           check()
                       Finally
                           For Each t In {"Information_Car", "Trips_Table", "Events_Table"}
-                              Exec("delete from " & t & " where Car_ID = ?", Car)
+                              MainJobTests.Sql("delete from " & t & " where Car_ID = ?", Car)
                           Next
-                          Exec("delete from Events_Setting where Check_Value = 7.25")
+                          MainJobTests.Sql("delete from Events_Setting where Check_Value = 7.25")
                           Fill_Data()
                       End Try
                   End Sub, onTick:=onTick)
@@ -129,7 +119,7 @@ Public Class ReportTests
     <Fact>
     Public Sub Total_abnormal_counts_the_events_of_each_enabled_type()
         WithRows(Sub()
-                     Exec("insert into Events_Setting (Event_Name, Check_Value, Endure_Time, [Interval], Enable) values ('Acc', 7.25, 1, 0, 0)")
+                     MainJobTests.Sql("insert into Events_Setting (Event_Name, Check_Value, Endure_Time, [Interval], Enable) values ('Acc', 7.25, 1, 0, 0)")
                      Trip("08:00:00", "08:20:00", 120, 12.5, 7)
                      For Each e In {1, 1, 2, 3, 4, 5, 6}
                          Evt(e, "1", "08:05:00", "08:05:05")
