@@ -7,8 +7,8 @@ Public Class CurveTests
 
     ' An archived day of Car: 60 km/h at 1500 RPM from 08:00 for 20 minutes, then 80 km/h at
     ' 2000 RPM for 20 minutes, and 50 km/h in the day's last 10 minutes. Runs check with the
-    ' database open, File_SavePath on the archive and the curve interval that signing in sets, as
-    ' the main window leaves them.
+    ' database open, Car in Car_DT at station 1, File_SavePath on the archive and the curve
+    ' interval that signing in sets, as the main window leaves them.
     Private Shared Sub WithArchive(check As Action, Optional onTick As Action = Nothing)
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {settings.File_SavePath, CStr(settings.MTF_Interval)}
@@ -22,7 +22,14 @@ Public Class CurveTests
         Try
             RunUI(Sub()
                       If Trips_Module.Connection Is Nothing Then OpenSQLConnection()
-                      check()
+                      Dim r = Car_DT.NewRow()
+                      r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
+                      Car_DT.Rows.Add(r)
+                      Try
+                          check()
+                      Finally
+                          Car_DT.Rows.Remove(r)
+                      End Try
                   End Sub, onTick:=onTick)
         Finally
             settings.File_SavePath = saved(0)
@@ -78,22 +85,15 @@ Public Class CurveTests
                             samples.AddRange(Secs(3600, 60, 0, 0, 0))
                             samples.AddRange(Secs(DecoderTests.T0, 1200, 25, 1500))
                             WriteD0(Path.Combine(settings.File_SavePath, "20240306_" & Car & ".jas"), DecoderTests.Day.AddDays(1), Car, samples)
-                            Dim r = Car_DT.NewRow()
-                            r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
-                            Car_DT.Rows.Add(r)
-                            Try
-                                Dim main As New Form_Main
-                                main.Show()
-                                main.CB_Select.SelectedIndex = 1
-                                main.CB_Car.SelectedItem = Car
-                                main.Btn_OK.PerformClick()
-                                Dim items = CType(GetType(Form_Main).GetProperty("DataItems", MainJobTests.Flags).GetValue(main), ListView)
-                                Assert.Equal(2, items.Items.Count)
-                                MainJobTests.Raise(items, "OnGotFocus", EventArgs.Empty)
-                                check(main, items)
-                            Finally
-                                Car_DT.Rows.Remove(r)
-                            End Try
+                            Dim main As New Form_Main
+                            main.Show()
+                            main.CB_Select.SelectedIndex = 1
+                            main.CB_Car.SelectedItem = Car
+                            main.Btn_OK.PerformClick()
+                            Dim items = CType(GetType(Form_Main).GetProperty("DataItems", MainJobTests.Flags).GetValue(main), ListView)
+                            Assert.Equal(2, items.Items.Count)
+                            MainJobTests.Raise(items, "OnGotFocus", EventArgs.Empty)
+                            check(main, items)
                         End Sub, AddressOf Title_OK)
         Finally
             settings.Analysis_List = saved(0)
@@ -152,25 +152,18 @@ Public Class CurveTests
     <Fact>
     Public Sub Driving_action_lists_each_second_of_the_time_range()
         WithArchive(Sub()
-                        Dim r = Car_DT.NewRow()
-                        r!Car_ID = Car : r!Car_Engine = Car : r!Station_ID = 1
-                        Car_DT.Rows.Add(r)
-                        Try
-                            Dim f As New Driving_Action
-                            f.Show()
-                            f.DateTimePicker1.Value = DecoderTests.Day
-                            f.DateTimePicker2.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 900)
-                            f.DateTimePicker3.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 1500)
-                            f.Target_ListBox.SelectedItem = Car
-                            f.Btn_Report.PerformClick()
-                            Assert.Equal(601, f.DataGridView1.Rows.Count)
-                            Dim row = f.DataGridView1.Rows.Cast(Of DataGridViewRow).Single(Function(x) CStr(x.Cells(0).Value) = "08:19:59")
-                            Assert.Equal({"60", "1500", "ON"}, {CStr(row.Cells(1).Value), CStr(row.Cells(2).Value), CStr(row.Cells(3).Value)})
-                            row = f.DataGridView1.Rows(300)
-                            Assert.Equal({"08:20:00", "80", "2000"}, {CStr(row.Cells(0).Value), CStr(row.Cells(1).Value), CStr(row.Cells(2).Value)})
-                        Finally
-                            Car_DT.Rows.Remove(r)
-                        End Try
+                        Dim f As New Driving_Action
+                        f.Show()
+                        f.DateTimePicker1.Value = DecoderTests.Day
+                        f.DateTimePicker2.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 900)
+                        f.DateTimePicker3.Value = DecoderTests.Day.AddSeconds(DecoderTests.T0 + 1500)
+                        f.Target_ListBox.SelectedItem = Car
+                        f.Btn_Report.PerformClick()
+                        Assert.Equal(601, f.DataGridView1.Rows.Count)
+                        Dim row = f.DataGridView1.Rows.Cast(Of DataGridViewRow).Single(Function(x) CStr(x.Cells(0).Value) = "08:19:59")
+                        Assert.Equal({"60", "1500", "ON"}, {CStr(row.Cells(1).Value), CStr(row.Cells(2).Value), CStr(row.Cells(3).Value)})
+                        row = f.DataGridView1.Rows(300)
+                        Assert.Equal({"08:20:00", "80", "2000"}, {CStr(row.Cells(0).Value), CStr(row.Cells(1).Value), CStr(row.Cells(2).Value)})
                     End Sub)
     End Sub
 End Class
