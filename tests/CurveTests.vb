@@ -68,9 +68,10 @@ Public Class CurveTests
         Return False
     End Function
 
-    ' The next day's log beside the first in the archive (95 km/h from midnight to 01:00, a stop,
-    ' 25 km/h from 08:00), both listed in the main window's
-    ' archived-data list for check, with the speed scale of F12's FixCurve 1 and the default rule.
+    ' The next day's log, a D7 one that takes its date and car from its name, beside the first in
+    ' the archive (95 km/h from midnight to 01:00, a stop, 25 km/h from 08:00), both listed in the
+    ' main window's archived-data list for check, with the speed scale of F12's FixCurve 1 and the
+    ' default rule.
     Private Shared Sub WithTwoDays(check As Action(Of Form_Main, ListView))
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {CStr(settings.Analysis_List), settings.Times_Rule, CStr(settings.FixCurve), CStr(settings.Speed_Scale)}
@@ -84,7 +85,7 @@ Public Class CurveTests
                             Dim samples = Secs(0, 3600, 95, 2500)
                             samples.AddRange(Secs(3600, 60, 0, 0, 0))
                             samples.AddRange(Secs(DecoderTests.T0, 1200, 25, 1500))
-                            WriteD0(Path.Combine(settings.File_SavePath, "20240306_" & Car & ".jas"), DecoderTests.Day.AddDays(1), Car, samples)
+                            WriteD7(Path.Combine(settings.File_SavePath, "20240306_" & Car & ".jas"), DecoderTests.Day.AddDays(1), samples)
                             Dim main As New Form_Main
                             main.Show()
                             main.CB_Select.SelectedIndex = 1
@@ -124,6 +125,7 @@ Public Class CurveTests
                         main.Btn_Curve1.PerformClick()
                         Dim f = Application.OpenForms.OfType(Of Draw_Curve1).Single()
                         Assert.Equal(DecoderTests.Day.AddDays(1), f.DTP_Date.Value.Date)
+                        Assert.Equal(Car, f.Target_Combo.Text)
                         f.Change_Title.PerformClick()
                         Assert.True(Blue_At(f.Curve_Box, 86400, 1800, 87))
                         Assert.False(Blue_At(f.Curve_Box, 86400, 1800, 95))

@@ -18,7 +18,7 @@ Public Module LogWriter
     ' Bit of the D0/D7 signal byte that carries channel Dn.
     Private ReadOnly NewBits() As Integer = {7, 1, 0, 5, 4, 2, 3, 6}
 
-    ''' <summary>A new empty folder whose path has no "_" or "." (the D7 decoder reads the ID from the name).</summary>
+    ''' <summary>A new empty folder whose path has no "_" or ".".</summary>
     Public Function NewDir() As String
         Dim p = Path.Combine(Path.GetTempPath(), "tripstests" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(p)

@@ -38,7 +38,7 @@ Public Class MainJobTests
         settings.Save_File = False
         ' The code's default; a user.config that Mono saved for the test host may hold it blank.
         settings.Times_Rule = "Auto"
-        Dim main As Form_Main = Nothing, clicked = False, lineSet = False, log = ""
+        Dim clicked = False, lineSet = False
         Try
             If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
             Sql("insert into Information_Car (Car_ID, Car_Engine, Speed_Limit) values (?, ?, ?)", car, car, 50)
@@ -47,18 +47,7 @@ Public Class MainJobTests
             Sql("delete from Events_Setting")
             Sql("insert into Events_Setting values (?, ?, ?, ?, ?)", "Speed", 70, 3, 0, 1)
             Trips_Module.All_Data()
-            RunUI(Sub()
-                      main = New Form_Main
-                      main.Show()
-                      main.Chk_All.Checked = True
-                      main.Btn_Start.PerformClick()
-                      Dim deadline = Now.AddSeconds(60)
-                      Do Until (lineSet AndAlso main.Enabled AndAlso Not Application.OpenForms.OfType(Of Analysis_Message).Any()) OrElse Now > deadline
-                          Application.DoEvents()
-                          Threading.Thread.Sleep(20)
-                      Loop
-                      log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
-                  End Sub,
+            Dim log = Transfer(Function() lineSet,
                   onTick:=Sub()
                               ' Modal windows are opened through BeginInvoke, so that this tick returns;
                               ' on a failure they are closed, so that the run ends.
@@ -107,6 +96,52 @@ Public Class MainJobTests
             settings.File_SavePath = saved(1)
             settings.Save_File = saved(2)
             settings.Times_Rule = saved(3)
+        End Try
+    End Sub
+
+    ' Presses 選取全部 and ＞＞轉檔＞＞ in a new main window and returns its log once done() holds,
+    ' the run has ended and no summary is open; onTick answers the run's windows.
+    Private Shared Function Transfer(done As Func(Of Boolean), onTick As Action) As String
+        Dim log = ""
+        RunUI(Sub()
+                  Dim main As New Form_Main
+                  main.Show()
+                  main.Chk_All.Checked = True
+                  main.Btn_Start.PerformClick()
+                  Dim deadline = Now.AddSeconds(60)
+                  Do Until (done() AndAlso main.Enabled AndAlso Not Application.OpenForms.OfType(Of Analysis_Message).Any()) OrElse Now > deadline
+                      Application.DoEvents()
+                      Threading.Thread.Sleep(20)
+                  Loop
+                  log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
+              End Sub, onTick:=onTick)
+        Return log
+    End Function
+
+    ' A D7 log takes its date and car from its file name, also in a folder whose name holds "_".
+    <Fact>
+    Public Sub D7_log_in_a_folder_named_with_an_underscore_is_analysed_and_archived()
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File}
+        Dim car = "D" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim source = Path.Combine(NewDir(), "trip_logs"), archive = NewDir()
+        Directory.CreateDirectory(source)
+        WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
+        settings.File_OpenPath = source
+        settings.File_SavePath = archive
+        settings.Save_File = False
+        Try
+            If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+            Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
+            Trips_Module.All_Data()
+            Transfer(Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
+            Dim trip = Assert.Single(Sql("select Start_DateTime, Trip_Distance from Trips_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
+            Assert.Equal({"2024-03-05 08:00:00", "10"}, {Format(trip(0), "yyyy-MM-dd HH:mm:ss"), CStr(trip(1))})
+            Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
+        Finally
+            settings.File_OpenPath = saved(0)
+            settings.File_SavePath = saved(1)
+            settings.Save_File = saved(2)
         End Try
     End Sub
 

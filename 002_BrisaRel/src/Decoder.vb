@@ -485,7 +485,7 @@ Public Class Decoder
 
         ' Here the IDs come from the file name: the part after the first "_" in the name before
         ' its first ".". Example: "log_123.bin" gives "123". A name without "_" gives "------".
-        Dim filename_Splited() As String = Split(filename, "\")
+        Dim filename_Splited() As String = Split(filename, IO.Path.DirectorySeparatorChar)
         Dim Acc_ID() As String = Split(filename_Splited(filename_Splited.Length - 1).ToString(), ".")
         Dim tmp_Acc_ID() As String = Split(Acc_ID(0).ToString(), "_")
         If tmp_Acc_ID.Length = 1 Then

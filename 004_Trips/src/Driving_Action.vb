@@ -362,7 +362,7 @@ Public Class Driving_Action
    End Sub
 
    Sub SaveFile(ByVal path As String)
-      Dim SF_Source() As String = Split(path, "\")
+      Dim SF_Source() As String = Split(path, IO.Path.DirectorySeparatorChar)
       Dim SF_Filename() As String = Split(SF_Source(SF_Source.Length - 1).ToString, ".")
       Dim s As String
       Dim FileName As String = ""

@@ -393,7 +393,7 @@ Partial Public Class Form_Main
                     ' D7 files carry no header data here. Date and ID come from the file name,
                     ' which must start with yyyyMMdd, optionally followed by "_" and the ID.
                     Dim TArram As Array
-                    TArram = Split(path, "\")
+                    TArram = Split(path, IO.Path.DirectorySeparatorChar)
                     TArram = Split(TArram(TArram.Length - 1).ToString, ".")
                     Dim T2Arram As Array
                     T2Arram = Split(TArram(0).ToString, "_")

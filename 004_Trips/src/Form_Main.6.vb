@@ -161,11 +161,11 @@ Partial Public Class Form_Main
 
                     ElseIf tmp = "D7" Then
 
-                        ' Takes the name after the last backslash, drops everything from the first
+                        ' Takes the name after the last path separator, drops everything from the first
                         ' dot, and splits on underscore, so "yyyyMMdd_plate.ext" gives
                         ' "yyyy-MM-dd" and the plate. A first part shorter than 8 characters
                         ' throws and reaches the Catch.
-                        Dim yy As Array = Split(path, "\")
+                        Dim yy As Array = Split(path, IO.Path.DirectorySeparatorChar)
                         Dim xx As Array = Split(yy(yy.Length - 1).ToString(), ".")
                         Dim CarIDDates As Array = Split(xx(0).ToString, "_")
 
