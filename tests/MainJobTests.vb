@@ -122,7 +122,7 @@ Public Class MainJobTests
     <Fact>
     Public Sub D7_log_in_a_folder_named_with_an_underscore_is_analysed_and_archived()
         Dim settings = Global.Trips.My.MySettings.Default
-        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File}
+        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
         Dim car = "D" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         Dim source = Path.Combine(NewDir(), "trip_logs"), archive = NewDir()
         Directory.CreateDirectory(source)
@@ -130,6 +130,7 @@ Public Class MainJobTests
         settings.File_OpenPath = source
         settings.File_SavePath = archive
         settings.Save_File = False
+        settings.Times_Rule = "Auto"
         Try
             If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
             Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
@@ -142,6 +143,7 @@ Public Class MainJobTests
             settings.File_OpenPath = saved(0)
             settings.File_SavePath = saved(1)
             settings.Save_File = saved(2)
+            settings.Times_Rule = saved(3)
         End Try
     End Sub
 
