@@ -26,125 +26,113 @@ Public Class MainJobTests
     ' Setting_Car doesn't know. In the summary window the known car's trip is set to a new line.
     <Fact>
     Public Sub Known_car_is_analysed_stored_and_archived_and_an_unknown_car_is_only_reported()
-        Dim settings = Global.Trips.My.MySettings.Default
-        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
         Dim car = "K" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper(), stranger = "U" & car.Substring(1)
         Dim source = NewDir(), archive = NewDir()
         Dim known = Path.Combine(source, "20240305_" & car & ".log"), unknown = Path.Combine(source, "20240305_" & stranger & ".log")
         WriteD0(known, DecoderTests.Day, car, Trip(DecoderTests.T0))
         WriteFA(unknown, DecoderTests.Day, stranger, Trip(DecoderTests.T0))
+        Dim clicked = False, lineSet = False
+        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+        Sql("insert into Information_Car (Car_ID, Car_Engine, Speed_Limit) values (?, ?, ?)", car, car, 50)
+        Sql("insert into Information_Line (Line_Name) values (?)", car)
+        Dim line = CInt(Sql("select Line_ID from Information_Line where Line_Name = ?", car).Rows(0)(0))
+        Sql("delete from Events_Setting")
+        Sql("insert into Events_Setting values (?, ?, ?, ?, ?)", "Speed", 70, 3, 0, 1)
+        Trips_Module.All_Data()
+        Dim log = Transfer(source, archive, Function() lineSet,
+              onTick:=Sub()
+                          ' Modal windows are opened through BeginInvoke, so that this tick returns;
+                          ' on a failure they are closed, so that the run ends.
+                          Dim choose = Application.OpenForms.OfType(Of Analysis_Line).FirstOrDefault()
+                          Dim summary = Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault()
+                          Try
+                              If choose IsNot Nothing AndAlso choose.Visible Then
+                                  Dim cell = choose.DataGridView1.Rows(0).Cells(4)
+                                  Assert.Equal("不顯示", cell.FormattedValue)
+                                  choose.DataGridView1.CurrentCell = cell
+                                  choose.DataGridView1.BeginEdit(True)
+                                  Dim combo = CType(choose.DataGridView1.EditingControl, ComboBox)
+                                  Assert.Equal(1, combo.SelectedValue)
+                                  combo.SelectedValue = line
+                                  Raise(combo, "OnSelectionChangeCommitted", EventArgs.Empty)
+                                  lineSet = True
+                                  choose.Btn_Yes.PerformClick()
+                              ElseIf summary IsNot Nothing AndAlso summary.Visible AndAlso Not clicked Then
+                                  clicked = True
+                                  Assert.Equal({"2024-03-05", car, "10", "1", "1"}, {0, 1, 3, 4, 7}.Select(Function(i) CStr(summary.DataGridView1.Rows(0).Cells(i).Value)))
+                                  summary.BeginInvoke(Sub() Raise(summary.DataGridView1, "OnCellClick", New DataGridViewCellEventArgs(8, 0)))
+                              ElseIf summary IsNot Nothing AndAlso lineSet AndAlso choose Is Nothing Then
+                                  summary.Close()
+                              End If
+                          Catch
+                              lineSet = True
+                              choose?.Close()
+                              summary?.Close()
+                              Throw
+                          End Try
+                      End Sub)
+        Assert.Contains("開始傳輸檔案: " & Path.GetFileName(known) & "。 資料分析... 。 分析完成... 。", log)
+        Assert.Contains("車牌編號為 " & stranger & ", 並無相對應之車號", log)
+        Dim stored = Sql("select Line_ID, Start_DateTime, Trip_Distance, Abnormal_Count from Trips_Table where Car_ID = ?", car)
+        Assert.Equal({CLng(line), "2024-03-05 08:00:00", 10.0, 1L}, {stored.Rows(0)(0), Format(stored.Rows(0)(1), "yyyy-MM-dd HH:mm:ss"), stored.Rows(0)(2), stored.Rows(0)(3)})
+        Dim speeding = Assert.Single(Sql("select Line_ID, Event_ID, Check_Value from Events_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
+        Assert.Equal({CLng(line), 1L, 50.0}, speeding.ItemArray)
+        Assert.Equal(1, Sql("select * from File_Trans where Car_ID = ? and Data_Date = ?", car, "2024-03-05").Rows.Count)
+        Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
+        Assert.Equal({unknown}, Directory.GetFiles(source))
+        For Each table In {"Trips_Table", "Events_Table", "File_Trans"}
+            Assert.Empty(Sql("select * from " & table & " where Car_Engine = ?", stranger).Rows)
+        Next
+    End Sub
+
+    ' Presses 選取全部 and ＞＞轉檔＞＞ in a new main window, set to move the logs of source to
+    ' archive, and returns its log once done() holds, the run has ended and no summary is open;
+    ' onTick answers the run's windows.
+    Private Shared Function Transfer(source As String, archive As String, done As Func(Of Boolean), onTick As Action) As String
+        Dim settings = Global.Trips.My.MySettings.Default
+        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
         settings.File_OpenPath = source
         settings.File_SavePath = archive
         settings.Save_File = False
         ' The code's default; a user.config that Mono saved for the test host may hold it blank.
         settings.Times_Rule = "Auto"
-        Dim clicked = False, lineSet = False
+        Dim log = ""
         Try
-            If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
-            Sql("insert into Information_Car (Car_ID, Car_Engine, Speed_Limit) values (?, ?, ?)", car, car, 50)
-            Sql("insert into Information_Line (Line_Name) values (?)", car)
-            Dim line = CInt(Sql("select Line_ID from Information_Line where Line_Name = ?", car).Rows(0)(0))
-            Sql("delete from Events_Setting")
-            Sql("insert into Events_Setting values (?, ?, ?, ?, ?)", "Speed", 70, 3, 0, 1)
-            Trips_Module.All_Data()
-            Dim log = Transfer(Function() lineSet,
-                  onTick:=Sub()
-                              ' Modal windows are opened through BeginInvoke, so that this tick returns;
-                              ' on a failure they are closed, so that the run ends.
-                              Dim choose = Application.OpenForms.OfType(Of Analysis_Line).FirstOrDefault()
-                              Dim summary = Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault()
-                              Try
-                                  If choose IsNot Nothing AndAlso choose.Visible Then
-                                      Dim cell = choose.DataGridView1.Rows(0).Cells(4)
-                                      Assert.Equal("不顯示", cell.FormattedValue)
-                                      choose.DataGridView1.CurrentCell = cell
-                                      choose.DataGridView1.BeginEdit(True)
-                                      Dim combo = CType(choose.DataGridView1.EditingControl, ComboBox)
-                                      Assert.Equal(1, combo.SelectedValue)
-                                      combo.SelectedValue = line
-                                      Raise(combo, "OnSelectionChangeCommitted", EventArgs.Empty)
-                                      lineSet = True
-                                      choose.Btn_Yes.PerformClick()
-                                  ElseIf summary IsNot Nothing AndAlso summary.Visible AndAlso Not clicked Then
-                                      clicked = True
-                                      Assert.Equal({"2024-03-05", car, "10", "1", "1"}, {0, 1, 3, 4, 7}.Select(Function(i) CStr(summary.DataGridView1.Rows(0).Cells(i).Value)))
-                                      summary.BeginInvoke(Sub() Raise(summary.DataGridView1, "OnCellClick", New DataGridViewCellEventArgs(8, 0)))
-                                  ElseIf summary IsNot Nothing AndAlso lineSet AndAlso choose Is Nothing Then
-                                      summary.Close()
-                                  End If
-                              Catch
-                                  lineSet = True
-                                  choose?.Close()
-                                  summary?.Close()
-                                  Throw
-                              End Try
-                          End Sub)
-            Assert.Contains("開始傳輸檔案: " & Path.GetFileName(known) & "。 資料分析... 。 分析完成... 。", log)
-            Assert.Contains("車牌編號為 " & stranger & ", 並無相對應之車號", log)
-            Dim trip = Sql("select Line_ID, Start_DateTime, Trip_Distance, Abnormal_Count from Trips_Table where Car_ID = ?", car)
-            Assert.Equal({CLng(line), "2024-03-05 08:00:00", 10.0, 1L}, {trip.Rows(0)(0), Format(trip.Rows(0)(1), "yyyy-MM-dd HH:mm:ss"), trip.Rows(0)(2), trip.Rows(0)(3)})
-            Dim speeding = Assert.Single(Sql("select Line_ID, Event_ID, Check_Value from Events_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
-            Assert.Equal({CLng(line), 1L, 50.0}, speeding.ItemArray)
-            Assert.Equal(1, Sql("select * from File_Trans where Car_ID = ? and Data_Date = ?", car, "2024-03-05").Rows.Count)
-            Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
-            Assert.Equal({unknown}, Directory.GetFiles(source))
-            For Each table In {"Trips_Table", "Events_Table", "File_Trans"}
-                Assert.Empty(Sql("select * from " & table & " where Car_Engine = ?", stranger).Rows)
-            Next
+            RunUI(Sub()
+                      Dim main As New Form_Main
+                      main.Show()
+                      main.Chk_All.Checked = True
+                      main.Btn_Start.PerformClick()
+                      Dim deadline = Now.AddSeconds(60)
+                      Do Until (done() AndAlso main.Enabled AndAlso Not Application.OpenForms.OfType(Of Analysis_Message).Any()) OrElse Now > deadline
+                          Application.DoEvents()
+                          Threading.Thread.Sleep(20)
+                      Loop
+                      log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
+                  End Sub, onTick:=onTick)
         Finally
             settings.File_OpenPath = saved(0)
             settings.File_SavePath = saved(1)
             settings.Save_File = saved(2)
             settings.Times_Rule = saved(3)
         End Try
-    End Sub
-
-    ' Presses 選取全部 and ＞＞轉檔＞＞ in a new main window and returns its log once done() holds,
-    ' the run has ended and no summary is open; onTick answers the run's windows.
-    Private Shared Function Transfer(done As Func(Of Boolean), onTick As Action) As String
-        Dim log = ""
-        RunUI(Sub()
-                  Dim main As New Form_Main
-                  main.Show()
-                  main.Chk_All.Checked = True
-                  main.Btn_Start.PerformClick()
-                  Dim deadline = Now.AddSeconds(60)
-                  Do Until (done() AndAlso main.Enabled AndAlso Not Application.OpenForms.OfType(Of Analysis_Message).Any()) OrElse Now > deadline
-                      Application.DoEvents()
-                      Threading.Thread.Sleep(20)
-                  Loop
-                  log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
-              End Sub, onTick:=onTick)
         Return log
     End Function
 
     ' A D7 log takes its date and car from its file name, also in a folder whose name holds "_".
     <Fact>
     Public Sub D7_log_in_a_folder_named_with_an_underscore_is_analysed_and_archived()
-        Dim settings = Global.Trips.My.MySettings.Default
-        Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
         Dim car = "D" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         Dim source = Path.Combine(NewDir(), "trip_logs"), archive = NewDir()
         Directory.CreateDirectory(source)
         WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
-        settings.File_OpenPath = source
-        settings.File_SavePath = archive
-        settings.Save_File = False
-        settings.Times_Rule = "Auto"
-        Try
-            If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
-            Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
-            Trips_Module.All_Data()
-            Transfer(Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
-            Dim trip = Assert.Single(Sql("select Start_DateTime, Trip_Distance from Trips_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
-            Assert.Equal({"2024-03-05 08:00:00", "10"}, {Format(trip(0), "yyyy-MM-dd HH:mm:ss"), CStr(trip(1))})
-            Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
-        Finally
-            settings.File_OpenPath = saved(0)
-            settings.File_SavePath = saved(1)
-            settings.Save_File = saved(2)
-            settings.Times_Rule = saved(3)
-        End Try
+        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+        Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
+        Trips_Module.All_Data()
+        Transfer(source, archive, Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
+        Dim stored = Assert.Single(Sql("select Start_DateTime, Trip_Distance from Trips_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
+        Assert.Equal({"2024-03-05 08:00:00", "10"}, {Format(stored(0), "yyyy-MM-dd HH:mm:ss"), CStr(stored(1))})
+        Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
     End Sub
 
     ' The archived-data list shows only the .sor/.jas files of the chosen day or car; a second click
