@@ -291,7 +291,7 @@ Public Class Analysis
             Temp_Rows("Data_Date") = Format(CDate(Item.Date_Time), "yyyy-MM-dd")
             Temp_Rows("Driver_Num") = Data(86399).Driver_Num
             Temp_Rows("Line_ID") = Line_ID
-            Temp_Rows("Idle_Time") = Idle_Count \ 2
+            Temp_Rows("Idle_Time") = Idle_Count
             Temp_Rows("End_DateTime") = Format(CDate(Data(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
             Temp_Rows("End_Lon") = Data(86399).Lon
             Temp_Rows("End_Lan") = Data(86399).Lan
@@ -533,6 +533,10 @@ Public Class Analysis
                     Start_Time = CDate(Item.Date_Time)
                     Lon_Value = Item.Lon
                     Lan_Value = Item.Lan
+                    Lon_Ans = 0
+                End If
+                If Value > Lon_Ans Then
+                    Lon_Ans = Value
                 End If
                 Event_Length += 1
                 If Event_Length > Acc_Config.Endure_Time Then
@@ -614,6 +618,10 @@ Public Class Analysis
                     Start_Time = CDate(Item.Date_Time)
                     Lon_Value = Item.Lon
                     Lan_Value = Item.Lan
+                    Lon_Ans = 0
+                End If
+                If Value > Lon_Ans Then
+                    Lon_Ans = Value
                 End If
                 Event_Length += 1
                 If Event_Length > Brake_Config.Endure_Time Then
@@ -733,7 +741,7 @@ Public Class Analysis
                         Lan_Value = Item.Lan
                         First_Value = Item.Speed
 
-                        Total_Value = Item.RPM
+                        Total_Value = 0
                         Count_Value = 0
                     End If
                     Event_Length += 1
