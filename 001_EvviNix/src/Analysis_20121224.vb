@@ -256,7 +256,7 @@ Public Class Analysis_20121224
             tmp_Row("Data_Date") = Format(CDate(Item.Date_Time), "yyyy-MM-dd")
             tmp_Row("Driver_Num") = Data.Item(86399).Driver_Num
             tmp_Row("Line_ID") = Line_ID
-            tmp_Row("Idle_Time") = Idle_Time \ 2
+            tmp_Row("Idle_Time") = Idle_Time
             tmp_Row("End_DateTime") = Format(CDate(Data.Item(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
             tmp_Row("End_Lon") = Data.Item(86399).Lon
             tmp_Row("End_Lan") = Data.Item(86399).Lan
@@ -335,6 +335,11 @@ Public Class Analysis_20121224
                     Start = CDate(tmp_Item.Date_Time)
                     Lon = tmp_Item.Lon
                     Lan = tmp_Item.Lan
+                    S1 = check_speed
+                End If
+
+                If check_speed > S1 Then
+                    S1 = check_speed
                 End If
 
                 Endure_Count += 1
@@ -432,6 +437,11 @@ Public Class Analysis_20121224
                     Start = CDate(tmp_Item.Date_Time)
                     Lon = tmp_Item.Lon
                     Lan = tmp_Item.Lan
+                    S1 = check_speed
+                End If
+
+                If check_speed < S1 Then
+                    S1 = check_speed
                 End If
 
                 Endure_Count += 1
