@@ -296,7 +296,7 @@ Public Class Analysis_20160225
 
             NewRow("Driver_Num") = Data(86399).Driver_Num
             NewRow("Line_ID") = Line_ID
-            NewRow("Idle_Time") = NowIdleTime \ 2
+            NewRow("Idle_Time") = NowIdleTime
             NewRow("End_DateTime") = Format(CDate(Data(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
             NewRow("End_Lon") = Data(86399).Lon
             NewRow("End_Lan") = Data(86399).Lan
@@ -530,11 +530,15 @@ Public Class Analysis_20160225
             NowAcc = Now_Data.Speed - PastV
             If NowAcc > Acc_Config.Check_Value1 Then
                 If CheckNum = 0 Then
+                    MaxValue = 0
                     Start_Time = Now_Data.Date_Time
                     Event_Lon = Now_Data.Lon
                     Event_Lan = Now_Data.Lan
                 End If
                 CheckNum += 1
+                If MaxValue < NowAcc Then
+                    MaxValue = NowAcc
+                End If
 
                 If CheckNum > Acc_Config.Endure_Time Then
                     OverEnduring = True
@@ -605,11 +609,15 @@ Public Class Analysis_20160225
             NowAcc = Math.Abs(Now_Data.Speed - PastV)
             If NowAcc > Brake_Config.Check_Value1 Then
                 If CheckNum = 0 Then
+                    MaxValue = 0
                     Start_Time = Now_Data.Date_Time
                     Event_Lon = Now_Data.Lon
                     Event_Lan = Now_Data.Lan
                 End If
                 CheckNum += 1
+                If MaxValue < NowAcc Then
+                    MaxValue = NowAcc
+                End If
 
                 If CheckNum > Brake_Config.Endure_Time Then
                     OverEnduring = True
@@ -734,7 +742,7 @@ Public Class Analysis_20160225
                         Event_Lon = Now_Data.Lon
                         Event_Lan = Now_Data.Lan
                         AvgSpeed = Now_Data.Speed
-                        Total_RPM = Now_Data.RPM
+                        Total_RPM = 0
                         SaveRPM = 0
                     End If
                     CheckNum += 1
