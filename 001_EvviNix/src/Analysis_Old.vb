@@ -236,7 +236,7 @@ Public Class Analysis_Old
                 has_Start = False '重新置为行程未开始
                 EP = i
                 DR.Item("Driver_Num") = Data(172798).Driver_Num
-                DR.Item("Idle_Time") = Idle_Count \ 2
+                DR.Item("Idle_Time") = Idle_Count
                 DR.Item("End_DateTime") = Format(CDate(Data(172798).Date_Time), "yyyy-MM-dd HH:mm:ss")
                 DR.Item("End_Lon") = Data(172798).Lon
                 DR.Item("End_Lan") = Data(172798).Lan
@@ -449,11 +449,11 @@ Public Class Analysis_Old
         Dim DR As DataRow
         For i = SP To EP Step 2
             If Data(i).Speed > 0 Then
-                If EP - i < Warm_Config.Check_Value * 2 Then
+                If i - SP < Warm_Config.Check_Value * 2 Then
                     DR = Event_Table.NewRow
                     DR.Item("Driver_Num") = Data(i).Driver_Num
                     DR.Item("Event_Type") = "Warm"
-                    DR.Item("Event_Value") = Format(TimeSpan.FromSeconds((Math.Abs(i - EP) \ 2)).TotalMinutes, "#")
+                    DR.Item("Event_Value") = Format(TimeSpan.FromSeconds((Math.Abs(i - SP) \ 2)).TotalMinutes, "#")
                     DR.Item("Check_Value") = Warm_Config.Check_Value
                     DR.Item("Start_DateTime") = Format(CDate(Data(SP).Date_Time), "yyyy-MM-dd HH:mm:ss")
                     DR.Item("End_DateTime") = Format(CDate(Data(i).Date_Time), "yyyy-MM-dd HH:mm:ss")
@@ -488,10 +488,11 @@ Public Class Analysis_Old
         Dim DR As DataRow
         For i = SP To EP Step 2
             cItem = Data(i)
-            ' n_Speed is assigned only here, so every c_Speed is measured against the trip's first
-            ' sample.
+            ' n_Speed holds the previous sample's speed, so every c_Speed is measured against the
+            ' sample before it.
             If i = SP Then n_Speed = cItem.Speed
             c_Speed = (cItem.Speed - n_Speed) / 9.6 '2s 秒的加速度 
+            n_Speed = cItem.Speed
             If c_Speed > Acc_Config.Check_Value Then
                 If Not Has_Acc Then
                     Acc_Start_Time = cItem.Date_Time
@@ -499,8 +500,10 @@ Public Class Analysis_Old
                     Event_Lan = cItem.Lan
                     Has_Acc = True
                     Acc_Interval = 0
+                    Max_Speed = c_Speed
                 End If
                 Acc_Interval = Acc_Interval + 1
+                If Max_Speed < c_Speed Then Max_Speed = c_Speed
             Else
                 If Has_Acc Then '有加速行为
                     ' The comparison is inclusive here, unlike the strict > in the RPM and speed
@@ -549,8 +552,9 @@ Public Class Analysis_Old
             cItem = Data(i)
             If i = SP Then n_Speed = cItem.Speed
             c_Speed = (cItem.Speed - n_Speed) / 9.6 '2s 秒的加速度 
+            n_Speed = cItem.Speed
             ' Fires when c_Speed drops below Check_Value. c_Speed is negative only while Speed is
-            ' under the trip's first speed.
+            ' under the previous sample's speed.
             If c_Speed < Brake_Config.Check_Value Then
                 If Not Has_Brake Then
                     Acc_Start_Time = cItem.Date_Time
@@ -558,8 +562,10 @@ Public Class Analysis_Old
                     Event_Lan = cItem.Lan
                     Has_Brake = True
                     Acc_Interval = 0
+                    Max_Speed = c_Speed
                 End If
                 Acc_Interval = Acc_Interval + 1
+                If Max_Speed > c_Speed Then Max_Speed = c_Speed
 
             Else
                 If Has_Brake Then '有刹车行为
