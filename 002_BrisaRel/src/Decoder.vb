@@ -1120,6 +1120,11 @@ Compare_Acclerate:
                                 End If
 
                                 y = 0
+                                Data.Clear()
+                                Last_Time_Sum_Speed = 0
+                                trip_speed = 0
+                                Last_Speed = 0
+                                D0_Detected = False
 
                                 GoTo Compare_Acclerate
                             End If
