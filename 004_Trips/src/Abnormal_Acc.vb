@@ -8,6 +8,7 @@ Public Class Abnormal_Acc
     Dim Msg As String = "參數設定完成"
     Dim MyTitle As String = "急加速設定"
     Dim Abnormal As String = "Acc"
+    Dim Save_Tran As OleDb.OleDbTransaction = Nothing
 
     ''' <summary>
     ''' Enables and disables the three input boxes together with the check box. Disabled boxes turn
@@ -182,7 +183,17 @@ Public Class Abnormal_Acc
         If Check_Msg <> "" Then
             MessageBox.Show(Check_Msg)
         Else
-            Write_Setting()
+            Try
+                Save_Tran = Connection.BeginTransaction()
+                Write_Setting()
+                Save_Tran.Commit()
+            Catch ex As Exception
+                If Save_Tran IsNot Nothing Then Save_Tran.Rollback()
+                MessageBox.Show(ex.Message)
+                Exit Sub
+            Finally
+                Save_Tran = Nothing
+            End Try
             Fill_Events_Setting()
             MessageBox.Show(Msg)
         End If
@@ -253,15 +264,14 @@ Public Class Abnormal_Acc
     End Function
 
     ''' <summary>
-    ''' Runs on the shared Connection. Any exception is caught and dropped, so the caller is never
-    ''' told a command failed.
+    ''' Runs on the shared Connection. Any exception is passed on to the caller, so a failed
+    ''' command is reported.
     ''' </summary>
     Sub Insert_Server(ByVal StrSQL As String)
-        Dim Insert_Cmd As New OleDb.OleDbCommand(StrSQL, Connection)
-        Try
+        Using Insert_Cmd As New OleDb.OleDbCommand(StrSQL, Connection)
+            Insert_Cmd.Transaction = Save_Tran
             Insert_Cmd.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
+        End Using
     End Sub
 
     ''' <summary>

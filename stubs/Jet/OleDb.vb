@@ -12,7 +12,7 @@ Namespace Global.System.Data.OleDb
 
     ''' <summary>
     ''' One SQLite connection. The analysis thread and the windows share it, so each call through it
-    ''' holds a lock on this object and calls never interleave.
+    ''' holds a lock on this object, as a transaction does, and calls never interleave.
     ''' </summary>
     Public Class OleDbConnection
         Public Property ConnectionString As String
@@ -36,6 +36,43 @@ Namespace Global.System.Data.OleDb
                 End Using
             End If
         End Sub
+
+        ''' <summary>
+        ''' SQLite's transaction covers the whole connection, so the lock is held from here to Commit
+        ''' or Rollback: the other thread's calls wait instead of joining it.
+        ''' </summary>
+        Public Function BeginTransaction() As OleDbTransaction
+            Threading.Monitor.Enter(Me)
+            Try
+                Return New OleDbTransaction(Me, Sqlite.BeginTransaction())
+            Catch
+                Threading.Monitor.Exit(Me)
+                Throw
+            End Try
+        End Function
+    End Class
+
+    Public Class OleDbTransaction
+        Private ReadOnly Connection As OleDbConnection
+        Private ReadOnly Sqlite As SqliteTransaction
+
+        Friend Sub New(ByVal connection As OleDbConnection, ByVal sqlite As SqliteTransaction)
+            Me.Connection = connection
+            Me.Sqlite = sqlite
+        End Sub
+
+        Public Sub Commit()
+            Sqlite.Commit()
+            Threading.Monitor.Exit(Connection)
+        End Sub
+
+        Public Sub Rollback()
+            Try
+                Sqlite.Rollback()
+            Finally
+                Threading.Monitor.Exit(Connection)
+            End Try
+        End Sub
     End Class
 
     ''' <summary>
@@ -50,7 +87,9 @@ Namespace Global.System.Data.OleDb
     End Class
 
     Public Class OleDbCommand
+        Implements IDisposable
         Public Property CommandText As String
+        Public Property Transaction As OleDbTransaction
         Public ReadOnly Property Parameters As New OleDbParameterCollection
         Private ReadOnly Connection As OleDbConnection
 
@@ -82,6 +121,12 @@ Namespace Global.System.Data.OleDb
                     adapter.Fill(table)
                 End Using
             End SyncLock
+        End Sub
+
+        ''' <summary>
+        ''' Each call makes and frees its own SQLite command, so there is nothing left to free here.
+        ''' </summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
         Private Function ToSqlite() As SqliteCommand
