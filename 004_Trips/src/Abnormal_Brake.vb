@@ -15,6 +15,7 @@ Public Class Abnormal_Brake
     ''' control names.
     ''' </summary>
     Private Abnormal As String = "Brake"
+    Private Write_Tran As OleDbTransaction
 
     Private Sub Brake_Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Brake_Enable.CheckedChanged
         Dim CHK As Boolean = Brake_Enable.Checked
@@ -163,7 +164,17 @@ Public Class Abnormal_Brake
             Exit Sub
         End If
 
-        Write_Setting()
+        Try
+            Write_Tran = Connection.BeginTransaction()
+            Write_Setting()
+            Write_Tran.Commit()
+        Catch ex As Exception
+            If Write_Tran IsNot Nothing Then Write_Tran.Rollback()
+            MessageBox.Show(ex.Message)
+            Exit Sub
+        Finally
+            Write_Tran = Nothing
+        End Try
         ' Reloads after writing so the cached settings match the table.
         Fill_Events_Setting()
         MessageBox.Show(Msg)
@@ -245,11 +256,8 @@ Public Class Abnormal_Brake
     Public Sub Insert_Server(ByVal StrSQL As String)
         ' Connection must already be open. ExecuteNonQuery does not open it.
         Dim Command As New OleDbCommand(StrSQL, Connection)
-        Try
-            Command.ExecuteNonQuery()
-        Catch ex As Exception
-
-        End Try
+        Command.Transaction = Write_Tran
+        Command.ExecuteNonQuery()
     End Sub
 
     ''' <summary>
