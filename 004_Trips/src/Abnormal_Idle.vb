@@ -3,6 +3,7 @@ Public Class Abnormal_Idle
     Dim Do_Validating As Boolean = False
     Dim MyTitle As String = "怠速過久設定"
     Dim Abnormal As String = "Idle"
+    Dim Save_Tran As OleDb.OleDbTransaction
 
     'Enable UI
     Private Sub Idle_Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Idle_Enable.CheckedChanged
@@ -159,7 +160,17 @@ Public Class Abnormal_Idle
         Else
             ' The table is written before Fill_Events_Setting reloads it, so the cached settings
             ' pick up the new values.
-            Write_Setting()
+            Try
+                Save_Tran = Connection.BeginTransaction()
+                Write_Setting()
+                Save_Tran.Commit()
+            Catch ex As Exception
+                If Save_Tran IsNot Nothing Then Save_Tran.Rollback()
+                MessageBox.Show(ex.Message)
+                Exit Sub
+            Finally
+                Save_Tran = Nothing
+            End Try
             Fill_Events_Setting()
             MessageBox.Show(Msg)
         End If
@@ -252,13 +263,10 @@ Public Class Abnormal_Idle
     'Insert into Database
     Sub Insert_Server(ByVal StrSQL As String)
         Dim AS400CMD As New OleDb.OleDbCommand(StrSQL, Connection)
+        AS400CMD.Transaction = Save_Tran
 
-        Try
-            ' Errors are caught and dropped here, so Button1_Click still shows its success message
-            ' when a statement fails.
-            AS400CMD.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
+        ' Errors are passed on to the caller, so a failed statement stops the save.
+        AS400CMD.ExecuteNonQuery()
     End Sub
 
     'Check Value
