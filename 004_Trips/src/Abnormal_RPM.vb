@@ -3,6 +3,7 @@ Public Class Abnormal_RPM
     Dim Do_Validating As Boolean = False
     Dim MyTitle As String = "轉速設定"
     Dim Abnormal As String = "RPM1"
+    Dim Setting_Tran As OleDb.OleDbTransaction = Nothing
 
     Private Sub RPM1_Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RPM1_Enable.CheckedChanged
         Dim bool As Boolean = True
@@ -178,7 +179,17 @@ Public Class Abnormal_RPM
         If Check_Msg <> "" Then
             MessageBox.Show(Check_Msg)
         Else
-            Write_Setting()
+            Try
+                Setting_Tran = Connection.BeginTransaction()
+                Write_Setting()
+                Setting_Tran.Commit()
+            Catch ex As Exception
+                If Setting_Tran IsNot Nothing Then Setting_Tran.Rollback()
+                MessageBox.Show(ex.Message)
+                Exit Sub
+            Finally
+                Setting_Tran = Nothing
+            End Try
             Fill_Events_Setting()
             MessageBox.Show(Msg)
         End If
@@ -269,16 +280,14 @@ Public Class Abnormal_RPM
         End If
     End Function
     ''' <summary>
-    ''' Exceptions are caught and discarded, so a failed delete or insert is not reported to the
-    ''' caller. Connection must already be open for ExecuteNonQuery.
+    ''' Exceptions are passed on to the caller, so a failed delete or insert is reported.
+    ''' Connection must already be open for ExecuteNonQuery.
     ''' </summary>
     Sub Insert_Server(ByVal StrSQL As String)
 
         Dim Add_COM As New OleDb.OleDbCommand(StrSQL, Connection)
-        Try
-            Add_COM.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
+        Add_COM.Transaction = Setting_Tran
+        Add_COM.ExecuteNonQuery()
     End Sub
 
     Sub Check_Value(ByVal sender As System.Object, ByVal e As System.EventArgs)
