@@ -12,6 +12,7 @@ Public Class Abnormal_Speed
     ''' control names (Speed_Enable, Speed_Check_Value and so on).
     ''' </summary>
     Dim Abnormal As String = "Speed"
+    Dim Save_Trans As System.Data.OleDb.OleDbTransaction = Nothing
 
     Private Sub Speed_Enable_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Speed_Enable.CheckedChanged
         Dim FLG As Boolean = True
@@ -180,7 +181,17 @@ Public Class Abnormal_Speed
         Else
             ' The rows are written first and then Fill_Events_Setting runs, so it sees the new
             ' values.
-            Call Write_Setting()
+            Try
+                Save_Trans = Connection.BeginTransaction()
+                Call Write_Setting()
+                Save_Trans.Commit()
+            Catch ex As Exception
+                If Save_Trans IsNot Nothing Then Save_Trans.Rollback()
+                MessageBox.Show(ex.Message)
+                Exit Sub
+            Finally
+                Save_Trans = Nothing
+            End Try
             Call Fill_Events_Setting()
             MessageBox.Show(Msg)
         End If
@@ -258,16 +269,14 @@ Public Class Abnormal_Speed
     End Function
 
     ''' <summary>
-    ''' Connection must already be open. Any exception from ExecuteNonQuery is caught and dropped,
-    ''' and the caller gets no sign of it.
+    ''' Connection must already be open. Any exception from ExecuteNonQuery is passed on to the
+    ''' caller.
     ''' </summary>
     Sub Insert_Server(ByVal StrSQL As String)
 
         Dim comm As New System.Data.OleDb.OleDbCommand(StrSQL, Connection)
-        Try
-            comm.ExecuteNonQuery()
-        Catch ex As Exception
-        End Try
+        comm.Transaction = Save_Trans
+        comm.ExecuteNonQuery()
     End Sub
 
     ''' <summary>
