@@ -149,6 +149,9 @@ Public Class Analysis_Line
                 Try
                     Cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    MessageBox.Show(ex.Message)
+                    i += 1
+                    Continue For
                 End Try
                 'update table
                 Dim DT_Count As Integer
@@ -177,6 +180,7 @@ Public Class Analysis_Line
                     Try
                         EventsCmd.ExecuteNonQuery()
                     Catch ex As Exception
+                        MessageBox.Show(ex.Message)
                     End Try
                 End If
             End If
