@@ -37,6 +37,7 @@ Public Class Analysis_Message
             Analysis_Line_Form.Car_ID = DataGridView1.Rows(e.RowIndex).Cells(1).Value
             Analysis_Line_Form.Data_Date = DataGridView1.Rows(e.RowIndex).Cells(0).Value
             Analysis_Line_Form.ShowDialog()
+            Analysis_Line_Form.Dispose()
         End If
     End Sub
 End Class
