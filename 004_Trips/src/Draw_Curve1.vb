@@ -286,6 +286,10 @@ Public Class Draw_Curve1
             FormatType = A.Decode(File)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
+            A.Dispose()
+            A = Nothing
+            MyLoader2.Unload()
+            MyLoader2 = Nothing
             Exit Sub
         End Try
 
@@ -356,6 +360,10 @@ Public Class Draw_Curve1
 
         MMaker.Draw_Curve(Data, My.Settings.MTF_Interval, Scale, My.Settings.P2P)
 
+        If Speed_MF_01 IsNot Nothing Then Speed_MF_01.Dispose()
+        If RPM_MF_01 IsNot Nothing Then RPM_MF_01.Dispose()
+        If Speed_MF_60 IsNot Nothing Then Speed_MF_60.Dispose()
+        If RPM_MF_60 IsNot Nothing Then RPM_MF_60.Dispose()
         Speed_MF_01 = MMaker.Get_Speed_MetaFile_For_01.Clone
         RPM_MF_01 = MMaker.Get_RPM_MetaFile_For_01.Clone
         Speed_MF_60 = MMaker.Get_Speed_MetaFile_For_60.Clone
@@ -860,6 +868,7 @@ Next_Driver:
         G.Dispose()
 
         Curve_Box.Image = BMPB1
+        If Base_BMPB1 IsNot Nothing Then Base_BMPB1.Dispose()
         Base_BMPB1 = BMPB1.Clone
 
         Draw_Curve_Layer2()
@@ -874,6 +883,7 @@ Next_Driver:
         G.Dispose()
 
         Curve_Box2.Image = BMPB2
+        If Base_BMPB2 IsNot Nothing Then Base_BMPB2.Dispose()
         Base_BMPB2 = BMPB2.Clone
     End Sub
 
@@ -910,6 +920,9 @@ Next_Driver:
         Try
             Item = Data.Item(Current_Second)
         Catch ex As Exception
+            g.Dispose()
+            F.Dispose()
+            BMPB.Dispose()
             Exit Sub
         End Try
 
@@ -1008,11 +1021,16 @@ Next_Driver:
             g.DrawString(D7 & " : OFF", F, Brushes.Black, 550, Curve_Box.Height - 20)
         End If
 
+        g.Dispose()
+        F.Dispose()
+        Dim Old_Image As Image = Curve_Box.Image
         Curve_Box.Image = BMPB
+        If Old_Image IsNot Nothing AndAlso Old_Image IsNot BMPB1 Then Old_Image.Dispose()
 
     End Sub
 
     Private Sub HScrollBar1_Scroll(sender As Object, e As ScrollEventArgs) Handles HScrollBar1.Scroll
+        HScrollBar1.Value = e.NewValue
 
         ' While the overview drag drives the scroll value, the window is not recomputed from it.
         If LittleCurve_Move = False Then
@@ -1141,22 +1159,22 @@ Next_Driver:
 
             If Math.Abs(Scale_SP - Scale_EP) <= 600 Then
                 TmpZoom = 9
-                Span = 600
+                Span = 1200
             End If
 
             If Math.Abs(Scale_SP - Scale_EP) <= 300 Then
                 TmpZoom = 10
-                Span = 300
+                Span = 600
             End If
 
             If Math.Abs(Scale_SP - Scale_EP) <= 150 Then
                 TmpZoom = 11
-                Span = 150
+                Span = 300
             End If
 
             If Math.Abs(Scale_SP - Scale_EP) <= 75 Then
                 TmpZoom = 12
-                Span = 75
+                Span = 150
             End If
 
             ' With an unchanged zoom level, the redraw only clears the two selection lines.
@@ -1237,7 +1255,10 @@ Next_Driver:
 
         g.DrawLine(Pens.Green, Time_To_Pix(Scale_SP), 20 + Top_Offset, Time_To_Pix(Scale_SP), Curve_Box.Height - 21 - 44)
         g.DrawLine(Pens.Green, Time_To_Pix(Scale_EP), 20 + Top_Offset, Time_To_Pix(Scale_EP), Curve_Box.Height - 21 - 44)
+        g.Dispose()
+        Dim Old_Image As Image = Curve_Box.Image
         Curve_Box.Image = BMPB
+        If Old_Image IsNot Nothing AndAlso Old_Image IsNot BMPB1 Then Old_Image.Dispose()
 
     End Sub
 
