@@ -256,6 +256,8 @@ Partial Public Class Form_Main
             DR_DT = Event_DT.Select("Event_Name ='" & DR("Event_Type").ToString & "'")
             If DR_DT.Length > 0 Then
                 SqlCmd5 = SqlCmd5 + "'" & Val(DR_DT(0)("Event_ID").ToString) & "',"
+            Else
+                SqlCmd5 = SqlCmd5 + "Null,"
             End If
             SqlCmd5 = SqlCmd5 + "'" & DR("Event_Value").ToString & "',"
             SqlCmd5 = SqlCmd5 + "'" & DR("Check_Value").ToString & "',"
@@ -329,6 +331,7 @@ Partial Public Class Form_Main
         End Try
 
         Catch ex As Exception
+            _CarID = ""
         End Try
 
 Unload_Library:
