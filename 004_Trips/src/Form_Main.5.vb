@@ -319,7 +319,7 @@ Partial Public Class Form_Main
         Dim bytRadios() As Byte
         Dim Dec1, Dec2, Dec3 As String
         Try
-            Dim fWrite As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
+            Using fWrite As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
             Dim Reader As IO.BinaryReader = New IO.BinaryReader(fWrite)
             TempA = ""
             Do While sum < fWrite.Length
@@ -408,13 +408,14 @@ Partial Public Class Form_Main
                     FileOK = True
                     Exit Sub
                 End If
-                ' The error is shown only when the scan reaches the second-to-last byte without
+                ' The error is shown once the scan reaches or passes the second-to-last byte without
                 ' finding an ID. FileOK then stays False, and callers check it.
-                If sum = fWrite.Length - 1 Then
+                If sum >= fWrite.Length - 1 Then
                     MessageBox.Show("檔案錯誤, 請重新選擇正確的檔案.")
                     Exit Sub
                 End If
             Loop
+            End Using
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
         End Try
