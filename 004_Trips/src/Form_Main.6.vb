@@ -20,7 +20,7 @@ Partial Public Class Form_Main
     ''' </summary>
     Structure SHFILEINFO
         Public hIcon As IntPtr ' : icon 
-        Public iIcon As IntPtr ' : icon index 
+        Public iIcon As Integer ' : icon index 
         Public dwAttributes As UInteger ' : SFGAO_ flags 
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=260)> Public szDisplayName As String
         <System.Runtime.InteropServices.MarshalAs(System.Runtime.InteropServices.UnmanagedType.ByValTStr, SizeConst:=80)> Public szTypeName As String
@@ -194,7 +194,7 @@ Partial Public Class Form_Main
 
                     ' An unrecognised first byte advances x one byte at a time, so for files of
                     ' two or more bytes the scan ends here.
-                    If x = fs.Length - 1 Then
+                    If x >= fs.Length - 1 Then
                         MessageBox.Show("檔案錯誤, 請重新選擇正確的檔案.")
                         Exit Sub
                     End If
