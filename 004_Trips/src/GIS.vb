@@ -16,7 +16,7 @@ Public Class GIS
         MapCurrent()
         MapObj.LoadProfile(My.Settings.Map_Path & "PC_standard.mb5", bResult)
         MapObj.OpenMap(My.Settings.Map_Path & "IOT_TWN_R15.g15", bResult)
-        MapObj.SetMapCurrentScale(bResult)
+        MapObj.SetMapCurrentScale(Current_Scale1)
         MapObj.LoadBackgroundFile(My.Settings.Map_Path & "Taiwan_c3.mmh", bResult)
         MapObj.SetMapCenterXY(mapCurrentX, mapCurrentY)
         MapObj.GetMapBitmap(bResult)
@@ -65,6 +65,8 @@ Public Class GIS
         p = New System.Drawing.Pen(Color.Red, 3)
         ' The map is centred on the current position, so the car is drawn at the box centre.
         g.DrawImage(My.Resources.Car, (Trip_Box.Width \ 2 - My.Resources.Car.Width \ 2), (Trip_Box.Height \ 2 - My.Resources.Car.Height \ 2))
+        p.Dispose()
+        g.Dispose()
     End Sub
 
     '顯示行車曲線
@@ -106,6 +108,10 @@ Public Class GIS
         For I = 0 To I_P - 1
             RoadPoints(I) = RP(I)
         Next
+        If I_P > 1 Then g.DrawLines(p0, RoadPoints)
+        Trip_Box.Invalidate()
+        p0.Dispose()
+        g.Dispose()
     End Sub
 
     '顯示文字
