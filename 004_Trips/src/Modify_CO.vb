@@ -55,6 +55,16 @@ Public Class Modify_CO
             ' mode leaves the dialog open for the next entry.
             Me.CO_Name.Text = ""
         Else
+            Dim dup As New OleDbDataAdapter("Select CO_ID from Information_CO where CO_Name = ?", Connection)
+            dup.SelectCommand.Parameters.AddWithValue("@CO_Name", Me.CO_Name.Text)
+            Dim dupDt As New DataTable
+            dup.Fill(dupDt)
+            For Each row As DataRow In dupDt.Rows
+                If row("CO_ID").ToString <> CO_ID Then
+                    MessageBox.Show(Msg_Err_3)
+                    Exit Sub
+                End If
+            Next
             ' OleDb ignores parameter names and binds by position, so the Add calls must follow
             ' the order of the ? marks: name, notes, then ID.
             command = New OleDbCommand("update information_co set CO_Name=?,CO_Desc=? where CO_ID = ?", Connection)
