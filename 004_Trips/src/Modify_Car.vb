@@ -11,6 +11,7 @@ Public Class Modify_Car
     Private Msg_Err_7 As String = "路線不能為空白"
     Private Msg_Err_8 As String = "無任何主管機關資料, 請先新增主管機關"
     Private Msg_Err_9 As String = "主管機關不能為空白"
+    Private Msg_Err_10 As String = "場站不能為空白"
     Private Msg_Over_1 As String = "車號："
     Private Msg_Over_2 As String = "完成"
     Private MyTitle As String = "車輛基本資料設定"
@@ -140,6 +141,9 @@ Public Class Modify_Car
             Exit Sub
         ElseIf CO_ID.Text = "" Then
             MessageBox.Show(Msg_Err_9)
+            Exit Sub
+        ElseIf Station_ID.SelectedValue Is Nothing OrElse Station_ID.SelectedValue.ToString = "" Then
+            MessageBox.Show(Msg_Err_10)
             Exit Sub
         End If
 
