@@ -62,6 +62,10 @@ Public Class Modify_Station
             ' for the next insert.
             Station_Name.Text = ""
         ElseIf Edit_Type = "Update" Then
+            If Station_DT.Select("Station_Name = '" & Replace(Station_Name.Text, "'", "''") & "' AND Station_ID <> " & Station_ID).Length > 0 Then
+                MessageBox.Show(Msg_Err_3)
+                Exit Sub
+            End If
             Dim StrSQL As String
             StrSQL = "update information_station Set "
             StrSQL = StrSQL & "Station_Name=" & SetStrSQL(Station_Name.Text) & ","
