@@ -12,7 +12,9 @@ Public Class Setting_Car_S
         ' A 1x25 small image list sets each row's height to 25 pixels in Details view; it holds no
         ' images.
         imageListSmall.ImageSize = New System.Drawing.Size(1, 25)
+        Dim oldImageList As ImageList = Me.Car_ListView.SmallImageList
         Me.Car_ListView.SmallImageList = imageListSmall
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         Me.Car_ListView.Items.Clear()
 
         For Each p As DataRow In Trips_Module.Car_DT.Rows
