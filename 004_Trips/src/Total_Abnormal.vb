@@ -380,7 +380,7 @@ Public Class Total_Abnormal
                     ' 00:00:01 of Star to 00:00:00 of the next day, both ends included. In
                     ' all-stations mode rows are matched by Station_Name, because the SQL carried
                     ' no target filter.
-                    DRR = DT_Event.Select(Select_Target & " = '" & ID.ToString & "' And " & "Start_DateTime >= '" & Format(Star, "yyyy-MM-dd 00:00:01") & "' And " & "Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Star), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
+                    DRR = DT_Event.Select(Select_Target & " = '" & ID.ToString.Replace("'", "''") & "' And " & "Start_DateTime >= '" & Format(Star, "yyyy-MM-dd 00:00:01") & "' And " & "Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Star), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
                 Else
                     Select Case Com_Target.SelectedIndex
                         Case 0
@@ -412,7 +412,7 @@ Public Class Total_Abnormal
                     End Select
                     ' Rows are sorted by the two name columns, so the distinct ID lists, and
                     ' therefore the output rows, come out in name order.
-                    DRR = DT_Event.Select(Select_Target & " = '" & ID.ToString & "' And " & "Start_DateTime >= '" & Format(Star, "yyyy-MM-dd 00:00:01") & "' And " & "Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Star), "yyyy-MM-dd 00:00:00") & "'", Group1_Name & ", " & Group2_Name, DataViewRowState.CurrentRows)
+                    DRR = DT_Event.Select(Select_Target & " = '" & ID.ToString.Replace("'", "''") & "' And " & "Start_DateTime >= '" & Format(Star, "yyyy-MM-dd 00:00:01") & "' And " & "Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Star), "yyyy-MM-dd 00:00:00") & "'", Group1_Name & ", " & Group2_Name, DataViewRowState.CurrentRows)
                 End If
                 Group1_List = ""
                 Group2_List = ""
@@ -433,10 +433,11 @@ Public Class Total_Abnormal
                     NewDR(9) = "0"
                     NewDR(10) = "0"
                     'Query Today Trip_Distance
-                    DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID=? "
+                    DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID" & If(Com_Station.SelectedIndex = 0, " IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) ", "=? ")
                     ' The mileage window is the calendar day from 00:00:00 to 23:59:59, not the
-                    ' event window, and the selected item is passed as Car_ID. SUM over no trips
-                    ' returns Null, which shows as an empty cell.
+                    ' event window, and the selected item is passed as Car_ID, or as the cars'
+                    ' station in all-station mode. SUM over no trips returns Null, which shows as
+                    ' an empty cell.
                     DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
                     Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
                     Comd_Trip.Parameters.AddWithValue("?", ID.ToString)
@@ -444,6 +445,8 @@ Public Class Total_Abnormal
                     Do While DReader.Read
                         NewDR(11) = DReader.Item(0).ToString
                     Loop
+                    DReader.Close()
+                    Comd_Trip.Dispose()
                     Detail_DT.Rows.Add(NewDR)
 
                 Else
@@ -516,7 +519,7 @@ Public Class Total_Abnormal
                             .Item(10) = EventCount_Day_Speed + EventCount_Day_RPM1 + EventCount_Day_Acc + EventCount_Day_Brake + EventCount_Day_Idle + EventCount_Day_RPM2
                             .Item(11) = 0
                             'Query Today Trip_Distance
-                            DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID=? "
+                            DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) "
                             DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
                             Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
                             Comd_Trip.Parameters.AddWithValue("?", ID.ToString)
@@ -524,6 +527,8 @@ Public Class Total_Abnormal
                             Do While DReader.Read
                                 .Item(11) = DReader.Item(0).ToString
                             Loop
+                            DReader.Close()
+                            Comd_Trip.Dispose()
                         End With
                         Detail_DT.Rows.Add(TmpDR3)
                     Else
@@ -632,10 +637,8 @@ Public Class Total_Abnormal
                                         End If
 
                                         For Each tmpdr1 As DataRow In DRR
-                                            ' For the "0" bucket a row's raw ID is matched against
-                                            ' a fixed value: "" when the column is Driver_ID, "0"
-                                            ' otherwise. Only rows holding exactly that text land
-                                            ' in the bucket.
+                                            ' For the "0" bucket a row is matched by an empty name
+                                            ' column, the same test that put it in the bucket.
                                             Dim Driver_ID1 As String = "0"
                                             If Group1_ID = "Driver_ID" Then
                                                 Driver_ID1 = ""
@@ -647,17 +650,17 @@ Public Class Total_Abnormal
                                             Dim Flag As Boolean = False
                                             If DD = "0" Then
                                                 If DDD = "0" Then
-                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_ID).ToString = Driver_ID1 AndAlso tmpdr1(Group2_ID).ToString = Line_ID1 Then
+                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_Name).ToString = "" AndAlso tmpdr1(Group2_Name).ToString = "" Then
                                                         Flag = True
                                                     End If
                                                 Else
-                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_ID).ToString = Driver_ID1 AndAlso tmpdr1(Group2_ID).ToString = DDD Then
+                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_Name).ToString = "" AndAlso tmpdr1(Group2_ID).ToString = DDD Then
                                                         Flag = True
                                                     End If
                                                 End If
                                             Else
                                                 If DDD = "0" Then
-                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_ID).ToString = DD AndAlso tmpdr1(Group2_ID).ToString = Line_ID1 Then
+                                                    If tmpdr1(Select_Target).ToString = ID AndAlso tmpdr1(Group1_ID).ToString = DD AndAlso tmpdr1(Group2_Name).ToString = "" Then
                                                         Flag = True
                                                     End If
                                                 Else
@@ -726,11 +729,13 @@ Public Class Total_Abnormal
                                         DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID=? "
                                         DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
                                         Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
-                                        Comd_Trip.Parameters.AddWithValue("?", ID.ToString)
+                                        Comd_Trip.Parameters.AddWithValue("?", If(Group1_ID = "Car_ID", DD, ID.ToString))
                                         Dim DReader As OleDb.OleDbDataReader = Comd_Trip.ExecuteReader
                                         Do While DReader.Read
                                             .Item(11) = DReader.Item(0).ToString
                                         Loop
+                                        DReader.Close()
+                                        Comd_Trip.Dispose()
                                     End With
                                     Detail_DT.Rows.Add(TmpDR2)
                                 Next
@@ -1249,6 +1254,8 @@ Public Class Total_Abnormal
             If sender.Currentcelladdress.X < 6 Then
                 Exit Sub
             End If
+            ' In all-station mode the Car_ID column holds station names, so there is no vehicle to open.
+            If DataGridView1.Columns.Contains("Station_Name") Then Exit Sub
             Dim cell As System.Windows.Forms.DataGridViewCellCollection = DataGridView1.Rows(sender.Currentcelladdress.Y).Cells
             If cell.Item(sender.Currentcelladdress.X).Value = "0" Then
                 Exit Sub
