@@ -142,7 +142,7 @@ Public Class Total_Report
         Dim TargetCol1 As String, TargetCol2 As String
         Dim TargetC_L As String, TargetC_R As String, TargetC_Road As String, TargetLineName As String, TargetLine_R As String
         Dim LineId As String, LineIdArr As Array
-        Dim CarIdValue As String, LineIdValue As String, LineFind As Boolean
+        Dim LineFind As Boolean
         Dim Running_Second As Integer, Total_RunningtTime As Integer
         Dim Total_WorkTime As Integer, Total_Distance As Single, Total_Abnormal As Integer
         Dim DetailDate As DataRow
@@ -268,7 +268,7 @@ Public Class Total_Report
                     TargetCol1 = "Station_Name"
                     ' Repeats the SQL time window for one day, so each fetched trip falls on one
                     ' day of the loop.
-                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
+                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
                 Else
                     Select Case Com_Target.SelectedIndex
                         Case 0
@@ -296,7 +296,7 @@ Public Class Total_Report
                             TargetLineName = "Line_ID"
                             TargetLine_R = ""
                     End Select
-                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", TargetCol2 & ", " & TargetC_Road, DataViewRowState.CurrentRows)
+                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", TargetCol2 & ", " & TargetC_Road, DataViewRowState.CurrentRows)
                 End If
                 ' The distinct-id lists start empty for each day.
                 TargetC_R = ""
@@ -441,23 +441,18 @@ Public Class Total_Report
                                         End If
                                         For Each DetailDate In result_arr
                                             If DetailDate("Over_Day").ToString = "0" Then
-                                                ' The placeholder id "0" is matched against "" when
-                                                ' the column is Driver_ID, and against "0" for any
-                                                ' other column.
-                                                CarIdValue = "0"
-                                                If TargetC_L = "Driver_ID" Then CarIdValue = ""
-                                                LineIdValue = "0"
-                                                If TargetLineName = "Driver_ID" Then LineIdValue = ""
+                                                ' The placeholder id "0" is matched by an empty name
+                                                ' column, the same test that made it.
                                                 LineFind = False
                                                 If TmpStr = "0" Then
                                                     If LineId = "0" Then
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = CarIdValue AndAlso DetailDate(TargetLineName).ToString = LineIdValue Then LineFind = True
+                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetCol2).ToString = "" AndAlso DetailDate(TargetC_Road).ToString = "" Then LineFind = True
                                                     Else
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = CarIdValue AndAlso DetailDate(TargetLineName).ToString = LineId Then LineFind = True
+                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetCol2).ToString = "" AndAlso DetailDate(TargetLineName).ToString = LineId Then LineFind = True
                                                     End If
                                                 Else
                                                     If LineId = "0" Then
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = TmpStr AndAlso DetailDate(TargetLineName).ToString = LineIdValue Then LineFind = True
+                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = TmpStr AndAlso DetailDate(TargetC_Road).ToString = "" Then LineFind = True
                                                     Else
                                                         If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = TmpStr AndAlso DetailDate(TargetLineName).ToString = LineId Then LineFind = True
                                                     End If
@@ -832,6 +827,8 @@ Public Class Total_Report
         ' exactly one of them opens the detail forms.
         If My.Settings.HyperLink <> 1 Then Exit Sub
         If sender.Currentcelladdress.X < 6 Then Exit Sub
+        ' In all-station mode the Car_ID column holds station names, so there is no vehicle to open.
+        If DataGridView1.Columns.Contains("Station_Name") Then Exit Sub
         ' A zero cell has nothing to drill into.
         If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
         ' These literals must match Msg_3, Msg_4 and Msg_5, which label the summary rows.
@@ -876,6 +873,7 @@ Public Class Total_Report
 
         If My.Settings.HyperLink = 1 Then Exit Sub
         If sender.Currentcelladdress.X < 6 Then Exit Sub
+        If DataGridView1.Columns.Contains("Station_Name") Then Exit Sub
         If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
         If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "小計" Then
             MessageBox.Show("不提供小計查詢.")
