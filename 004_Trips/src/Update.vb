@@ -26,6 +26,8 @@ Public Class Update
             If CheckFile(FN(i).ToString) = False Then
                 MsgBox("下載失敗, 請重新確認網路是否正常。")
                 FailDownload = True
+                UpdateOver = False
+                Exit For
             Else
                 UpdateOver = True
                 ProgressBar1.Value = (i + 1) * 100 \ FN.Length
@@ -106,8 +108,8 @@ Public Class Update
                 NewMinor = version_temp(1)
                 NewBuild = version_temp(2)
 
-                If NewMajor > Major OrElse NewMinor > Minor Then
-                ElseIf NewBuild > Build Then
+                If NewMajor > Major OrElse (NewMajor = Major AndAlso NewMinor > Minor) Then
+                ElseIf NewMajor = Major AndAlso NewMinor = Minor AndAlso NewBuild > Build Then
                 Else
                     GoTo ERROR_LINE
                 End If
@@ -141,7 +143,7 @@ ERROR_LINE:
 
         If UpdateOver = False Then
             BackgroundWorker1.Dispose()
-            Me.Close()
+            Me.BeginInvoke(New MethodInvoker(AddressOf Me.Close))
         Else
             Dim worker As System.ComponentModel.BackgroundWorker = CType(sender, System.ComponentModel.BackgroundWorker)
             todo_work(worker, e)
