@@ -86,6 +86,10 @@ Public Class Modify_Driver
             End If
             ''''修改
         Else
+            If Driver_DT.Select("Driver_Name = '" & Driver_Name.Text.Replace("'", "''") & "' AND Driver_ID <> " & Val(Driver_ID)).Length > 0 Then
+                MessageBox.Show(Msg_Err_3)
+                Exit Sub
+            End If
             StrSQL = "update information_driver set "
             StrSQL &= "Driver_Number=?,"
             StrSQL &= "Driver_Name=?,"

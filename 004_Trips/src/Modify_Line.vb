@@ -54,6 +54,10 @@ Public Class Modify_Line
             ' The dialog stays open so another route can be added.
             Line_Name.Text = ""
         Else
+            If Line_DT.Select("Line_Name = '" & Replace(Line_Name.Text, "'", "''") & "' AND Line_ID <> " & Val(Line_ID)).Length > 0 Then
+                MessageBox.Show(Msg_Err_3)
+                Exit Sub
+            End If
             Dim StrSQL2 As String
             StrSQL2 = "update information_line set "
             StrSQL2 = StrSQL2 & "Line_Name='" & Replace(Line_Name.Text, "'", "''") & "',"
