@@ -17,7 +17,9 @@ Public Class Setting_CO
             ' A 1x25 image list makes each row 25 pixels tall.
             .ImageSize = New Size(1, 25)
         End With
+        Dim oldImageList As ImageList = CO_ListView.SmallImageList
         CO_ListView.SmallImageList = miniImgList
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         CO_ListView.Items.Clear()
         For Each DR As DataRow In CO_DT.Rows
             ' ID 1 is the default authority that vehicles fall back to on delete, so it is never

@@ -15,7 +15,9 @@ Public Class Setting_Car
             ' Images are 1 px wide and add no visible icon; their 25 px height sets the row height
             ' of every list item.
             Viewer.ImageSize = New Size(1, 25)
+            Dim oldImageList As ImageList = Car_ListView.SmallImageList
             Car_ListView.SmallImageList = Viewer
+            If oldImageList IsNot Nothing Then oldImageList.Dispose()
             .Items.Clear()
             Dim MyRow As DataRow
             For Each MyRow In Car_DT.Rows

@@ -15,7 +15,9 @@ Public Class Setting_Driver
         ' The 1x25 image list only sets the row height, since a details view sizes rows from its
         ' small image list.
         iml.ImageSize = New System.Drawing.Size(1, 25)
+        Dim oldImageList As ImageList = Driver_ListView.SmallImageList
         Driver_ListView.SmallImageList = iml
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         Driver_ListView.Items.Clear()
         For Each row As DataRow In Driver_DT.Rows
             Dim li As ListViewItem = Driver_ListView.Items.Add(row("Driver_Name").ToString)

@@ -16,7 +16,9 @@ Public Class Setting_Line
         With imgl
             .ImageSize = New Size(1, 25)
         End With
+        Dim oldImageList As ImageList = Line_ListView.SmallImageList
         Line_ListView.SmallImageList = imgl
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         Line_ListView.Items.Clear()
 
         For Each ROW As DataRow In Line_DT.Rows

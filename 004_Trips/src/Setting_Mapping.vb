@@ -15,7 +15,9 @@ Public Class Setting_Mapping
         With imgl
             .ImageSize = New Size(1, 25)
         End With
+        Dim oldImageList As ImageList = Map_ListView.SmallImageList
         Map_ListView.SmallImageList = imgl
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         Map_ListView.Items.Clear()
 
         ' Unlike the route list, no row is skipped.

@@ -19,7 +19,9 @@ Public Class Setting_Station
         ' A 1-pixel-wide image list sets each row's height to 25 pixels.
         ImageList.ImageSize = New Size(1, 25)
 
+        Dim oldImageList As Windows.Forms.ImageList = Station_ListView.SmallImageList
         Station_ListView.SmallImageList = ImageList
+        If oldImageList IsNot Nothing Then oldImageList.Dispose()
         Station_ListView.Items.Clear()
 
         For Each DR In Station_DT.Rows
