@@ -301,6 +301,10 @@ Public Class Draw_Curve2
             FormatType = A.Decode(File1Path)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
+            A.Dispose()
+            A = Nothing
+            Loader.Unload()
+            Loader = Nothing
             Exit Sub
         End Try
 
@@ -338,6 +342,10 @@ Public Class Draw_Curve2
             FormatType = A.Decode(File2Path)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
+            A.Dispose()
+            A = Nothing
+            Loader.Unload()
+            Loader = Nothing
             Exit Sub
         End Try
 
@@ -483,6 +491,10 @@ Public Class Draw_Curve2
         If TripsTypeName1 = "Trips S" OrElse My.Settings.FixCurve <> 1 Then Else SpeedScale = My.Settings.Speed_Scale
         AA.Draw_Curve(Data, My.Settings.MTF_Interval, SpeedScale, My.Settings.P2P)
 
+        If Speed_MF_01 IsNot Nothing Then Speed_MF_01.Dispose()
+        If RPM_MF_01 IsNot Nothing Then RPM_MF_01.Dispose()
+        If Speed_MF_60 IsNot Nothing Then Speed_MF_60.Dispose()
+        If RPM_MF_60 IsNot Nothing Then RPM_MF_60.Dispose()
         Speed_MF_01 = AA.Get_Speed_MetaFile_For_01.Clone
         RPM_MF_01 = AA.Get_RPM_MetaFile_For_01.Clone
         Speed_MF_60 = AA.Get_Speed_MetaFile_For_60.Clone
@@ -887,6 +899,7 @@ Public Class Draw_Curve2
         G.DrawImage(Base_Layer1, 0, 0)
         G.Dispose()
         Curve_Box.Image = BMPB1
+        If Base_BMPB1 IsNot Nothing Then Base_BMPB1.Dispose()
         Base_BMPB1 = BMPB1.Clone
 
         Draw_Curve_Layer2()
@@ -899,6 +912,7 @@ Public Class Draw_Curve2
         G2.DrawImage(Base_Layer2, 0, 0)
         G2.Dispose()
         Curve_Box2.Image = BMPB2
+        If Base_BMPB2 IsNot Nothing Then Base_BMPB2.Dispose()
         Base_BMPB2 = BMPB2.Clone
     End Sub
 
@@ -928,6 +942,9 @@ Public Class Draw_Curve2
         Try
             Ttr = Data(Current_Second)
         Catch ex As Exception
+            G.Dispose()
+            FF.Dispose()
+            BMPB.Dispose()
             Exit Sub
         End Try
 
@@ -982,10 +999,15 @@ Public Class Draw_Curve2
         If Val(Ttr.D5) = 1 Then G.DrawString(D5 & " : ON", FF, Brushes.Blue, 400, Curve_Box.Height - 20) Else G.DrawString(D5 & " : OFF", FF, Brushes.Black, 400, Curve_Box.Height - 20)
         If Val(Ttr.D6) = 1 Then G.DrawString(D6 & " : ON", FF, Brushes.Blue, 475, Curve_Box.Height - 20) Else G.DrawString(D6 & " : OFF", FF, Brushes.Black, 475, Curve_Box.Height - 20)
         If Val(Ttr.D7) = 1 Then G.DrawString(D7 & " : ON", FF, Brushes.Blue, 550, Curve_Box.Height - 20) Else G.DrawString(D7 & " : OFF", FF, Brushes.Black, 550, Curve_Box.Height - 20)
+        G.Dispose()
+        FF.Dispose()
+        Dim Old_Image As Image = Curve_Box.Image
         Curve_Box.Image = BMPB
+        If Old_Image IsNot Nothing AndAlso Old_Image IsNot BMPB1 Then Old_Image.Dispose()
     End Sub
 
     Private Sub HScrollBar1_Scroll(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles HScrollBar1.Scroll
+        HScrollBar1.Value = e.NewValue
         If LittleCurve_Move = False Then
             ' Keeps the overview rectangle on the visible span. For example, Value 43200, span
             ' 43200 and width 172 give X 43 and Y 86. This is skipped during an overview drag,
@@ -1069,10 +1091,10 @@ Public Class Draw_Curve2
             If Math.Abs(Scale_SP - Scale_EP) <= 7200 AndAlso Math.Abs(Scale_SP - Scale_EP) > 3600 Then Zoom_Value2 = 7 : Span2 = 7200
 
             If Math.Abs(Scale_SP - Scale_EP) <= 3600 AndAlso Math.Abs(Scale_SP - Scale_EP) > 1200 Then Zoom_Value2 = 8 : Span2 = 3600
-            If Math.Abs(Scale_SP - Scale_EP) <= 1200 Then Zoom_Value2 = 9 : Span2 = 1200
-            If Math.Abs(Scale_SP - Scale_EP) <= 600 Then Zoom_Value2 = 10 : Span2 = 600
-            If Math.Abs(Scale_SP - Scale_EP) <= 300 Then Zoom_Value2 = 11 : Span2 = 300
-            If Math.Abs(Scale_SP - Scale_EP) <= 150 Then Zoom_Value2 = 12 : Span2 = 150
+            If Math.Abs(Scale_SP - Scale_EP) <= 1200 Then Zoom_Value2 = 9 : Span2 = 2400
+            If Math.Abs(Scale_SP - Scale_EP) <= 600 Then Zoom_Value2 = 10 : Span2 = 1200
+            If Math.Abs(Scale_SP - Scale_EP) <= 300 Then Zoom_Value2 = 11 : Span2 = 600
+            If Math.Abs(Scale_SP - Scale_EP) <= 150 Then Zoom_Value2 = 12 : Span2 = 300
 
             ' At the same zoom level only a redraw is needed, which clears the selection lines.
             If Zoom_Value = Zoom_Value2 Then
@@ -1149,7 +1171,10 @@ Public Class Draw_Curve2
         Dim G As Graphics = Graphics.FromImage(BMPB)
         G.DrawLine(System.Drawing.Pens.Green, Time_To_Pix(Scale_SP), 20 + Top_Offset, Time_To_Pix(Scale_SP), Curve_Box.Height - 21 - 44)
         G.DrawLine(System.Drawing.Pens.Green, Time_To_Pix(Scale_EP), 20 + Top_Offset, Time_To_Pix(Scale_EP), Curve_Box.Height - 21 - 44)
+        G.Dispose()
+        Dim Old_Image As Image = Curve_Box.Image
         Curve_Box.Image = BMPB
+        If Old_Image IsNot Nothing AndAlso Old_Image IsNot BMPB1 Then Old_Image.Dispose()
     End Sub
 
     Private Sub Change_Title_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Change_Title.Click
