@@ -360,6 +360,8 @@ abc2:                                   JAS_Analysis.Set_Config("RPM2", Val(r("C
                     If dr.Length > 0 Then
                         Event_Trans_Data += "?,"
                         Event_Command.Parameters.AddWithValue("?", CStr(Val(dr(0)("Event_ID").ToString)))
+                    Else
+                        Event_Trans_Data += "Null,"
                     End If
                     Event_Trans_Data += "?, ?, ?, ? , ? , ?)"
                     Event_Command.Parameters.AddWithValue("?", r("Event_Value").ToString)
