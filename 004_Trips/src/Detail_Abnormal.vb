@@ -267,7 +267,7 @@ Public Class Detail_Abnormal
                 ' The same day window is applied again per target and per day, so each event lands
                 ' in exactly one daily bucket. Matches are sorted by the second and then third
                 ' display column.
-                drArr = MyTable.Select(TargetText & " = '" & item.ToString & "'" & " And Start_DateTime >= '" & Format(Tripscalday, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Tripscalday), "yyyy-MM-dd 00:00:00") & "'", NameText & ", " & LineText, DataViewRowState.CurrentRows)
+                drArr = MyTable.Select(TargetText & " = '" & item.ToString.Replace("'", "''") & "'" & " And Start_DateTime >= '" & Format(Tripscalday, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, Tripscalday), "yyyy-MM-dd 00:00:00") & "'", NameText & ", " & LineText, DataViewRowState.CurrentRows)
                 GroupText = ""
                 DriverText = ""
                 If drArr.Length <= 0 Then
