@@ -178,6 +178,21 @@ Public Class JetTests
         Assert.Equal({"Speed", "80", "10", "60", "1"}, row.ItemArray.Select(Function(v) v.ToString))
     End Sub
 
+    ' A save whose insert fails says so and keeps the threshold saved before.
+    <Fact>
+    Public Sub A_speed_save_whose_insert_fails_keeps_the_old_threshold()
+        Dim shown = RunUI(Sub()
+                              NewDatabase("insert into events_setting values ('Speed', 80, 10, 60, 1)",
+                                          "create trigger no_insert before insert on events_setting begin select raise(abort, 'disk full'); end")
+                              Dim f As New Abnormal_Speed
+                              f.Show()
+                              f.Speed_Check_Value.Text = "90"
+                              f.Button1.PerformClick()
+                          End Sub)
+        Assert.DoesNotContain("參數設定完成", shown)
+        Assert.Equal({"Speed", "80", "10", "60", "1"}, MainJobTests.Sql("select * from events_setting").Rows.Cast(Of DataRow).Single().ItemArray.Select(Function(v) v.ToString))
+    End Sub
+
     ' A trip and an event in it on each of two days; the events' plate is in another case than the
     ' trips', and Jet compares text without case.
     <Fact>

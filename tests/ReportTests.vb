@@ -126,9 +126,15 @@ Public Class ReportTests
                      Next
                  End Sub,
                  Sub()
+                     Dim f As New Total_Abnormal
                      Assert.Equal({({DecoderTests.Day.ToString("yyyy-MM-dd"), Car, "------", "不顯示", "2", "1", "1", "1", "1", "6", "12.5"}),
                                    ({"總計", "", "", "", "2", "1", "1", "1", "1", "6", ""})},
-                                  Query(New Total_Abnormal, "Total_Abnormal_1"))
+                                  Query(f, "Total_Abnormal_1"))
+                     ' By line: the row of the car on that line takes the car's mileage.
+                     f.Com_Target.SelectedIndex = 1
+                     f.Target_ListBox.SelectedItem = "不顯示"
+                     f.Btn_Report.PerformClick()
+                     Assert.Equal("12.5", Shown(f, "Total_Abnormal_1")(0).Last())
                  End Sub)
     End Sub
 

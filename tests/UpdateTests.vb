@@ -75,6 +75,12 @@ Public Class UpdateTests
         Assert.False(File.Exists(Path.Combine(TempDir, "Trips.exe")))
     End Sub
 
+    ' An older major version, whatever its minor version, is no update.
+    <Fact>
+    Public Sub Older_version_with_a_higher_minor_says_there_is_none()
+        Assert.Equal({"目前版本已經是最新。"}, RunUpdate($"{Major - 1}.{Minor + 1}.{Build}"))
+    End Sub
+
     <Fact>
     Public Sub Server_that_does_not_answer_gives_the_busy_message()
         Assert.Equal({"無法更新, 遠端忙碌中。"}, RunUpdate(Nothing))
