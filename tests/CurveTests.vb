@@ -51,6 +51,12 @@ Public Class CurveTests
                         Assert.True(blue(DecoderTests.T0 + 1800, 80))
                         Assert.False(blue(DecoderTests.T0 + 1800, 60))
                         Assert.False(blue(3 * 3600, 60))
+                        ' A left-drag over 280 s before midnight zooms to ten minutes that end there.
+                        Dim px = Function(sec As Integer) 30 + CInt(CLng(sec) * (f.Curve_Box.Right - 60) \ 86400)
+                        MainJobTests.Raise(f.Curve_Box, "OnMouseDown", New MouseEventArgs(MouseButtons.Left, 1, px(86400 - 290), 200, 0))
+                        MainJobTests.Raise(f.Curve_Box, "OnMouseMove", New MouseEventArgs(MouseButtons.Left, 0, px(86400 - 10), 200, 0))
+                        MainJobTests.Raise(f.Curve_Box, "OnMouseUp", New MouseEventArgs(MouseButtons.Left, 1, px(86400 - 10), 200, 0))
+                        Assert.Equal(86400 - 600, f.HScrollBar1.Value)
                     End Sub)
     End Sub
 
