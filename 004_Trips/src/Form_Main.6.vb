@@ -78,15 +78,15 @@ Partial Public Class Form_Main
                             Dim D_b() As Byte = br.ReadBytes(23)
                             ' Date bytes are shown by their hex digits and padded to two, so 0x07
                             ' gives "07" and 0x25 gives "25".
-                            Dim month As String = Hex$(D_b(11))
-                            Dim day As String = Hex$(D_b(12))
-                            Dim year As String = Hex$(D_b(13))
+                            Dim year As String = Hex$(D_b(11))
+                            Dim month As String = Hex$(D_b(12))
+                            Dim day As String = Hex$(D_b(13))
+                            If year.Length = 1 Then year = "0" & year
                             If month.Length = 1 Then month = "0" & month
                             If day.Length = 1 Then day = "0" & day
-                            If year.Length = 1 Then year = "0" & year
 
                             If num = 0 Then
-                                Me.Dates1 = "20" & month & "-" & day & "-" & year
+                                Me.Dates1 = "20" & year & "-" & month & "-" & day
                                 ' The plate is bytes 0 to 9 taken as characters, with surrounding
                                 ' spaces trimmed.
                                 CarID1 = Trim(CStr(Chr(D_b(0))) & CStr(Chr(D_b(1))) & CStr(Chr(D_b(2))) & CStr(Chr(D_b(3))) & CStr(Chr(D_b(4))) & CStr(Chr(D_b(5))) & CStr(Chr(D_b(6))) & CStr(Chr(D_b(7))) & CStr(Chr(D_b(8))) & CStr(Chr(D_b(9))))
@@ -96,7 +96,7 @@ Partial Public Class Form_Main
                                     Exit Sub
                                 End If
                             Else
-                                Me.Dates2 = "20" & month & "-" & day & "-" & year
+                                Me.Dates2 = "20" & year & "-" & month & "-" & day
                                 CarID2 = Trim(CStr(Chr(D_b(0))) & CStr(Chr(D_b(1))) & CStr(Chr(D_b(2))) & CStr(Chr(D_b(3))) & CStr(Chr(D_b(4))) & CStr(Chr(D_b(5))) & CStr(Chr(D_b(6))) & CStr(Chr(D_b(7))) & CStr(Chr(D_b(8))) & CStr(Chr(D_b(9))))
 
                                 If CarID2 <> "" AndAlso CarID2 <> "------" Then
