@@ -51,8 +51,8 @@ Public Class MTF_Maker
         Dim i As Integer
 
         Dim j As Integer
-        Dim parr_ptrAccl() As PointF
-        Dim parr_ptr() As PointF
+        Dim parr_ptrSpeed() As PointF
+        Dim parr_ptrRPM() As PointF
 
         ' Create a new Enhanced Metafile that will draw on the HDC.
         Dim strm As New System.IO.MemoryStream()
@@ -94,11 +94,11 @@ Public Class MTF_Maker
         i = 0
 
         If Data.Count \ _Gap > 4320 Then
-            ReDim parr_ptrAccl(4319)
-            ReDim parr_ptr(4319)
+            ReDim parr_ptrSpeed(4319)
+            ReDim parr_ptrRPM(4319)
         Else
-            ReDim parr_ptrAccl(Data.Count \ _Gap - 1)
-            ReDim parr_ptr(Data.Count \ _Gap - 1)
+            ReDim parr_ptrSpeed(Data.Count \ _Gap - 1)
+            ReDim parr_ptrRPM(Data.Count \ _Gap - 1)
         End If
 
         'Loops through Data once
@@ -114,39 +114,39 @@ Public Class MTF_Maker
                 ' A chunk is drawn every 4320 * _Gap samples, for example at i = 4320 and i = 8640
                 ' when _Gap is 1.
                 If i Mod (4320 * _Gap) = 0 AndAlso (i <> 0) Then
-                    grfx_Metafile_Speed.DrawCurve(bluePen, parr_ptrAccl)
-                    grfx_Metafile_RPM.DrawCurve(blackpen, parr_ptr)
+                    grfx_Metafile_Speed.DrawCurve(bluePen, parr_ptrSpeed)
+                    grfx_Metafile_RPM.DrawCurve(blackpen, parr_ptrRPM)
 
                     j = 0
                     If (Not (((Data.Count - i) \ _Gap) > 4320)) Then
                         ' Gives remaining \ _Gap + 1 slots, one for the carried-over point. For
                         ' example, 5000 samples at i = 4320 gives 681 slots: 1 carried plus 680
                         ' new.
-                        ReDim parr_ptrAccl(((Data.Count - i) \ _Gap))
-                        ReDim parr_ptr(((Data.Count - i) \ _Gap))
+                        ReDim parr_ptrSpeed(((Data.Count - i) \ _Gap))
+                        ReDim parr_ptrRPM(((Data.Count - i) \ _Gap))
                     Else
-                        ReDim parr_ptrAccl(4320)
-                        ReDim parr_ptr(4320)
+                        ReDim parr_ptrSpeed(4320)
+                        ReDim parr_ptrRPM(4320)
                     End If
 
                     ' Repeats the previous chunk's last sample as the first point, so the two
                     ' curves join without a gap.
-                    parr_ptrAccl(j).X = i - _Gap
-                    parr_ptrAccl(j).Y = Max_Speed - Data(i - _Gap).Speed
+                    parr_ptrSpeed(j).X = i - _Gap
+                    parr_ptrSpeed(j).Y = Max_Speed - Data(i - _Gap).Speed
 
-                    parr_ptr(j).X = i - _Gap
-                    parr_ptr(j).Y = Max_RPM - Data(i - _Gap).RPM
+                    parr_ptrRPM(j).X = i - _Gap
+                    parr_ptrRPM(j).Y = Max_RPM - Data(i - _Gap).RPM
                     j = 1 'needed since we are breaking
                 End If
                 ' Any exception while filling, for example an index past the array end, ends the
                 ' loop. The points stored so far are still drawn below.
                 Try
 
-                    parr_ptrAccl(j).X = i
-                    parr_ptrAccl(j).Y = Max_Speed - Data(i).Speed
+                    parr_ptrSpeed(j).X = i
+                    parr_ptrSpeed(j).Y = Max_Speed - Data(i).Speed
 
-                    parr_ptr(j).X = i
-                    parr_ptr(j).Y = Max_RPM - Data(i).RPM
+                    parr_ptrRPM(j).X = i
+                    parr_ptrRPM(j).Y = Max_RPM - Data(i).RPM
 
                     j = j + 1
                     ' Together with the loop's own step, this advances i by _Gap. For example,
@@ -160,8 +160,8 @@ Public Class MTF_Maker
         Next i
         ' Tension 0 draws the last chunk as straight segments, while earlier chunks use the
         ' default tension.
-        grfx_Metafile_Speed.DrawCurve(bluePen, parr_ptrAccl, 0)
-        grfx_Metafile_RPM.DrawCurve(blackpen, parr_ptr, 0)
+        grfx_Metafile_Speed.DrawCurve(bluePen, parr_ptrSpeed, 0)
+        grfx_Metafile_RPM.DrawCurve(blackpen, parr_ptrRPM, 0)
 
 
     End Sub
@@ -175,8 +175,8 @@ Public Class MTF_Maker
         Dim i As Integer
 
         Dim j As Integer
-        Dim parr_ptrAccl() As PointF
-        Dim parr_ptr() As PointF
+        Dim parr_ptrSpeed() As PointF
+        Dim parr_ptrRPM() As PointF
 
         ' Create a new Enhanced Metafile that will draw on the HDC.
         Dim strm As New System.IO.MemoryStream()
@@ -213,11 +213,11 @@ Public Class MTF_Maker
         i = 0
 
         If Data.Count \ _Gap > 8000 Then
-            ReDim parr_ptrAccl(7999)
-            ReDim parr_ptr(7999)
+            ReDim parr_ptrSpeed(7999)
+            ReDim parr_ptrRPM(7999)
         Else
-            ReDim parr_ptrAccl(Data.Count \ _Gap - 1)
-            ReDim parr_ptr(Data.Count \ _Gap - 1)
+            ReDim parr_ptrSpeed(Data.Count \ _Gap - 1)
+            ReDim parr_ptrRPM(Data.Count \ _Gap - 1)
         End If
 
         Dim rect As New Rectangle()
@@ -227,32 +227,32 @@ Public Class MTF_Maker
         For i = 0 To Data.Count - 1
             'files data array in pieces of 8000*Gap
             If i Mod (8000 * _Gap) = 0 AndAlso (i <> 0) Then
-                grfx_Metafile_Speed.DrawCurve(Pens.Blue, parr_ptrAccl)
-                grfx_Metafile_RPM.DrawCurve(Pens.Black, parr_ptr)
+                grfx_Metafile_Speed.DrawCurve(Pens.Blue, parr_ptrSpeed)
+                grfx_Metafile_RPM.DrawCurve(Pens.Black, parr_ptrRPM)
                 j = 0
                 If (Not (((Data.Count - i) \ _Gap) > 8000)) Then
-                    ReDim parr_ptrAccl(((Data.Count - i) \ _Gap))
-                    ReDim parr_ptr(((Data.Count - i) \ _Gap))
+                    ReDim parr_ptrSpeed(((Data.Count - i) \ _Gap))
+                    ReDim parr_ptrRPM(((Data.Count - i) \ _Gap))
                 Else
-                    ReDim parr_ptrAccl(8000)
-                    ReDim parr_ptr(8000)
+                    ReDim parr_ptrSpeed(8000)
+                    ReDim parr_ptrRPM(8000)
                 End If
-                parr_ptrAccl(j).X = i - _Gap
+                parr_ptrSpeed(j).X = i - _Gap
                 ' Only speed is scaled. For example, speed 50 with scale 2 gives y = 150 - 100 =
                 ' 50.
-                parr_ptrAccl(j).Y = Max_Speed - Data(i - _Gap).Speed * Speed_Scale
+                parr_ptrSpeed(j).Y = Max_Speed - Data(i - _Gap).Speed * Speed_Scale
 
 
-                parr_ptr(j).X = i - _Gap
-                parr_ptr(j).Y = Max_RPM - Data(i - _Gap).RPM
+                parr_ptrRPM(j).X = i - _Gap
+                parr_ptrRPM(j).Y = Max_RPM - Data(i - _Gap).RPM
                 j = 1 'needed since we are breaking
             End If
             Try
-                parr_ptrAccl(j).X = i
-                parr_ptrAccl(j).Y = Max_Speed - Data(i).Speed * Speed_Scale
+                parr_ptrSpeed(j).X = i
+                parr_ptrSpeed(j).Y = Max_Speed - Data(i).Speed * Speed_Scale
 
-                parr_ptr(j).X = i
-                parr_ptr(j).Y = Max_RPM - Data(i).RPM
+                parr_ptrRPM(j).X = i
+                parr_ptrRPM(j).Y = Max_RPM - Data(i).RPM
 
                 j = j + 1
                 i += (_Gap - 1)
@@ -260,8 +260,8 @@ Public Class MTF_Maker
                 Exit For
             End Try
         Next i
-        grfx_Metafile_Speed.DrawCurve(Pens.Blue, parr_ptrAccl, 0)
-        grfx_Metafile_RPM.DrawCurve(Pens.Black, parr_ptr, 0)
+        grfx_Metafile_Speed.DrawCurve(Pens.Blue, parr_ptrSpeed, 0)
+        grfx_Metafile_RPM.DrawCurve(Pens.Black, parr_ptrRPM, 0)
     End Sub
     Public Sub New(ByVal grxf1 As Graphics, ByVal grxf2 As Graphics)
         grfx_01 = grxf1
