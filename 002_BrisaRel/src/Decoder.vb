@@ -141,7 +141,7 @@ Public Class Decoder
         Dim Running As Boolean = False
         Dim Last_Time_Sum_Speed As Int32 = 0
         Dim D0_Start As Int64 = 0
-        Dim accl As Int16
+        Dim Signal_Byte As Int16
         Dim btime As Integer = 0
         Dim trip_speed As Integer = 0
         Dim all_speed As UInt32 = 0
@@ -284,7 +284,7 @@ Public Class Decoder
 
                                 '判斷司機清單 結束
 
-                                accl = Last_Data(4)
+                                Signal_Byte = Last_Data(4)
                                 x = Val(Last_Data(5).ToString)
                                 If x > Speed_Limit Then
                                     x = Speed_Limit
@@ -333,33 +333,33 @@ Public Class Decoder
                                 ' Signal byte map: bit 0 D2, bit 1 D1, bit 2 D5, bit 3 D6, bit 4
                                 ' D4, bit 5 D3, bit 6 D7, bit 7 D0. Bits are only set here, so a
                                 ' "1" already on a reused entry stays.
-                                If (accl And &H1) > 0 Then
+                                If (Signal_Byte And &H1) > 0 Then
                                     Tmp.D2 = "1"
                                 End If
-                                If (accl And &H2) > 0 Then
+                                If (Signal_Byte And &H2) > 0 Then
                                     Tmp.D1 = "1"
                                 End If
-                                If (accl And &H4) > 0 Then
+                                If (Signal_Byte And &H4) > 0 Then
                                     Tmp.D5 = "1"
                                 End If
 
-                                If (accl And &H8) > 0 Then
+                                If (Signal_Byte And &H8) > 0 Then
                                     Tmp.D6 = "1"
                                 End If
 
-                                If (accl And &H10) > 0 Then
+                                If (Signal_Byte And &H10) > 0 Then
                                     Tmp.D4 = "1"
                                 End If
 
-                                If (accl And &H20) > 0 Then
+                                If (Signal_Byte And &H20) > 0 Then
                                     Tmp.D3 = "1"
                                 End If
 
-                                If (accl And &H40) > 0 Then
+                                If (Signal_Byte And &H40) > 0 Then
                                     Tmp.D7 = "1"
                                 End If
 
-                                If (accl And &H80) > 0 Then
+                                If (Signal_Byte And &H80) > 0 Then
                                     Tmp.D0 = "1"
                                 End If
                                 ' While D0 is off the trip base follows the total, so
@@ -458,7 +458,7 @@ Public Class Decoder
         Dim Running As Boolean = False
         Dim Last_Time_Sum_Speed As Int32 = 0
         Dim D0_Start As Int64 = 0
-        Dim accl As Int16
+        Dim Signal_Byte As Int16
         Dim btime As Integer = 0
         Dim trip_speed As Integer = 0
         Dim all_speed As UInt32
@@ -486,14 +486,14 @@ Public Class Decoder
         ' Here the IDs come from the file name: the part after the first "_" in the name before
         ' its first ".". Example: "log_123.bin" gives "123". A name without "_" gives "------".
         Dim filename_Splited() As String = Split(filename, IO.Path.DirectorySeparatorChar)
-        Dim Acc_ID() As String = Split(filename_Splited(filename_Splited.Length - 1).ToString(), ".")
-        Dim tmp_Acc_ID() As String = Split(Acc_ID(0).ToString(), "_")
+        Dim Acc_ID() As String = Split(filename_Splited(filename_Splited.Length - 1), ".")
+        Dim tmp_Acc_ID() As String = Split(Acc_ID(0), "_")
         If tmp_Acc_ID.Length = 1 Then
             Bus_ID = "------"
             Car_Engine = "------"
         Else
-            Bus_ID = tmp_Acc_ID(1).ToString()
-            Car_Engine = tmp_Acc_ID(1).ToString()
+            Bus_ID = tmp_Acc_ID(1)
+            Car_Engine = tmp_Acc_ID(1)
         End If
 
 
@@ -560,7 +560,7 @@ Public Class Decoder
 
                         '判斷司機清單 結束
 
-                        accl = Last_Data(26)
+                        Signal_Byte = Last_Data(26)
                         x = Val(Last_Data(24).ToString())
                         If x > Speed_Limit Then
                             x = Speed_Limit
@@ -603,7 +603,7 @@ Public Class Decoder
                         ' The signal byte as an 8-digit binary string, most significant bit first,
                         ' mapped as in New_Decode. Example: &H81 gives "10000001", which sets D0
                         ' and D2. Every bit is written, so a reused entry's bits are replaced.
-                        Dim tmp_D_bit As String = Format(Val(Convert.ToString(Convert.ToInt32(Hex(accl), 16), 2)), "00000000")
+                        Dim tmp_D_bit As String = Format(Val(Convert.ToString(CInt(Signal_Byte), 2)), "00000000")
 
                         Tmp.D0 = tmp_D_bit.Substring(0, 1)
                         Tmp.D1 = tmp_D_bit.Substring(6, 1)
@@ -694,9 +694,9 @@ Public Class Decoder
         Date1980 = "1980-09-19"
         Dim Running As Boolean = False
         Dim Last_Time_Sum_Speed As UInt32 = 0
-        Dim Total_Sum_Speed As UInt32 = 0
+        Dim Speed_Tenths As UInt32 = 0
         Dim trip_speed As UInt32 = 0
-        Dim special_Acclerate As Boolean = False
+        Dim FC_Layout_Set As Boolean = False
         Dim Special_Count As Integer = 0
         Dim FC_Count As Integer = 0
 
@@ -705,8 +705,7 @@ Public Class Decoder
 
         Dim Driver_Dt As System.Data.DataRow
 
-        Dim tmp_accl As Int16
-        Dim tmp_Hex As String
+        Dim Signal_Byte As Int16
 
         Driver_Data = New DataTable
         Driver_Data.Columns.Add("Driver_ID")
@@ -717,8 +716,7 @@ Compare_Acclerate:
         ' including the marker: F0, F5, F6, FD and FE are 8 bytes; F7 is 11; F8 and F9 are 19; F3
         ' and FB are 21; FA is 24; FC is tmp_i + 1.
         For i = 0 To Bin_Data.Length - 1
-            tmp_Hex = Hex(Bin_Data(i))
-            Select Case tmp_Hex
+            Select Case Hex(Bin_Data(i))
                 Case "F0"
                     Try '20130510 12:12:12
                         ' Date and time bytes are BCD, and Hex turns &H13 into "13". So bytes 13
@@ -771,25 +769,25 @@ Compare_Acclerate:
                     'GPRS State
                     i = i + 6 + 1
                 Case "F7"
-                    Dim point As UInt32 = 0
-                    Dim point2 As UInt32 = 0
+                    Dim F7_Lon As UInt32 = 0
+                    Dim F7_Lan As UInt32 = 0
                     Try
                         ' Coordinates are BCD degrees and minutes, scaled to millionths of a
                         ' degree. Bytes 1 and 2 hold the degree digits. Bytes 3 to 5 hold the
                         ' minutes as whole minutes, hundredths and ten-thousandths. Example: 01 21
                         ' 30 15 00 gives 121,000,000 + 30.15 / 60 * 1,000,000 = 121,502,500. The
                         ' second value starts at byte 7 and has a single degree byte.
-                        point = Val(Hex(Bin_Data(i + 1))) * 100000000
-                        point = point + Val(Hex(Bin_Data(i + 2))) * 1000000
-                        point = point + (Val(Hex(Bin_Data(i + 3))) + (Val(Hex(Bin_Data(i + 4))) * 0.01) + (Val(Hex(Bin_Data(i + 5))) * 0.0001)) / 60 * 1000000
-                        point2 = Val(Hex(Bin_Data(i + 7))) * 1000000
-                        point2 = point2 + (Val(Hex(Bin_Data(i + 8))) + (Val(Hex(Bin_Data(i + 9))) * 0.01) + (Val(Hex(Bin_Data(i + 10))) * 0.0001)) / 60 * 1000000
+                        F7_Lon = Val(Hex(Bin_Data(i + 1))) * 100000000
+                        F7_Lon = F7_Lon + Val(Hex(Bin_Data(i + 2))) * 1000000
+                        F7_Lon = F7_Lon + (Val(Hex(Bin_Data(i + 3))) + (Val(Hex(Bin_Data(i + 4))) * 0.01) + (Val(Hex(Bin_Data(i + 5))) * 0.0001)) / 60 * 1000000
+                        F7_Lan = Val(Hex(Bin_Data(i + 7))) * 1000000
+                        F7_Lan = F7_Lan + (Val(Hex(Bin_Data(i + 8))) + (Val(Hex(Bin_Data(i + 9))) * 0.01) + (Val(Hex(Bin_Data(i + 10))) * 0.0001)) / 60 * 1000000
                         ' A position is kept only when both values are nonzero; otherwise the last
                         ' one stays and the state becomes "V". An exception clears the position to
                         ' 0.
-                        If point <> 0 And point2 <> 0 Then
-                            Last_Lon = point
-                            Last_Lan = point2
+                        If F7_Lon <> 0 And F7_Lan <> 0 Then
+                            Last_Lon = F7_Lon
+                            Last_Lan = F7_Lan
                             Last_GPS_State = "A"
                         Else
                             Last_GPS_State = "V"
@@ -905,14 +903,14 @@ Compare_Acclerate:
                     End Try
                     i = i + 7 + 13
                 Case "FC"
-                    If special_Acclerate = True And Special_Count < 5 Then
+                    If FC_Layout_Set = True And Special_Count < 5 Then
                         Special_Count = Special_Count + 1
                     End If
                     ' The FC layout is chosen once, at the first FC record. tmp_i is the offset of
                     ' the record's last byte, so the next record starts at i + tmp_i + 1. The
                     ' 6-byte layout (tmp_i = 5) is chosen only when the byte at i + 6 is a marker
                     ' and the byte at i + 7 is not. Otherwise the 7-byte layout applies.
-                    If special_Acclerate = False Then
+                    If FC_Layout_Set = False Then
                         Dim tmp_i_Num As String = Hex(Bin_Data(i + 6))
                         If tmp_i_Num = "F0" Or tmp_i_Num = "F3" Or tmp_i_Num = "F5" Or tmp_i_Num = "F6" Or tmp_i_Num = "F7" Or tmp_i_Num = "F8" Or tmp_i_Num = "F9" Or tmp_i_Num = "FA" Or tmp_i_Num = "FB" Or tmp_i_Num = "FC" Or tmp_i_Num = "FD" Or tmp_i_Num = "FE" Then
                             Dim tmp_accl_num As String = Hex(Bin_Data(i + 7))
@@ -924,7 +922,7 @@ Compare_Acclerate:
                         Else
                             tmp_i = 6
                         End If
-                        special_Acclerate = True
+                        FC_Layout_Set = True
                     End If
                     Try
 
@@ -942,23 +940,23 @@ Compare_Acclerate:
                         ' times 16, plus the high nibble of the byte at tmp_i. Example: bytes &H03
                         ' and &H25 give 3 * 16 + 2 = 50, which is 5.0 km/h, and the low nibble 5
                         ' becomes the repeat count below.
-                        Total_Sum_Speed = (Bin_Data(i + tmp_i - 1) * 16) + (Bin_Data(i + tmp_i) \ 16)
+                        Speed_Tenths = (Bin_Data(i + tmp_i - 1) * 16) + (Bin_Data(i + tmp_i) \ 16)
 
-                        If Total_Sum_Speed > Speed_Limit * 10 Then
-                            Total_Sum_Speed = Speed_Limit * 10
+                        If Speed_Tenths > Speed_Limit * 10 Then
+                            Speed_Tenths = Speed_Limit * 10
                         End If
-                        tmp_accl = Bin_Data(i + 3)
+                        Signal_Byte = Bin_Data(i + 3)
 
                         If D0_Detected = False Then
-                            Last_Speed = Total_Sum_Speed
+                            Last_Speed = Speed_Tenths
                             D0_Detected = True
                         End If
 
                         ' This is a spike filter in tenths. A rise of 300 (30 km/h) or more over
                         ' the last accepted value is ignored and that value repeats; any drop is
                         ' accepted. The first sample seeds Last_Speed.
-                        If Val(Total_Sum_Speed) - Val(Last_Speed) < 300 Then
-                            Last_Speed = Total_Sum_Speed
+                        If Val(Speed_Tenths) - Val(Last_Speed) < 300 Then
+                            Last_Speed = Speed_Tenths
 
                         End If
 
@@ -984,7 +982,7 @@ Compare_Acclerate:
                         ' Bit n of the byte at i + 3 sets Dn, because OR-ing with all the other
                         ' bits set gives &HFF only when bit n is 1. When D0 is off, the trip total
                         ' restarts at 0.
-                        If (tmp_accl Or &HFE) = &HFF Then
+                        If (Signal_Byte Or &HFE) = &HFF Then
                             Tmp.D0 = "1"
 
                         Else
@@ -992,42 +990,42 @@ Compare_Acclerate:
                             trip_speed = 0
                             Tmp.Trip_Sum_Speed = 0
                         End If
-                        If (tmp_accl Or &HFD) = &HFF Then
+                        If (Signal_Byte Or &HFD) = &HFF Then
                             Tmp.D1 = "1"
                         Else
                             Tmp.D1 = "0"
                         End If
-                        If (tmp_accl Or &HFB) = &HFF Then
+                        If (Signal_Byte Or &HFB) = &HFF Then
                             Tmp.D2 = "1"
                         Else
                             Tmp.D2 = "0"
                         End If
 
-                        If (tmp_accl Or &HF7) = &HFF Then
+                        If (Signal_Byte Or &HF7) = &HFF Then
                             Tmp.D3 = "1"
                         Else
                             Tmp.D3 = "0"
                         End If
 
-                        If (tmp_accl Or &HEF) = &HFF Then
+                        If (Signal_Byte Or &HEF) = &HFF Then
                             Tmp.D4 = "1"
                         Else
                             Tmp.D4 = "0"
                         End If
 
-                        If (tmp_accl Or &HDF) = &HFF Then
+                        If (Signal_Byte Or &HDF) = &HFF Then
                             Tmp.D5 = "1"
                         Else
                             Tmp.D5 = "0"
                         End If
 
-                        If (tmp_accl Or &HBF) = &HFF Then
+                        If (Signal_Byte Or &HBF) = &HFF Then
                             Tmp.D6 = "1"
                         Else
                             Tmp.D6 = "0"
                         End If
 
-                        If (tmp_accl Or &H7F) = &HFF Then
+                        If (Signal_Byte Or &H7F) = &HFF Then
                             Tmp.D7 = "1"
                         Else
                             Tmp.D7 = "0"
@@ -1059,8 +1057,7 @@ Compare_Acclerate:
                         ' totals, and the totals do not advance for them.
                         For Repeat_Index As Integer = 1 To Bin_Data(i + tmp_i) Mod 16
 
-                            Dim tmp_Data As New Decoder.Item
-                            tmp_Data = Tmp
+                            Dim tmp_Data As Decoder.Item = Tmp
                             tmp_Data.Speed = 0
                             tmp_Data.GPS_State = Last_GPS_State
                             tmp_Data.Lon = Last_Lon
@@ -1075,7 +1072,6 @@ Compare_Acclerate:
                             tmp_Data.D7 = D7
 
 
-                            Tmp.RPM = x
                             tmp_Data.Total_Sum_Speed = Last_Time_Sum_Speed
                             tmp_Data.Trip_Sum_Speed = trip_speed
                             If Data.Count Mod 2 = 0 Then
@@ -1111,7 +1107,7 @@ Compare_Acclerate:
                     If Special_Count < 5 Then
                         y = y + 1
                         If y > 5 Then
-                            If special_Acclerate Then
+                            If FC_Layout_Set Then
 
                                 If tmp_i = 5 Then
                                     tmp_i = 6
