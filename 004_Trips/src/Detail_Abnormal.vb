@@ -667,16 +667,15 @@ Public Class Detail_Abnormal
         ' Setting 1 opens detail on a single click. Any other value uses the double-click handler.
         If My.Settings.HyperLink = 1 Then '單一點擊
             If sender.Currentcelladdress.X < 7 Then Exit Sub
-            ' These literals must equal Msg_3, Msg_4 and Msg_5 so that summary rows are skipped.
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "小計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_3 Then
                 MessageBox.Show("不提供小計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "合計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_4 Then
                 MessageBox.Show("不提供合計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "總計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_5 Then
                 MessageBox.Show("不提供總計查詢.")
                 Exit Sub
             End If
@@ -695,15 +694,15 @@ Public Class Detail_Abnormal
     Private Sub DataGridView1_CellDoubleClick(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles DataGridView1.CellDoubleClick
         If My.Settings.HyperLink <> 1 Then '雙擊
             If sender.Currentcelladdress.X < 7 Then Exit Sub
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "小計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_3 Then
                 MessageBox.Show("不提供小計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "合計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_4 Then
                 MessageBox.Show("不提供合計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "總計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_5 Then
                 MessageBox.Show("不提供總計查詢.")
                 Exit Sub
             End If
@@ -718,8 +717,8 @@ Public Class Detail_Abnormal
     End Sub
 
     Private Sub DataGridView1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyUp
-        ' 93 is the Apps (context menu) key. The menu then opens at the grid centre.
-        If e.KeyValue = 93 AndAlso DataGridView1.RowCount > 0 Then
+        ' The Apps (context menu) key opens the menu at the grid centre.
+        If e.KeyValue = Keys.Apps AndAlso DataGridView1.RowCount > 0 Then
             ContextMenuStrip1.Enabled = True
             Print_ToolStrip.Enabled = True
             ContextMenuStrip1.Show(DataGridView1, New Point(DataGridView1.Width / 2, DataGridView1.Height / 2))

@@ -5,7 +5,7 @@ Public Class Detail_Report
     ''' <summary>
     ''' Msg_3, Msg_4 and Msg_5 are written into column 1 to mark a daily subtotal, a per-item total
     ''' and the grand total. Reset_DataGridView colours rows by comparing with them, and the grid
-    ''' click handlers test the same words literally.
+    ''' click handlers skip those rows.
     ''' </summary>
     Private Msg_1 As String = "yyyy 年 MM 月 dd 日", Msg_2 As String = "行車趟次明細表", Msg_3 As String = "小計", Msg_4 As String = "合計", Msg_5 As String = "總計", Msg_Title01 As String = "車輛", Msg_Title02 As String = "路線", Msg_Title03 As String = "駕駛員", Msg_Title04 As String = "開始時間", Msg_Title05 As String = "結束時間", Msg_Title06 As String = "驅動時間", Msg_Title07 As String = "怠速時間", Msg_Title08 As String = "趟次里程", Msg_Title09 As String = "異常累計", Msg_Title10 As String = "最高速度", Msg_Title11 As String = "開始經度", Msg_Title12 As String = "開始緯度", Msg_Title13 As String = "結束經度", Msg_Title14 As String = "結束緯度", Msg_Title15 As String = "跨天行駛"
     Private MyTitle As String = "趟次明細表", NowDT As String = "Detail", Detail_DT As New DataTable, Abridge_DT As New DataTable
@@ -549,13 +549,13 @@ Public Class Detail_Report
             ' A count of "0" has nothing to open. Subtotal rows hold text such as "3 次" and go on
             ' to the label checks.
             If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells.Item(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "小計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_3 Then
                 MessageBox.Show("不提供小計查詢.")
                 Exit Sub
-            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "合計" Then
+            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_4 Then
                 MessageBox.Show("不提供合計查詢.")
                 Exit Sub
-            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "總計" Then
+            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_5 Then
                 MessageBox.Show("不提供總計查詢.")
                 Exit Sub
             End If
@@ -576,13 +576,13 @@ Public Class Detail_Report
         If My.Settings.HyperLink <> 1 Then
             If sender.Currentcelladdress.X < 8 Then Exit Sub
             If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells.Item(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "小計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_3 Then
                 MessageBox.Show("不提供小計查詢.")
                 Exit Sub
-            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "合計" Then
+            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_4 Then
                 MessageBox.Show("不提供合計查詢.")
                 Exit Sub
-            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = "總計" Then
+            ElseIf DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(1).Value = Msg_5 Then
                 MessageBox.Show("不提供總計查詢.")
                 Exit Sub
             End If
@@ -597,8 +597,8 @@ Public Class Detail_Report
     End Sub
 
     Private Sub DataGridView1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyUp
-        ' 93 is the Apps (context menu) key, and the menu opens in the grid centre.
-        If e.KeyValue = 93 AndAlso DataGridView1.RowCount > 0 Then
+        ' The Apps (context menu) key opens the menu in the grid centre.
+        If e.KeyValue = Keys.Apps AndAlso DataGridView1.RowCount > 0 Then
             ' Printing is enabled only once the grid has rows.
             ContextMenuStrip1.Enabled = True
             Print_ToolStrip.Enabled = True

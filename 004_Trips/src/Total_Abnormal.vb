@@ -1261,15 +1261,15 @@ Public Class Total_Abnormal
                 Exit Sub
             End If
 
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "小計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_3 Then
                 MessageBox.Show("不提供小計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "合計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_4 Then
                 MessageBox.Show("不提供合計查詢.")
                 Exit Sub
             End If
-            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "總計" Then
+            If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_5 Then
                 MessageBox.Show("不提供總計查詢.")
                 Exit Sub
             End If

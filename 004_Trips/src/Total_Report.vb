@@ -138,14 +138,14 @@ Public Class Total_Report
         Dim Adp As OleDbDataAdapter, Temp_DT As DataTable, Distance As Single = 0, Number As Integer = 0
         Dim SQLStr As String, GroupField As String = ""
         Dim i As Integer, M As Integer, S As Integer
-        Dim ThreadData As Object, result_arr() As DataRow, NowDate As DateTime
+        Dim Target_Item As Object, result_arr() As DataRow, NowDate As DateTime
         Dim TargetCol1 As String, TargetCol2 As String
         Dim TargetC_L As String, TargetC_R As String, TargetC_Road As String, TargetLineName As String, TargetLine_R As String
         Dim LineId As String, LineIdArr As Array
         Dim LineFind As Boolean
-        Dim Running_Second As Integer, Total_RunningtTime As Integer
+        Dim Running_Second As Integer, Total_RunningTime As Integer
         Dim Total_WorkTime As Integer, Total_Distance As Single, Total_Abnormal As Integer
-        Dim DetailDate As DataRow
+        Dim Trip_Row As DataRow
         Dim TotalWork_Series As Integer, Day_Distance As Single, Day_Abnormal As Integer
         Dim TmpArr As Array, TmpBoolean As Boolean, Total_DriverId As String, Total_LineId As String
         Dim Row_Small As DataRow, TmpStr As String, DetailRow As DataRow
@@ -243,9 +243,9 @@ Public Class Total_Report
         Else
             MultiDay = True
         End If
-        ' ThreadData is the list text (a station name, car id, line name or driver name) and is
+        ' Target_Item is the list text (a station name, car id, line name or driver name) and is
         ' matched against TargetCol1.
-        For Each ThreadData In Target_ListBox.SelectedItems
+        For Each Target_Item In Target_ListBox.SelectedItems
             ' S, M, Distance and Number hold one item's totals for its 合計 row. The Total_
             ' variables are not reset inside the loop and feed the 總計 row.
             S = 0
@@ -268,7 +268,7 @@ Public Class Total_Report
                     TargetCol1 = "Station_Name"
                     ' Repeats the SQL time window for one day, so each fetched trip falls on one
                     ' day of the loop.
-                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
+                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & Target_Item.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", "Start_DateTime", DataViewRowState.CurrentRows)
                 Else
                     Select Case Com_Target.SelectedIndex
                         Case 0
@@ -296,7 +296,7 @@ Public Class Total_Report
                             TargetLineName = "Line_ID"
                             TargetLine_R = ""
                     End Select
-                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & ThreadData.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", TargetCol2 & ", " & TargetC_Road, DataViewRowState.CurrentRows)
+                    result_arr = Temp_DT.Select(TargetCol1 & " = '" & Target_Item.ToString.Replace("'", "''") & "' And Start_DateTime >= '" & Format(NowDate, "yyyy-MM-dd 00:00:01") & "' And Start_DateTime <= '" & Format(DateAdd(DateInterval.Day, 1, NowDate), "yyyy-MM-dd 00:00:00") & "'", TargetCol2 & ", " & TargetC_Road, DataViewRowState.CurrentRows)
                 End If
                 ' The distinct-id lists start empty for each day.
                 TargetC_R = ""
@@ -308,7 +308,7 @@ Public Class Total_Report
                     ' 如果該日沒有資料需要也有一筆該日資料,只是數值空白或是歸0...
                     DetailRow = Detail_DT.NewRow
                     DetailRow(0) = Format(NowDate, "yyyy-MM-dd")
-                    DetailRow(1) = ThreadData
+                    DetailRow(1) = Target_Item
                     DetailRow(2) = "------"
                     DetailRow(3) = "------"
                     DetailRow(4) = "--:--"
@@ -322,30 +322,30 @@ Public Class Total_Report
                         Running_Second = 0
                         Day_Distance = 0
                         Day_Abnormal = 0
-                        For Each DetailDate In result_arr
+                        For Each Trip_Row In result_arr
                             ' Only trips with Over_Day equal to "0" are summed. Other trips still
                             ' make the day non-empty, so such a day shows "00:00" rather than
                             ' "--:--".
-                            If DetailDate("Over_Day").ToString = "0" Then
+                            If Trip_Row("Over_Day").ToString = "0" Then
                                 ' Val gives 0 for empty text, so null fields add nothing.
-                                Total_WorkTime = Total_WorkTime + Val(DetailDate("work_time").ToString)
-                                S = S + Val(DetailDate("work_time").ToString)
-                                TotalWork_Series = TotalWork_Series + Val(DetailDate("work_time").ToString)
-                                Total_RunningtTime = Total_RunningtTime + Val(DetailDate("running_time").ToString)
-                                M = M + Val(DetailDate("running_time").ToString)
-                                Running_Second = Running_Second + Val(DetailDate("running_time").ToString)
-                                Total_Distance = Total_Distance + Val(DetailDate("trip_distance").ToString)
-                                Distance = Distance + Val(DetailDate("trip_distance").ToString)
-                                Day_Distance = Day_Distance + Val(DetailDate("trip_distance").ToString)
-                                Total_Abnormal = Total_Abnormal + Val(DetailDate("abnormal_count").ToString)
-                                Number = Number + Val(DetailDate("abnormal_count").ToString)
-                                Day_Abnormal = Day_Abnormal + Val(DetailDate("abnormal_count").ToString)
+                                Total_WorkTime = Total_WorkTime + Val(Trip_Row("work_time").ToString)
+                                S = S + Val(Trip_Row("work_time").ToString)
+                                TotalWork_Series = TotalWork_Series + Val(Trip_Row("work_time").ToString)
+                                Total_RunningTime = Total_RunningTime + Val(Trip_Row("running_time").ToString)
+                                M = M + Val(Trip_Row("running_time").ToString)
+                                Running_Second = Running_Second + Val(Trip_Row("running_time").ToString)
+                                Total_Distance = Total_Distance + Val(Trip_Row("trip_distance").ToString)
+                                Distance = Distance + Val(Trip_Row("trip_distance").ToString)
+                                Day_Distance = Day_Distance + Val(Trip_Row("trip_distance").ToString)
+                                Total_Abnormal = Total_Abnormal + Val(Trip_Row("abnormal_count").ToString)
+                                Number = Number + Val(Trip_Row("abnormal_count").ToString)
+                                Day_Abnormal = Day_Abnormal + Val(Trip_Row("abnormal_count").ToString)
                             End If
                         Next
                         DetailRow = Detail_DT.NewRow
                         With DetailRow
                             .Item(0) = Format(NowDate, "yyyy-MM-dd")
-                            .Item(1) = ThreadData
+                            .Item(1) = Target_Item
                             .Item(2) = "------"
                             .Item(3) = "------"
                             ' Shows hh:mm by cutting the last three characters off the TimeSpan
@@ -361,9 +361,9 @@ Public Class Total_Report
                         ' Collects the day's distinct secondary ids in TargetC_R and tertiary ids
                         ' in TargetLine_R as comma lists. A row whose name column is empty
                         ' contributes "0". Example: driver ids 12, 7, 12 give "12,7".
-                        For Each DetailDate In result_arr
+                        For Each Trip_Row In result_arr
                             Total_DriverId = "0"
-                            If DetailDate(TargetCol2).ToString <> "" Then Total_DriverId = DetailDate(TargetC_L).ToString
+                            If Trip_Row(TargetCol2).ToString <> "" Then Total_DriverId = Trip_Row(TargetC_L).ToString
 
                             If TargetC_R <> "" Then
                                 TmpArr = Split(TargetC_R, ",")
@@ -382,7 +382,7 @@ Public Class Total_Report
                             End If
 
                             Total_LineId = "0"
-                            If DetailDate(TargetC_Road).ToString <> "" Then Total_LineId = DetailDate(TargetLineName).ToString
+                            If Trip_Row(TargetC_Road).ToString <> "" Then Total_LineId = Trip_Row(TargetLineName).ToString
 
                             If TargetLine_R <> "" Then
                                 TmpArr = Split(TargetLine_R, ",")
@@ -416,7 +416,7 @@ Public Class Total_Report
                                     DetailRow = Detail_DT.NewRow
                                     With DetailRow
                                         .Item(0) = Format(NowDate, "yyyy-MM-dd")
-                                        .Item(1) = ThreadData
+                                        .Item(1) = Target_Item
                                         If TmpStr = "0" Then
                                             .Item(2) = "------"
                                         Else
@@ -439,37 +439,37 @@ Public Class Total_Report
                                                 .Item(3) = "------"
                                             End If
                                         End If
-                                        For Each DetailDate In result_arr
-                                            If DetailDate("Over_Day").ToString = "0" Then
+                                        For Each Trip_Row In result_arr
+                                            If Trip_Row("Over_Day").ToString = "0" Then
                                                 ' The placeholder id "0" is matched by an empty name
                                                 ' column, the same test that made it.
                                                 LineFind = False
                                                 If TmpStr = "0" Then
                                                     If LineId = "0" Then
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetCol2).ToString = "" AndAlso DetailDate(TargetC_Road).ToString = "" Then LineFind = True
+                                                        If Trip_Row(TargetCol1).ToString = Target_Item AndAlso Trip_Row(TargetCol2).ToString = "" AndAlso Trip_Row(TargetC_Road).ToString = "" Then LineFind = True
                                                     Else
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetCol2).ToString = "" AndAlso DetailDate(TargetLineName).ToString = LineId Then LineFind = True
+                                                        If Trip_Row(TargetCol1).ToString = Target_Item AndAlso Trip_Row(TargetCol2).ToString = "" AndAlso Trip_Row(TargetLineName).ToString = LineId Then LineFind = True
                                                     End If
                                                 Else
                                                     If LineId = "0" Then
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = TmpStr AndAlso DetailDate(TargetC_Road).ToString = "" Then LineFind = True
+                                                        If Trip_Row(TargetCol1).ToString = Target_Item AndAlso Trip_Row(TargetC_L).ToString = TmpStr AndAlso Trip_Row(TargetC_Road).ToString = "" Then LineFind = True
                                                     Else
-                                                        If DetailDate(TargetCol1).ToString = ThreadData AndAlso DetailDate(TargetC_L).ToString = TmpStr AndAlso DetailDate(TargetLineName).ToString = LineId Then LineFind = True
+                                                        If Trip_Row(TargetCol1).ToString = Target_Item AndAlso Trip_Row(TargetC_L).ToString = TmpStr AndAlso Trip_Row(TargetLineName).ToString = LineId Then LineFind = True
                                                     End If
                                                 End If
                                                 If LineFind Then
-                                                    Total_WorkTime = Total_WorkTime + Val(DetailDate("work_time").ToString)
-                                                    S = S + Val(DetailDate("work_time").ToString)
-                                                    TotalWork_Series = TotalWork_Series + Val(DetailDate("work_time").ToString)
-                                                    Total_RunningtTime = Total_RunningtTime + Val(DetailDate("running_time").ToString)
-                                                    M = M + Val(DetailDate("running_time").ToString)
-                                                    Running_Second = Running_Second + Val(DetailDate("running_time").ToString)
-                                                    Total_Distance = Total_Distance + Val(DetailDate("trip_distance").ToString)
-                                                    Distance = Distance + Val(DetailDate("trip_distance").ToString)
-                                                    Day_Distance = Day_Distance + Val(DetailDate("trip_distance").ToString)
-                                                    Total_Abnormal = Total_Abnormal + Val(DetailDate("abnormal_count").ToString)
-                                                    Number = Number + Val(DetailDate("abnormal_count").ToString)
-                                                    Day_Abnormal = Day_Abnormal + Val(DetailDate("abnormal_count").ToString)
+                                                    Total_WorkTime = Total_WorkTime + Val(Trip_Row("work_time").ToString)
+                                                    S = S + Val(Trip_Row("work_time").ToString)
+                                                    TotalWork_Series = TotalWork_Series + Val(Trip_Row("work_time").ToString)
+                                                    Total_RunningTime = Total_RunningTime + Val(Trip_Row("running_time").ToString)
+                                                    M = M + Val(Trip_Row("running_time").ToString)
+                                                    Running_Second = Running_Second + Val(Trip_Row("running_time").ToString)
+                                                    Total_Distance = Total_Distance + Val(Trip_Row("trip_distance").ToString)
+                                                    Distance = Distance + Val(Trip_Row("trip_distance").ToString)
+                                                    Day_Distance = Day_Distance + Val(Trip_Row("trip_distance").ToString)
+                                                    Total_Abnormal = Total_Abnormal + Val(Trip_Row("abnormal_count").ToString)
+                                                    Number = Number + Val(Trip_Row("abnormal_count").ToString)
+                                                    Day_Abnormal = Day_Abnormal + Val(Trip_Row("abnormal_count").ToString)
                                                 End If
                                             End If
                                         Next
@@ -493,7 +493,7 @@ Public Class Total_Report
                 With DetailRow
                     .Item(0) = Msg_4
                     .Item(1) = ""
-                    .Item(2) = ThreadData
+                    .Item(2) = Target_Item
                     .Item(3) = ""
                     .Item(4) = Mid(TimeSpan.FromSeconds(S).ToString, 1, TimeSpan.FromSeconds(S).ToString.Length - 3)
                     .Item(5) = Mid(TimeSpan.FromSeconds(M).ToString, 1, TimeSpan.FromSeconds(M).ToString.Length - 3)
@@ -512,7 +512,7 @@ Public Class Total_Report
             .Item(2) = ""
             .Item(3) = ""
             .Item(4) = Mid(TimeSpan.FromSeconds(Total_WorkTime).ToString, 1, TimeSpan.FromSeconds(Total_WorkTime).ToString.Length - 3)
-            .Item(5) = Mid(TimeSpan.FromSeconds(Total_RunningtTime).ToString, 1, TimeSpan.FromSeconds(Total_RunningtTime).ToString.Length - 3)
+            .Item(5) = Mid(TimeSpan.FromSeconds(Total_RunningTime).ToString, 1, TimeSpan.FromSeconds(Total_RunningTime).ToString.Length - 3)
             .Item(6) = Total_Distance
             .Item(7) = Total_Abnormal
         End With
@@ -544,8 +544,8 @@ Public Class Total_Report
         Dim ForeRow As DataRow, ForeCol As DataGridViewColumn
         Dim Row_L As DataRow
         Dim Row_O As DataGridViewRow, ForeC As Integer, ForeC2 As Integer, ForeC3 As Integer
-        Dim ForeColor As String, OutColor As String
-        Dim OutBackColor As Color, OutForeColor As Color
+        Dim Odd_Row_Hex As String, Even_Row_Hex As String
+        Dim Odd_Row_Color As Color, Even_Row_Color As Color
         Dim Outt As DataTable
         DataGridView1.Rows.Clear()
         If Type = "Detail" Then
@@ -584,13 +584,13 @@ Public Class Total_Report
         End If
         If Com_Station.SelectedIndex = 0 Then DataGridView1.Columns(3).Visible = False
 
-        ForeColor = "#FEFFEF"
-        OutColor = "#E7E7DF"
+        Odd_Row_Hex = "#FEFFEF"
+        Even_Row_Hex = "#E7E7DF"
 
         ' FromArgb on a six-digit hex value gives alpha 0, so the loops below rebuild each color
         ' with alpha 255.
-        OutBackColor = System.Drawing.Color.FromArgb(Convert.ToInt32(ForeColor.Replace("#", ""), 16))
-        OutForeColor = System.Drawing.Color.FromArgb(Convert.ToInt32(OutColor.Replace("#", ""), 16))
+        Odd_Row_Color = System.Drawing.Color.FromArgb(Convert.ToInt32(Odd_Row_Hex.Replace("#", ""), 16))
+        Even_Row_Color = System.Drawing.Color.FromArgb(Convert.ToInt32(Even_Row_Hex.Replace("#", ""), 16))
 
         For ForeC = 0 To DataGridView1.Rows.Count - 1
 
@@ -598,12 +598,12 @@ Public Class Total_Report
             If (ForeC Mod 2) = 0 Then
 
                 For ForeC2 = 0 To DataGridView1.Rows.Item(ForeC).Cells.Count - 1
-                    DataGridView1.Rows.Item(ForeC).Cells(ForeC2).Style.BackColor = Color.FromArgb(255, OutForeColor.R, OutForeColor.G, OutForeColor.B)
+                    DataGridView1.Rows.Item(ForeC).Cells(ForeC2).Style.BackColor = Color.FromArgb(255, Even_Row_Color.R, Even_Row_Color.G, Even_Row_Color.B)
 
                 Next
             Else
                 For ForeC2 = 0 To DataGridView1.Rows.Item(ForeC).Cells.Count - 1
-                    DataGridView1.Rows.Item(ForeC).Cells(ForeC2).Style.BackColor = Color.FromArgb(255, OutBackColor.R, OutBackColor.G, OutBackColor.B)
+                    DataGridView1.Rows.Item(ForeC).Cells(ForeC2).Style.BackColor = Color.FromArgb(255, Odd_Row_Color.R, Odd_Row_Color.G, Odd_Row_Color.B)
                 Next
 
             End If
@@ -831,16 +831,15 @@ Public Class Total_Report
         If DataGridView1.Columns.Contains("Station_Name") Then Exit Sub
         ' A zero cell has nothing to drill into.
         If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
-        ' These literals must match Msg_3, Msg_4 and Msg_5, which label the summary rows.
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "小計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_3 Then
             MessageBox.Show("不提供小計查詢.")
             Exit Sub
         End If
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "合計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_4 Then
             MessageBox.Show("不提供合計查詢.")
             Exit Sub
         End If
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "總計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_5 Then
             MessageBox.Show("不提供總計查詢.")
             Exit Sub
         End If
@@ -875,15 +874,15 @@ Public Class Total_Report
         If sender.Currentcelladdress.X < 6 Then Exit Sub
         If DataGridView1.Columns.Contains("Station_Name") Then Exit Sub
         If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(sender.Currentcelladdress.X).Value = "0" Then Exit Sub
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "小計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_3 Then
             MessageBox.Show("不提供小計查詢.")
             Exit Sub
         End If
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "合計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_4 Then
             MessageBox.Show("不提供合計查詢.")
             Exit Sub
         End If
-        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = "總計" Then
+        If DataGridView1.Rows(sender.Currentcelladdress.Y).Cells(0).Value = Msg_5 Then
             MessageBox.Show("不提供總計查詢.")
             Exit Sub
         End If
@@ -908,8 +907,8 @@ Public Class Total_Report
     End Sub
 
     Private Sub DataGridView1_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles DataGridView1.KeyUp
-        ' Key 93 is the Windows menu key (Keys.Apps); the menu opens at the grid centre.
-        If e.KeyValue = 93 AndAlso DataGridView1.RowCount > 0 Then
+        ' The Windows menu key opens the menu at the grid centre.
+        If e.KeyValue = Keys.Apps AndAlso DataGridView1.RowCount > 0 Then
             ContextMenuStrip1.Enabled = True
             Print_ToolStrip.Enabled = True
             ContextMenuStrip1.Show(DataGridView1, New System.Drawing.Point(DataGridView1.Width / 2, DataGridView1.Height / 2))
