@@ -204,12 +204,12 @@ Public Class Abnormal_Acc
     ''' duplicate. Then one row is inserted per CheckBox on the form.
     ''' </summary>
     Sub Write_Setting()
-        Dim Values1 As String = "Insert into Events_Setting (Event_Name,Check_Value,Endure_Time,[Interval],Enable) values ("
-        Dim DeleteSQL As String = "Delete from events_setting Where Event_Name = '" & Abnormal & "'"
+        Dim Insert_SQL As String = "Insert into Events_Setting (Event_Name,Check_Value,Endure_Time,[Interval],Enable) values ("
+        Dim Row_SQL As String = "Delete from events_setting Where Event_Name = '" & Abnormal & "'"
         Dim Values2 As String = ""
         Dim Values3 As String = ""
 
-        Insert_Server(DeleteSQL)
+        Insert_Server(Row_SQL)
         For Each Control As Object In Me.Controls
             If Control.GetType.ToString = "System.Windows.Forms.CheckBox" Then
                 ' "Acc_Enable" splits to "Acc", which becomes the Event_Name of the inserted row.
@@ -225,15 +225,15 @@ Public Class Abnormal_Acc
                     tb1 = Me.Controls.Find(str1(0).ToString & "_Check_Value", True)(0)
                 End If
 
-                DeleteSQL = Values1 & "'" & str1(0).ToString & "',"
+                Row_SQL = Insert_SQL & "'" & str1(0).ToString & "',"
                 ' Val reads the leading number of the text, e.g. "12.5" gives 12.5 and "" gives 0.
                 ' The value is written as a quoted literal.
-                DeleteSQL = DeleteSQL & "'" & Val(tb1.Text) & "',"
+                Row_SQL = Row_SQL & "'" & Val(tb1.Text) & "',"
 
                 If str1(0).ToString = "RPM2" Then
                     Dim tb4 As TextBox = Me.Controls.Find(str1(0).ToString & "_Endure_Time1", True)(0)
                     Dim tb5 As TextBox = Me.Controls.Find(str1(0).ToString & "_Interval", True)(0)
-                    DeleteSQL = DeleteSQL & "'" & Val(tb4.Text) & "','" & Val(tb5.Text) & "',"
+                    Row_SQL = Row_SQL & "'" & Val(tb4.Text) & "','" & Val(tb5.Text) & "',"
                     Values2 = Values2 & "'" & Val(tb4.Text) & "','" & Val(tb5.Text) & "',"
 
                     tb4 = Me.Controls.Find(str1(0).ToString & "_Endure_Time2", True)(0)
@@ -242,15 +242,15 @@ Public Class Abnormal_Acc
                     Dim tb4 As TextBox = Me.Controls.Find(str1(0).ToString & "_Endure_Time", True)(0)
                     Dim tb5 As TextBox = Me.Controls.Find(str1(0).ToString & "_Interval", True)(0)
 
-                    DeleteSQL = DeleteSQL & "'" & Val(tb4.Text) & "','" & Val(tb5.Text) & "',"
+                    Row_SQL = Row_SQL & "'" & Val(tb4.Text) & "','" & Val(tb5.Text) & "',"
                 Else
-                    DeleteSQL = DeleteSQL & "Null,Null,"
+                    Row_SQL = Row_SQL & "Null,Null,"
                 End If
 
 
                 ' This appends the Enable literal and the closing parenthesis of the VALUES list.
-                DeleteSQL = DeleteSQL & CheckBox(Control)
-                Insert_Server(DeleteSQL)
+                Row_SQL = Row_SQL & CheckBox(Control)
+                Insert_Server(Row_SQL)
             End If
         Next
     End Sub

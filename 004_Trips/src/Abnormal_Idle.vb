@@ -262,11 +262,11 @@ Public Class Abnormal_Idle
 
     'Insert into Database
     Sub Insert_Server(ByVal StrSQL As String)
-        Dim AS400CMD As New OleDb.OleDbCommand(StrSQL, Connection)
-        AS400CMD.Transaction = Save_Tran
+        Dim Insert_Cmd As New OleDb.OleDbCommand(StrSQL, Connection)
+        Insert_Cmd.Transaction = Save_Tran
 
         ' Errors are passed on to the caller, so a failed statement stops the save.
-        AS400CMD.ExecuteNonQuery()
+        Insert_Cmd.ExecuteNonQuery()
     End Sub
 
     'Check Value

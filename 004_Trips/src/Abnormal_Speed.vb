@@ -204,7 +204,7 @@ Public Class Abnormal_Speed
     ''' </summary>
     Sub Write_Setting()
         Dim SQL As String = "Insert into Events_Setting (Event_Name,Check_Value,Endure_Time,[Interval],Enable) values ("
-        Dim Speed_Messed_SQL As String = "Delete from events_setting Where Event_Name = '" & Abnormal & "'"
+        Dim Row_SQL As String = "Delete from events_setting Where Event_Name = '" & Abnormal & "'"
         Dim SQL_VAL1 As String = ""
         Dim SQL_VAL2 As String = ""
         Dim TXBX0 As TextBox
@@ -213,7 +213,7 @@ Public Class Abnormal_Speed
         Dim TXBX2 As TextBox
         Dim TXBX3 As TextBox
         Dim PGRS As Object
-        Insert_Server(Speed_Messed_SQL)
+        Insert_Server(Row_SQL)
 
         For Each ctl As Object In Me.Controls
             If ctl.GetType().ToString <> "System.Windows.Forms.CheckBox" Then
@@ -231,15 +231,15 @@ Public Class Abnormal_Speed
                 TXBX = Me.Controls.Find(PGRS(0).ToString & "_Check_Value", True)(0)        'Find TxtBox Control
             End If
 
-            Speed_Messed_SQL = SQL & "'" & PGRS(0).ToString & "',"
+            Row_SQL = SQL & "'" & PGRS(0).ToString & "',"
             ' Val reads the leading number, so "" gives 0 and "12abc" gives 12. A switched-off
             ' form can therefore store zeros.
-            Speed_Messed_SQL = Speed_Messed_SQL & "'" & Val(TXBX.Text) & "',"
+            Row_SQL = Row_SQL & "'" & Val(TXBX.Text) & "',"
 
             If PGRS(0).ToString = "RPM2" Then
                 TXBX1 = Me.Controls.Find(PGRS(0).ToString & "_Endure_Time1", True)(0)
                 TXBX2 = Me.Controls.Find(PGRS(0).ToString & "_Interval", True)(0)
-                Speed_Messed_SQL = Speed_Messed_SQL & "'" & Val(TXBX1.Text) & "','" & Val(TXBX2.Text) & "',"
+                Row_SQL = Row_SQL & "'" & Val(TXBX1.Text) & "','" & Val(TXBX2.Text) & "',"
 
                 SQL_VAL1 = SQL_VAL1 & "'" & Val(TXBX1.Text) & "','" & Val(TXBX2.Text) & "',"
 
@@ -249,14 +249,14 @@ Public Class Abnormal_Speed
                 If PGRS(0).ToString <> "Idle" Then
                     TXBX1 = Me.Controls.Find(PGRS(0).ToString & "_Endure_Time", True)(0)
                     TXBX2 = Me.Controls.Find(PGRS(0).ToString & "_Interval", True)(0)
-                    Speed_Messed_SQL = Speed_Messed_SQL & "'" & Val(TXBX1.Text) & "','" & Val(TXBX2.Text) & "',"
+                    Row_SQL = Row_SQL & "'" & Val(TXBX1.Text) & "','" & Val(TXBX2.Text) & "',"
                 Else
-                    Speed_Messed_SQL = Speed_Messed_SQL & "Null,Null,"
+                    Row_SQL = Row_SQL & "Null,Null,"
                 End If
             End If
             ' Supplies the Enable value and the closing parenthesis of VALUES.
-            Speed_Messed_SQL = Speed_Messed_SQL & CheckBox(ctl)
-            Insert_Server(Speed_Messed_SQL)
+            Row_SQL = Row_SQL & CheckBox(ctl)
+            Insert_Server(Row_SQL)
         Next
     End Sub
 

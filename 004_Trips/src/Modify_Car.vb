@@ -43,7 +43,7 @@ Public Class Modify_Car
 
             Car_ID.Text = Car_IDs
             ' Set Station_ID before Manager. Its SelectedIndexChanged handler rebuilds the Manager
-            ' list, so the driver set at 515 must come after it or the driver list will not match
+            ' list, so the driver set below must come after it or the driver list will not match
             ' the station.
             Station_ID.SelectedValue = DT.Rows(0).Item("Station_ID")
             CO_ID.SelectedValue = DT.Rows(0).Item("CO_ID")
@@ -58,7 +58,7 @@ Public Class Modify_Car
                 Car_Examine.Value = DT.Rows(0).Item("Car_Examine")
             End If
             Car_Engine.Text = DT.Rows(0).Item("Car_Engine").ToString
-            ' car_power is stored as the position in Power_ID (see 626). Changing the order of the
+            ' car_power is stored as the position in Power_ID (see Btn_Yes_Click). Changing the order of the
             ' items changes the meaning of saved values.
             Power_ID.SelectedIndex = CInt(DT.Rows(0).Item("car_power"))
             Fuel_Kind.Text = DT.Rows(0).Item("Fuel_Kind").ToString

@@ -27,10 +27,10 @@ Public Class Modify_Driver
             If Edit_Type = "Update" Then
                 Me.Btn_Yes.Text = "修改"
             End If
-            Dim Connection_Msg As New OleDb.OleDbDataAdapter("Select * from Information_Driver where Driver_ID = ?", Connection)
-            Connection_Msg.SelectCommand.Parameters.AddWithValue("@Driver_ID", Me.Driver_ID)
+            Dim Driver_DA As New OleDb.OleDbDataAdapter("Select * from Information_Driver where Driver_ID = ?", Connection)
+            Driver_DA.SelectCommand.Parameters.AddWithValue("@Driver_ID", Me.Driver_ID)
             Dim Output As New DataTable
-            Connection_Msg.Fill(Output)
+            Driver_DA.Fill(Output)
             ' With no matching row the dialog closes, and Exit Sub stops any fields from being
             ' filled.
             If Output.Rows.Count <= 0 Then

@@ -24,7 +24,7 @@ Public Class PieChart
     Private Sub drawpie(ByRef g As Graphics, ByVal pieLeft As Integer, ByVal pieTop As Integer, ByVal pieWidth As Integer, ByVal pieHeight As Integer, ByRef colors() As Brush, ByRef slices() As Integer)
         ' GDI+ measures angles clockwise from three o'clock, so -90 makes the first slice start at
         ' twelve o'clock.
-        Dim flag_pieAngle As Integer = -90
+        Dim startAngle As Integer = -90
         Dim mypen As New System.Drawing.Pen(Drawing.Color.AntiqueWhite, 2.5)   'define the pen
         Try
             Dim i, j, pieSlice As Integer
@@ -35,10 +35,10 @@ Public Class PieChart
                 ' whole degrees: of 100, 34 gives 122.4 and draws 122, and 16 gives 57.6 and draws 58.
                 ' A sum of 0 draws no slice.
                 pieSlice = (slices(i) * 360 / slices.Sum()) 'cacluate each products in 360 degree
-                g.FillPie(colors(j), pieLeft, pieTop, pieWidth, pieHeight, flag_pieAngle, pieSlice) 'fill the ellipse with different brush
-                g.DrawPie(mypen, pieLeft, pieTop, pieWidth, pieHeight, flag_pieAngle, pieSlice) 'draw the edge color
+                g.FillPie(colors(j), pieLeft, pieTop, pieWidth, pieHeight, startAngle, pieSlice) 'fill the ellipse with different brush
+                g.DrawPie(mypen, pieLeft, pieTop, pieWidth, pieHeight, startAngle, pieSlice) 'draw the edge color
                 ' Each slice starts where the previous one ended.
-                flag_pieAngle = flag_pieAngle + pieSlice  'Add the slice into the original angle for the next round
+                startAngle = startAngle + pieSlice  'Add the slice into the original angle for the next round
                 j = j + 1             'Implement the next color
                 ' When there are more slices than brushes, the colours start again from the first.
                 If j > UBound(colors) Then j = LBound(colors) 'when the last product is reached, return to the first one.

@@ -1,8 +1,7 @@
 Public Class Print_Form
 
     Private Sub Print_Form_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim Print_Data_dt As New DataTable
-        Print_Data_dt = Print_Table.Tables(Print_Forms)
+        Dim Print_Data_dt As DataTable = Print_Table.Tables(Print_Forms)
 
         '正常與異常報表選擇
         If Print_Forms = "Total_Abnormal_0" Then

@@ -25,7 +25,6 @@ Public Class Setting_DeleteFile
             CheckForm = False
             If MessageBox.Show(Msg_3 & Format(Me.DateTimePicker1.Value, "yyyy-MM-dd") & Msg_4, Msg_5, MessageBoxButtons.OKCancel, MessageBoxIcon.Exclamation) = Windows.Forms.DialogResult.OK Then
                 Dim Command_String As String
-                Command_String = ""
                 Command_String = "Select "
                 Command_String += "Events_Table.Car_ID, Events_Table.Driver_ID, Events_Table.Event_ID, Events_Table.Event_Value, Events_Table.Check_Value, "
                 Command_String += "Events_Table.Start_DateTime, Events_Table.End_DateTime, Events_Table.Event_Lon, Events_Table.Event_Lan "

@@ -62,24 +62,24 @@ Public Class Setting_Driver
         ' Button names hold no underscore, so the first part is the whole name, and "Add" maps to
         ' "Insert".
         Dim Tag_Str As System.Array = Split(sender.Name, "_")
-        Dim V As New Modify_Driver
-        V.Edit_Type = GetFrmType(Tag_Str(0).ToString)
-        V.Owner = Me
-        V.ShowDialog()
-        V.Dispose()
+        Dim Editor As New Modify_Driver
+        Editor.Edit_Type = GetFrmType(Tag_Str(0).ToString)
+        Editor.Owner = Me
+        Editor.ShowDialog()
+        Editor.Dispose()
         ' The list is rebuilt whenever the editor closes, whatever its result.
         UpdateLV()
     End Sub
     Private Sub Edit_Click(sender As Object, e As EventArgs) Handles Edit.Click
         Dim Tag_Str As System.Array = Split(sender.Name, "_")
         If Driver_ListView.SelectedItems.Count <= 0 Then Exit Sub
-        Dim DR As New Modify_Driver
+        Dim Editor As New Modify_Driver
         ' Only edits carry a Driver_ID. Any other mode gets "Update" with no ID.
-        If Tag_Str(0).ToString = "Edit" Then DR.Driver_ID = Driver_ListView.SelectedItems(0).Tag
-        DR.Edit_Type = GetFrmType(Tag_Str(0).ToString)
-        DR.Owner = Me
-        DR.ShowDialog()
-        DR.Dispose()
+        If Tag_Str(0).ToString = "Edit" Then Editor.Driver_ID = Driver_ListView.SelectedItems(0).Tag
+        Editor.Edit_Type = GetFrmType(Tag_Str(0).ToString)
+        Editor.Owner = Me
+        Editor.ShowDialog()
+        Editor.Dispose()
         UpdateLV()
     End Sub
 

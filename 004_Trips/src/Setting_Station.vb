@@ -35,7 +35,7 @@ Public Class Setting_Station
                 LI.SubItems.Add(DR("Station_Contact").ToString)
 
                 ' Edit and Del read the station ID back from Tag.
-                LI.Tag = CStr(DR("Station_ID").ToString)
+                LI.Tag = DR("Station_ID").ToString
 
                 LI.SubItems.Add("")
 

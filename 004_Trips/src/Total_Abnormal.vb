@@ -209,7 +209,7 @@ Public Class Total_Abnormal
         Dim DT_Event As DataTable
         Dim NewDR, tmpdr As DataRow
         Dim TmpEvent_DT As DataTable   '單車,某日,某事件資料表
-        Dim DateString As String
+        Dim Distance_SQL As String
 
         ' Every flag is reset to True and read again from Events_Setting on each query, so
         ' settings changed after the form opened are applied. Only an Enable value of "0" disables
@@ -230,8 +230,6 @@ Public Class Total_Abnormal
 
         start_date = DateTimePicker1.Value
         End_date = DateTimePicker2.Value
-        SelectString = ""
-
         SelectString = "Select * from Events_Setting"
         Ada = New OleDb.OleDbDataAdapter(SelectString, Connection)
         DT_Event = New DataTable
@@ -267,11 +265,6 @@ Public Class Total_Abnormal
             End Select
         Next
         DataGridView1.Rows.Clear()
-
-        Dim TmpDDT As New DataTable
-        Dim TmpFlag As Boolean
-
-        TmpDDT = DT_Event.Copy
 
         OrderString = ""
         ' Builds one positional ? per selected list item. Three items give "?,?,?", which the
@@ -433,13 +426,13 @@ Public Class Total_Abnormal
                     NewDR(9) = "0"
                     NewDR(10) = "0"
                     'Query Today Trip_Distance
-                    DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID" & If(Com_Station.SelectedIndex = 0, " IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) ", "=? ")
+                    Distance_SQL = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID" & If(Com_Station.SelectedIndex = 0, " IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) ", "=? ")
                     ' The mileage window is the calendar day from 00:00:00 to 23:59:59, not the
                     ' event window, and the selected item is passed as Car_ID, or as the cars'
                     ' station in all-station mode. SUM over no trips returns Null, which shows as
                     ' an empty cell.
-                    DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
-                    Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
+                    Distance_SQL &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
+                    Dim Comd_Trip As New OleDb.OleDbCommand(Distance_SQL, Connection)
                     Comd_Trip.Parameters.AddWithValue("?", ID.ToString)
                     Dim DReader As OleDb.OleDbDataReader = Comd_Trip.ExecuteReader
                     Do While DReader.Read
@@ -519,9 +512,9 @@ Public Class Total_Abnormal
                             .Item(10) = EventCount_Day_Speed + EventCount_Day_RPM1 + EventCount_Day_Acc + EventCount_Day_Brake + EventCount_Day_Idle + EventCount_Day_RPM2
                             .Item(11) = 0
                             'Query Today Trip_Distance
-                            DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) "
-                            DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
-                            Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
+                            Distance_SQL = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID IN (SELECT Car_ID FROM Information_Car Where Station_ID IN (SELECT Station_ID FROM Information_Station Where Station_Name=?)) "
+                            Distance_SQL &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
+                            Dim Comd_Trip As New OleDb.OleDbCommand(Distance_SQL, Connection)
                             Comd_Trip.Parameters.AddWithValue("?", ID.ToString)
                             Dim DReader As OleDb.OleDbDataReader = Comd_Trip.ExecuteReader
                             Do While DReader.Read
@@ -726,9 +719,9 @@ Public Class Total_Abnormal
                                         .Item(11) = 0
 
                                         'Query Today Trip_Distance
-                                        DateString = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID=? "
-                                        DateString &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
-                                        Dim Comd_Trip As New OleDb.OleDbCommand(DateString, Connection)
+                                        Distance_SQL = "SELECT SUM (Trip_Distance) FROM Trips_Table Where Car_ID=? "
+                                        Distance_SQL &= "And Start_DateTime between #" & Format(Star, "yyyy-MM-dd 00:00:00") & "# and #" & Format(Star, "yyyy-MM-dd 23:59:59") & "#"
+                                        Dim Comd_Trip As New OleDb.OleDbCommand(Distance_SQL, Connection)
                                         Comd_Trip.Parameters.AddWithValue("?", If(Group1_ID = "Car_ID", DD, ID.ToString))
                                         Dim DReader As OleDb.OleDbDataReader = Comd_Trip.ExecuteReader
                                         Do While DReader.Read
@@ -1283,15 +1276,15 @@ Public Class Total_Abnormal
             ' match no case.
             Select Case sender.Currentcelladdress.X
                 Case 11 '總里程
-                    Dim DR As New Detail_Report
-                    DR.TargetID = TargetID
-                    DR.CheckDate = CheckDate
-                    DR.Show()
+                    Dim Report_Form As New Detail_Report
+                    Report_Form.TargetID = TargetID
+                    Report_Form.CheckDate = CheckDate
+                    Report_Form.Show()
                 Case 10
-                    Dim DR As New Detail_Abnormal
-                    DR.TargetID = TargetID
-                    DR.CheckDate = CheckDate
-                    DR.Show()
+                    Dim Abnormal_Form As New Detail_Abnormal
+                    Abnormal_Form.TargetID = TargetID
+                    Abnormal_Form.CheckDate = CheckDate
+                    Abnormal_Form.Show()
 
             End Select
 

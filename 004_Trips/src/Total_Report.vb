@@ -161,7 +161,6 @@ Public Class Total_Report
         DataGridView1.Rows.Clear()
         NowDate = DateTimePicker1.Value
         GroupField = ""
-        SQLStr = ""
         ' One positional placeholder per selected item. Three items give "?,?,?", which the
         ' Replace below turns into "Car_ID=? or Car_ID=? or Car_ID=?".
         For Each ParamItem In Target_ListBox.SelectedItems

@@ -66,7 +66,7 @@ Public Class Update
 
             Dim VersionNewTempFile As String = My.Application.Info.DirectoryPath & "\Update_Temp\version_temp.txt"
             System.IO.Directory.CreateDirectory(My.Application.Info.DirectoryPath & "\Update_Temp")
-            If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Update_Temp\version_temp.txt") = True Then
+            If System.IO.File.Exists(VersionNewTempFile) = True Then
                 System.IO.File.Delete(VersionNewTempFile)
             End If
 
@@ -76,7 +76,7 @@ Public Class Update
                 MsgBox("無法更新, 遠端忙碌中。")
                 Exit Sub
             End Try
-            Dim NewMyLogFile As String() = System.IO.Directory.GetFiles(My.Application.Info.DirectoryPath & "\Update_Temp\", "version_temp.txt")
+            Dim Version_Files As String() = System.IO.Directory.GetFiles(My.Application.Info.DirectoryPath & "\Update_Temp\", "version_temp.txt")
 
 
             Dim user_version_temp As String = Nothing
@@ -86,9 +86,9 @@ Public Class Update
             Dim NewMinor As Integer = Nothing
             Dim NewBuild As Integer = Nothing
 
-            If System.IO.File.Exists(My.Application.Info.DirectoryPath & "\Update_Temp\version_temp.txt") = True Then
-                Dim Instream As New System.IO.FileStream(NewMyLogFile(0), System.IO.FileMode.Open, System.IO.FileAccess.Read)
-                Dim StreamRead As New System.IO.StreamReader(NewMyLogFile(0), System.Text.Encoding.GetEncoding("BIG5"))
+            If System.IO.File.Exists(VersionNewTempFile) = True Then
+                Dim Instream As New System.IO.FileStream(Version_Files(0), System.IO.FileMode.Open, System.IO.FileAccess.Read)
+                Dim StreamRead As New System.IO.StreamReader(Version_Files(0), System.Text.Encoding.GetEncoding("BIG5"))
                 user_version_temp = StreamRead.ReadLine()
 
                 version_temp_Raw = Split(user_version_temp, " ")
