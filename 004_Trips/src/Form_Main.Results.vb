@@ -317,12 +317,12 @@ Partial Public Class Form_Main
         Dim F_ok As Boolean = False
         Dim bytRadio As Byte
         Dim bytRadios() As Byte
-        Dim Dec1, Dec2, Dec3 As String
+        Dim year, month, day As String
         Try
-            Using fWrite As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
-            Dim Reader As IO.BinaryReader = New IO.BinaryReader(fWrite)
+            Using fRead As IO.FileStream = New IO.FileStream(path, IO.FileMode.Open, IO.FileAccess.Read)
+            Dim Reader As IO.BinaryReader = New IO.BinaryReader(fRead)
             TempA = ""
-            Do While sum < fWrite.Length
+            Do While sum < fRead.Length
                 bytRadio = Reader.ReadByte
                 sum += 1
                 ' Only the file's first byte picks the format (FA, D0 or D7); it stays in TempA
@@ -338,15 +338,15 @@ Partial Public Class Form_Main
                         bytRadios = Reader.ReadBytes(23)
                         ' If fewer than 14 bytes remain, indexing throws and the catch shows the
                         ' unreadable-file message.
-                        Dec1 = Hex(bytRadios(11)) '西元年
-                        Dec2 = Hex(bytRadios(12)) '月
-                        Dec3 = Hex(bytRadios(13)) '日
+                        year = Hex(bytRadios(11)) '西元年
+                        month = Hex(bytRadios(12)) '月
+                        day = Hex(bytRadios(13)) '日
                         ' The date bytes are read as hex digits and padded to two, e.g. a byte
                         ' 0x09 gives "09", so a month byte 0x12 becomes "12".
-                        If Dec1.Length = 1 Then Dec1 = "0" & Dec1
-                        If Dec2.Length = 1 Then Dec2 = "0" & Dec2
-                        If Dec3.Length = 1 Then Dec3 = "0" & Dec3
-                        Dates = "20" & Dec1 & "-" & Dec2 & "-" & Dec3
+                        If year.Length = 1 Then year = "0" & year
+                        If month.Length = 1 Then month = "0" & month
+                        If day.Length = 1 Then day = "0" & day
+                        Dates = "20" & year & "-" & month & "-" & day
                         ' The first 10 record bytes hold the car ID as single-byte characters;
                         ' Trim drops padding spaces.
                         Me.CarID = Trim(Chr(bytRadios(0)) & Chr(bytRadios(1)) & Chr(bytRadios(2)) & Chr(bytRadios(3)) & Chr(bytRadios(4)) & Chr(bytRadios(5)) & Chr(bytRadios(6)) & Chr(bytRadios(7)) & Chr(bytRadios(8)) & Chr(bytRadios(9)))
@@ -410,7 +410,7 @@ Partial Public Class Form_Main
                 End If
                 ' The error is shown once the scan reaches or passes the second-to-last byte without
                 ' finding an ID. FileOK then stays False, and callers check it.
-                If sum >= fWrite.Length - 1 Then
+                If sum >= fRead.Length - 1 Then
                     MessageBox.Show("檔案錯誤, 請重新選擇正確的檔案.")
                     Exit Sub
                 End If

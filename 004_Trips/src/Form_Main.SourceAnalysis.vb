@@ -13,7 +13,7 @@ Partial Public Class Form_Main
 #Region " Declare Va. "
 #End Region
 
-    Sub Analysis_Thread2(ByVal Files As String)
+    Sub Analysis_Thread2(ByVal FilePath As String)
         _CarID = ""
         Data_Date = Nothing
 
@@ -25,7 +25,7 @@ Partial Public Class Form_Main
 
         Try
         Try '各種車種
-            My.Settings.FileType = "JAS" & Decoder.Decode(Files)
+            My.Settings.FileType = "JAS" & Decoder.Decode(FilePath)
         Catch ex As Exception
             allDone.Reset()
             GoTo Unload_Library
@@ -170,23 +170,23 @@ Partial Public Class Form_Main
 
         Dim SqlCmd5 As String
         SqlCmd5 = "delete from Events_Table where Car_Engine = ? and trim(format(Start_DateTime,'yyyy-mm-dd hh:nn:ss')) Between ? and ?"
-        Dim Connect3 As New OleDbCommand(SqlCmd5, Connection)
-        Connect3.Parameters.AddWithValue("@Car_Engine", If(_CarEngine, ""))
-        Connect3.Parameters.AddWithValue("@Start_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 00:00:00")
-        Connect3.Parameters.AddWithValue("@End_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 23:59:59")
+        Dim Delete_Events_Command As New OleDbCommand(SqlCmd5, Connection)
+        Delete_Events_Command.Parameters.AddWithValue("@Car_Engine", If(_CarEngine, ""))
+        Delete_Events_Command.Parameters.AddWithValue("@Start_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 00:00:00")
+        Delete_Events_Command.Parameters.AddWithValue("@End_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 23:59:59")
         Try
-            Connect3.ExecuteNonQuery()
+            Delete_Events_Command.ExecuteNonQuery()
         Catch ex As Exception
 
         End Try
 
         SqlCmd5 = "delete from Trips_Table where Car_Engine = ? and trim(format(Start_DateTime,'yyyy-mm-dd hh:nn:ss')) Between ? and ?"
-        Dim Connect4 As New OleDbCommand(SqlCmd5, Connection)
-        Connect4.Parameters.AddWithValue("@Car_Engine", If(_CarEngine, ""))
-        Connect4.Parameters.AddWithValue("@Start_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 00:00:00")
-        Connect4.Parameters.AddWithValue("@End_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 23:59:59")
+        Dim Delete_Trips_Command As New OleDbCommand(SqlCmd5, Connection)
+        Delete_Trips_Command.Parameters.AddWithValue("@Car_Engine", If(_CarEngine, ""))
+        Delete_Trips_Command.Parameters.AddWithValue("@Start_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 00:00:00")
+        Delete_Trips_Command.Parameters.AddWithValue("@End_Time", Format(Decoder.Get_Date, "yyyy-MM-dd") & " 23:59:59")
         Try
-            Connect4.ExecuteNonQuery()
+            Delete_Trips_Command.ExecuteNonQuery()
         Catch ex As Exception
 
         End Try
@@ -222,9 +222,9 @@ Partial Public Class Form_Main
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("End_Lan").ToString) * 0.000001 & "',"
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("Abnormal_Count").ToString) & "',"
             SqlCmd5 = SqlCmd5 + "'" & DR("Over_Day").ToString & "')  "
-            Dim Connect2 As New OleDbCommand(SqlCmd5, Connection)
+            Dim Insert_Command As New OleDbCommand(SqlCmd5, Connection)
             Try
-                Connect2.ExecuteNonQuery()
+                Insert_Command.ExecuteNonQuery()
             Catch ex As Exception
 
             End Try
@@ -265,9 +265,9 @@ Partial Public Class Form_Main
             SqlCmd5 = SqlCmd5 + "'" & DR("End_DateTime").ToString & "' ,"
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("Event_Lon").ToString) * 0.000001 & "' ,"
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("Event_Lan").ToString) * 0.000001 & "' )"
-            Dim Connect2 As New OleDbCommand(SqlCmd5, Connection)
+            Dim Insert_Command As New OleDbCommand(SqlCmd5, Connection)
             Try
-                Connect2.ExecuteNonQuery()
+                Insert_Command.ExecuteNonQuery()
             Catch ex As Exception
             End Try
 
@@ -303,9 +303,9 @@ Partial Public Class Form_Main
             SqlCmd5 = SqlCmd5 + "'" & DR("End_DateTime").ToString & "' ,"
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("Event_Lon").ToString) * 0.000001 & "' ,"
             SqlCmd5 = SqlCmd5 + "'" & Val(DR("Event_Lan").ToString) * 0.000001 & "' )"
-            Dim Connect2 As New OleDbCommand(SqlCmd5, Connection)
+            Dim Insert_Command As New OleDbCommand(SqlCmd5, Connection)
             Try
-                Connect2.ExecuteNonQuery()
+                Insert_Command.ExecuteNonQuery()
             Catch ex As Exception
             End Try
 
@@ -316,8 +316,8 @@ Partial Public Class Form_Main
 
         Dim FileName As String = My.Settings.File_SavePath & "\" & Format(Decoder.Get_Date, "yyyyMMdd") & "_" & Trim(_CarID) & ".sor"
 
-        If Files <> FileName Then
-            My.Computer.FileSystem.CopyFile(Files, FileName, True)
+        If FilePath <> FileName Then
+            My.Computer.FileSystem.CopyFile(FilePath, FileName, True)
         End If
 
         Dim MyComm As OleDbCommand

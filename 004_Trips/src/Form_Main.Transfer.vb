@@ -183,18 +183,18 @@ Partial Public Class Form_Main
                                     ' Check_Value. An empty or "0" limit jumps into the Else
                                     ' branch and uses Check_Value. The same pattern applies to
                                     ' RPM_Limit for RPM1 and RPM2.
-                                    If dr(0)("Speed_Limit").ToString = "" Or dr(0)("Speed_Limit").ToString = "0" Then GoTo abc
+                                    If dr(0)("Speed_Limit").ToString = "" Or dr(0)("Speed_Limit").ToString = "0" Then GoTo Use_Speed_Check
                                     JAS_Analysis.Set_Config("Speed", Val(dr(0)("Speed_Limit").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 Else
-abc:                                    JAS_Analysis.Set_Config("Speed", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
+Use_Speed_Check:                                    JAS_Analysis.Set_Config("Speed", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 End If
                             Case "RPM1"
                                 Dim dr() As DataRow = Trips_Module.Car_DT.Select("Car_ID = '" & _CarID & "'")
                                 If dr.Length > 0 Then
-                                    If dr(0)("RPM_Limit").ToString = "" Or dr(0)("RPM_Limit").ToString = "0" Then GoTo abc1
+                                    If dr(0)("RPM_Limit").ToString = "" Or dr(0)("RPM_Limit").ToString = "0" Then GoTo Use_RPM1_Check
                                     JAS_Analysis.Set_Config("RPM1", Val(dr(0)("RPM_Limit").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 Else
-abc1:                                   JAS_Analysis.Set_Config("RPM1", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
+Use_RPM1_Check:                                   JAS_Analysis.Set_Config("RPM1", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 End If
                             Case "Acc"
                                 JAS_Analysis.Set_Config("Acc", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
@@ -205,10 +205,10 @@ abc1:                                   JAS_Analysis.Set_Config("RPM1", Val(r("C
                             Case "RPM2"
                                 Dim dr() As DataRow = Trips_Module.Car_DT.Select("Car_ID = '" & _CarID & "'")
                                 If dr.Length > 0 Then
-                                    If dr(0)("RPM_Limit").ToString = "" Or dr(0)("RPM_Limit").ToString = "0" Then GoTo abc2
+                                    If dr(0)("RPM_Limit").ToString = "" Or dr(0)("RPM_Limit").ToString = "0" Then GoTo Use_RPM2_Check
                                     JAS_Analysis.Set_Config("RPM2", Val(dr(0)("RPM_Limit").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 Else
-abc2:                                   JAS_Analysis.Set_Config("RPM2", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
+Use_RPM2_Check:                                   JAS_Analysis.Set_Config("RPM2", Val(r("Check_Value").ToString), Val(r("Endure_Time").ToString), Val(r("Interval").ToString))
                                 End If
                             Case "RPM2_Speed"
                                 ' RPM2_Speed passes only a check value. Its endure time and
@@ -425,14 +425,14 @@ abc2:                                   JAS_Analysis.Set_Config("RPM2", Val(r("C
                 ' receives no tables.
                 BeginInvoke(New Del_Show_Data(AddressOf Show_Data), JAS_Analysis.Event1_Table, JAS_Analysis.Trips_Table, 0)
                 '----檔案搬移
-                Dim str As String = My.Settings.File_SavePath & "\" & Format(Data.Get_Date, "yyyyMMdd") & "_" & Trim(_CarID) & ".jas"
+                Dim Archive_Path As String = My.Settings.File_SavePath & "\" & Format(Data.Get_Date, "yyyyMMdd") & "_" & Trim(_CarID) & ".jas"
                 ' When the file already sits at its archive path, the copy is skipped, because
                 ' copying a file onto itself would fail.
-                If File = str Then GoTo D4
+                If File = Archive_Path Then GoTo Remove_Source
                 ' The copy overwrites any earlier archive for the same car and date.
-                My.Computer.FileSystem.CopyFile(File, str, True)
+                My.Computer.FileSystem.CopyFile(File, Archive_Path, True)
 ' The source is deleted only when Save_File is False.
-D4:                 If My.Settings.Save_File = False Then My.Computer.FileSystem.DeleteFile(File)
+Remove_Source:                 If My.Settings.Save_File = False Then My.Computer.FileSystem.DeleteFile(File)
 
                 Dim file_trans_sql As String = "Insert Into File_Trans values (?,?,?,?)"
                 file_trans_command = New OleDbCommand(file_trans_sql, Trips_Module.Connection)

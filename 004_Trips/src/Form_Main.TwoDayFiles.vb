@@ -89,7 +89,7 @@ Partial Public Class Form_Main
                                 Me.Dates1 = "20" & year & "-" & month & "-" & day
                                 ' The plate is bytes 0 to 9 taken as characters, with surrounding
                                 ' spaces trimmed.
-                                CarID1 = Trim(CStr(Chr(D_b(0))) & CStr(Chr(D_b(1))) & CStr(Chr(D_b(2))) & CStr(Chr(D_b(3))) & CStr(Chr(D_b(4))) & CStr(Chr(D_b(5))) & CStr(Chr(D_b(6))) & CStr(Chr(D_b(7))) & CStr(Chr(D_b(8))) & CStr(Chr(D_b(9))))
+                                CarID1 = Trim(Chr(D_b(0)) & Chr(D_b(1)) & Chr(D_b(2)) & Chr(D_b(3)) & Chr(D_b(4)) & Chr(D_b(5)) & Chr(D_b(6)) & Chr(D_b(7)) & Chr(D_b(8)) & Chr(D_b(9)))
 
                                 If CarID1 <> "" AndAlso CarID1 <> "------" Then
                                     File1OK = True
@@ -97,7 +97,7 @@ Partial Public Class Form_Main
                                 End If
                             Else
                                 Me.Dates2 = "20" & year & "-" & month & "-" & day
-                                CarID2 = Trim(CStr(Chr(D_b(0))) & CStr(Chr(D_b(1))) & CStr(Chr(D_b(2))) & CStr(Chr(D_b(3))) & CStr(Chr(D_b(4))) & CStr(Chr(D_b(5))) & CStr(Chr(D_b(6))) & CStr(Chr(D_b(7))) & CStr(Chr(D_b(8))) & CStr(Chr(D_b(9))))
+                                CarID2 = Trim(Chr(D_b(0)) & Chr(D_b(1)) & Chr(D_b(2)) & Chr(D_b(3)) & Chr(D_b(4)) & Chr(D_b(5)) & Chr(D_b(6)) & Chr(D_b(7)) & Chr(D_b(8)) & Chr(D_b(9)))
 
                                 If CarID2 <> "" AndAlso CarID2 <> "------" Then
                                     File2OK = True
@@ -125,7 +125,7 @@ Partial Public Class Form_Main
                                     ' The first plate field is bytes 8 to 17 and stops at the
                                     ' first zero byte.
                                     If D_b(8 + i) = 0 Then Exit For
-                                    TCarID1 += CStr(Chr(D_b(8 + i)))
+                                    TCarID1 &= Chr(D_b(8 + i))
                                 Next
 
                                 Dim TCarID2 As String = ""
@@ -133,7 +133,7 @@ Partial Public Class Form_Main
                                     ' The second field, bytes 19 to 38, is used only when the
                                     ' first is empty or "------".
                                     If D_b(19 + i) = 0 Then Exit For
-                                    TCarID2 += CStr(Chr(D_b(19 + i)))
+                                    TCarID2 &= Chr(D_b(19 + i))
                                 Next
                                 If TCarID1 <> "" AndAlso TCarID1 <> "------" Then CarID1 = TCarID1 : File1OK = True : Exit Sub
                                 If TCarID2 <> "" AndAlso TCarID2 <> "------" Then CarID1 = TCarID2 : File1OK = True : Exit Sub
@@ -145,13 +145,13 @@ Partial Public Class Form_Main
                                 Dim TCarID1 As String = ""
                                 For i As Integer = 0 To 9
                                     If D_b(8 + i) = 0 Then Exit For
-                                    TCarID1 += CStr(Chr(D_b(8 + i)))
+                                    TCarID1 &= Chr(D_b(8 + i))
                                 Next
 
                                 Dim TCarID2 As String = ""
                                 For i As Integer = 0 To 19
                                     If D_b(19 + i) = 0 Then Exit For
-                                    TCarID2 += CStr(Chr(D_b(19 + i)))
+                                    TCarID2 &= Chr(D_b(19 + i))
                                 Next
                                 If TCarID1 <> "" AndAlso TCarID1 <> "------" Then CarID2 = TCarID1 : File2OK = True : Exit Sub
                                 If TCarID2 <> "" AndAlso TCarID2 <> "------" Then CarID2 = TCarID2 : File2OK = True : Exit Sub

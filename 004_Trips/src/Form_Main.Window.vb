@@ -238,32 +238,32 @@ Partial Public Class Form_Main
     'Driving Action
     Private Sub DrivingAction_ToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DrivingAction_ToolStrip.Click
         ' Opens a new window on every click; no instance is kept.
-        Dim Curve As New Driving_Action
-        Curve.Show()
+        Dim ActionForm As New Driving_Action
+        ActionForm.Show()
     End Sub
 
     'DetailReport
     Private Sub DetailReport_ToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DetailReport_ToolStrip.Click
-        Dim Curve As New Detail_Report
-        Curve.Show()
+        Dim ReportForm As New Detail_Report
+        ReportForm.Show()
     End Sub
 
     'DetailAbnormal
     Private Sub DetailAbnormal_ToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DetailAbnormal_ToolStrip.Click
-        Dim Curve As New Detail_Abnormal
-        Curve.Show()
+        Dim AbnormalForm As New Detail_Abnormal
+        AbnormalForm.Show()
     End Sub
 
     'TotalReport
     Private Sub TotalReport_ToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TotalReport_ToolStrip.Click
-        Dim Curve As New Total_Report
-        Curve.Show()
+        Dim ReportForm As New Total_Report
+        ReportForm.Show()
     End Sub
 
     'TotalAbnormal
     Private Sub TotalAbnormal_ToolStrip_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TotalAbnormal_ToolStrip.Click
-        Dim Curve As New Total_Abnormal
-        Curve.Show()
+        Dim AbnormalForm As New Total_Abnormal
+        AbnormalForm.Show()
     End Sub
 
     'Setting mapping
@@ -442,10 +442,9 @@ Partial Public Class Form_Main
                 Catch ex As Exception
                 End Try
 
-                Dim lvItm As ListViewItem = Nothing
                 ' The image key is the file name, so each item finds the icon added above under
                 ' the same key.
-                lvItm = New ListViewItem(fileStruct.Name, fileStruct.Name)
+                Dim lvItm As New ListViewItem(fileStruct.Name, fileStruct.Name)
                 Dim strType As String = fileStruct.Extension.ToString.ToLower()
 
                 Dim item As ColumnHeader
@@ -460,7 +459,7 @@ Partial Public Class Form_Main
                             If size < 1024 Then
                                 lvItm.SubItems.Add(size.ToString("0.00") & " KB")
                             Else
-                                lvItm.SubItems.Add(Convert.ToDouble(size / 1024).ToString("0.00") & " MB")
+                                lvItm.SubItems.Add((size / 1024).ToString("0.00") & " MB")
                             End If
                             ' Keeps the KB figure as a number next to the display text.
                             lvItm.SubItems(1).Tag = size
@@ -597,9 +596,8 @@ Partial Public Class Form_Main
         If Chk_All.Checked Then
             Dim ShowCount As Integer = My.Settings.DataAnalysisCount
             ' DataAnalysisCount is compared with the number of subfolders. When it is at least
-            ' that number, the array sized by ReDim is replaced by every file in the open folder.
+            ' that number, every file in the open folder is taken.
             If ShowCount >= System.IO.Directory.GetDirectories(My.Settings.File_OpenPath).Length Then
-                ReDim List_Files(System.IO.Directory.GetDirectories(My.Settings.File_OpenPath).Length - 1)
                 List_Files = System.IO.Directory.GetFiles(My.Settings.File_OpenPath)
             Else
                 ' Takes the first ShowCount selected items, so at least that many must be selected

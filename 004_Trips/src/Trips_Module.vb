@@ -236,15 +236,15 @@ Module Trips_Module
 
             ' This lists drivers at this station who do not manage any car seen so far. Their
             ' Car_ID is empty.
-            For Each Row_Car As DataRow In New_Driver_DT.Rows
-                If Row_Car.Item("Station_ID").ToString = Row_Station.Item("Station_ID").ToString Then
+            For Each Row_Driver As DataRow In New_Driver_DT.Rows
+                If Row_Driver.Item("Station_ID").ToString = Row_Station.Item("Station_ID").ToString Then
                     Dim Row As DataRow = Map_DT.NewRow()
                     Row.Item("Station_Name") = Row_Station.Item("Station_Name").ToString
                     Row.Item("Car_ID") = ""
                     ' DataRow column lookup is case-insensitive when no exact-case column exists,
                     ' so "driver_name" and "manager" resolve to the same columns as their
                     ' capitalised forms.
-                    Row.Item("driver_name") = Row_Car.Item("driver_name").ToString
+                    Row.Item("driver_name") = Row_Driver.Item("driver_name").ToString
                     Map_DT.Rows.Add(Row)
                 End If
             Next
