@@ -35,7 +35,7 @@ Public Class Draw_Curve1
     Dim Show_Scale As Boolean = False
     Dim DV As DataView
     Dim Zoom_Value As Short = 0
-    Dim A
+    Dim Decoder_Object
     Dim Top_Offset As Integer = 20
 
     Dim Title As String = ""
@@ -236,7 +236,7 @@ Public Class Draw_Curve1
 
         Dim MyLoader2 As New LocalLoader
         MyLoader2.LoadAssembly(My.Application.Info.DirectoryPath & "\BrisaRel.dll")
-        A = MyLoader2.CreateInstance()
+        Decoder_Object = MyLoader2.CreateInstance()
         MyLoader2.Version()
 
         Dim TS As New Curve_Time_Select
@@ -283,20 +283,20 @@ Public Class Draw_Curve1
         ' On a decode failure HaveData is left as it was and the previously loaded data stays on
         ' screen.
         Try
-            FormatType = A.Decode(File)
+            FormatType = Decoder_Object.Decode(File)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
-            A.Dispose()
-            A = Nothing
+            Decoder_Object.Dispose()
+            Decoder_Object = Nothing
             MyLoader2.Unload()
             MyLoader2 = Nothing
             Exit Sub
         End Try
 
-        Check_Driver(A.Get_Driver.Copy)
-        FileDate = A.Get_Date
-        FileCarEngine = A.Get_CarEngine
-        FileRPM = A.Check_RPM
+        Check_Driver(Decoder_Object.Get_Driver.Copy)
+        FileDate = Decoder_Object.Get_Date
+        FileCarEngine = Decoder_Object.Get_CarEngine
+        FileRPM = Decoder_Object.Check_RPM
 
         Dim CR() As DataRow = Car_DT.Select("Car_Engine = '" & FileCarEngine & "'")
 
@@ -318,11 +318,11 @@ Public Class Draw_Curve1
         End If
 
         Change_Titles()
-        Datas = A.Get_Data.Clone
+        Datas = Decoder_Object.Get_Data.Clone
         Set_Driver_Map()
 
-        A.Dispose()
-        A = Nothing
+        Decoder_Object.Dispose()
+        Decoder_Object = Nothing
         MyLoader2.Unload()
         MyLoader2 = Nothing
         HaveData = True
@@ -545,7 +545,7 @@ Next_Driver:
     End Sub
 
     Public Sub Draw_Base_Layer1()
-        Dim Event_StableDT() As DataRow
+        Dim Car_Rows() As DataRow
         Dim Event_Name As String
 
         If Base_Layer1 IsNot Nothing Then Base_Layer1.Dispose()
@@ -589,7 +589,7 @@ Next_Driver:
 
         ' The plot height is cut into 30 ticks. Every second tick gets a speed label of
         ' Speed_Limit - 5 * I, so with 150 the labels run from 140 down to 0.
-        Dim Y_Spcae As Double = (Curve_Box.Bottom - 41 - Top_Offset - 44) / 30
+        Dim Y_Space As Double = (Curve_Box.Bottom - 41 - Top_Offset - 44) / 30
         Dim Font_Normal As New Font("Microsoft JhengHei", 10, FontStyle.Regular)
         Dim Font_Scale As New Font("Microsoft JhengHei", 6, FontStyle.Regular)
 
@@ -597,61 +597,61 @@ Next_Driver:
         SF.Alignment = StringAlignment.Center
 
         For I As Integer = 1 To 30
-            G.DrawLine(Pen_Box, 30, 20 + CLng(Y_Spcae * I) \ 1 + Top_Offset, 27, 20 + Top_Offset + CLng(Y_Spcae * I) \ 1)
-            If I Mod 2 = 0 Then G.DrawString(Speed_Limit - 10 * I / 2, Font_Normal, Brushes.Red, 13, 12 + Top_Offset + CLng(Y_Spcae * I) \ 1, SF)
+            G.DrawLine(Pen_Box, 30, 20 + CLng(Y_Space * I) \ 1 + Top_Offset, 27, 20 + Top_Offset + CLng(Y_Space * I) \ 1)
+            If I Mod 2 = 0 Then G.DrawString(Speed_Limit - 10 * I / 2, Font_Normal, Brushes.Red, 13, 12 + Top_Offset + CLng(Y_Space * I) \ 1, SF)
         Next
 
         For I As Integer = 1 To 30
-            G.DrawLine(Pen_Box, Curve_Box.Right - 30, 20 + Top_Offset + CLng(Y_Spcae * I) \ 1, Curve_Box.Right - 27, 20 + Top_Offset + CLng(Y_Spcae * I) \ 1)
+            G.DrawLine(Pen_Box, Curve_Box.Right - 30, 20 + Top_Offset + CLng(Y_Space * I) \ 1, Curve_Box.Right - 27, 20 + Top_Offset + CLng(Y_Space * I) \ 1)
 
             If I Mod 2 = 0 Then
                 ' RPM labels appear only on the lower half. I = 16 gives (15000 - 8000) \ 1000 =
                 ' 7K.
-                If I > 15 Then G.DrawString((15000 - 1000 * I / 2) \ 1000 & "K", Font_Normal, Brushes.DeepSkyBlue, Curve_Box.Right - 15, 12 + Top_Offset + CLng(Y_Spcae * I) \ 1, SF)
-                G.DrawLine(Pen_Line, 30, 20 + Top_Offset + CLng(Y_Spcae * I) \ 1, Curve_Box.Right - 30, 20 + Top_Offset + CLng(Y_Spcae * I) \ 1)
+                If I > 15 Then G.DrawString((RPM_Limit - 1000 * I / 2) \ 1000 & "K", Font_Normal, Brushes.DeepSkyBlue, Curve_Box.Right - 15, 12 + Top_Offset + CLng(Y_Space * I) \ 1, SF)
+                G.DrawLine(Pen_Line, 30, 20 + Top_Offset + CLng(Y_Space * I) \ 1, Curve_Box.Right - 30, 20 + Top_Offset + CLng(Y_Space * I) \ 1)
             End If
         Next
 
         G.DrawString("Km/hr", Font_Normal, Brushes.Black, 20, Top_Offset, SF)
         G.DrawString("RPM", Font_Normal, Brushes.Black, Curve_Box.Right - 15, Top_Offset, SF)
 
-        Dim L As Integer = 0
-        Dim D As Integer = 0
+        Dim Speed_Event As Integer = 0
+        Dim RPM_Event As Integer = 0
 
         For Each R As DataRow In Event_Value_DT.Rows
             If CDbl(R("Enable").ToString) = 1 Then
                 Event_Name = R("Event_Name").ToString
                 If Event_Name = "Speed" Then
-                    L = Val(R("Check_Value").ToString)
+                    Speed_Event = Val(R("Check_Value").ToString)
                 ElseIf Event_Name = "RPM1" Then
-                    D = Val(R("Check_Value").ToString)
+                    RPM_Event = Val(R("Check_Value").ToString)
                 End If
             End If
         Next
 
         ' A nonempty, nonzero per-car limit in Car_DT overrides the enabled event value.
-        Event_StableDT = Car_DT.Select("Car_ID = '" & FileCarID & "'")
-        If Event_StableDT.Length > 0 Then
-            If Event_StableDT(0)("Speed_Limit").ToString = "" OrElse Event_StableDT(0)("Speed_Limit").ToString = "0" Then
+        Car_Rows = Car_DT.Select("Car_ID = '" & FileCarID & "'")
+        If Car_Rows.Length > 0 Then
+            If Car_Rows(0)("Speed_Limit").ToString = "" OrElse Car_Rows(0)("Speed_Limit").ToString = "0" Then
             Else
-                L = Val(Event_StableDT(0)("Speed_Limit").ToString)
+                Speed_Event = Val(Car_Rows(0)("Speed_Limit").ToString)
             End If
 
-            If Event_StableDT(0)("RPM_Limit").ToString = "" OrElse Event_StableDT(0)("RPM_Limit").ToString = "0" Then
+            If Car_Rows(0)("RPM_Limit").ToString = "" OrElse Car_Rows(0)("RPM_Limit").ToString = "0" Then
             Else
-                D = Val(Event_StableDT(0)("RPM_Limit").ToString)
+                RPM_Event = Val(Car_Rows(0)("RPM_Limit").ToString)
             End If
         End If
 
-        If L > 0 Then
-            ' The tick offset from the top is 30 - L * 30 / Speed_Limit. L = 90 with 150 gives 12
-            ' ticks down.
-            Dim K As Integer = Y_Spcae * (30 - ((L * 30) / Speed_Limit))
+        If Speed_Event > 0 Then
+            ' The tick offset from the top is 30 - Speed_Event * 30 / Speed_Limit. Speed_Event = 90
+            ' with 150 gives 12 ticks down.
+            Dim K As Integer = Y_Space * (30 - ((Speed_Event * 30) / Speed_Limit))
             Dim P As New Pen(Color.Red, 2)
             G.DrawLine(P, 30, 20 + Top_Offset + K, Curve_Box.Right - 30, 20 + Top_Offset + K)
         End If
-        If D > 0 Then
-            Dim K As Integer = Y_Spcae * (30 - (D * 30) / RPM_Limit)
+        If RPM_Event > 0 Then
+            Dim K As Integer = Y_Space * (30 - (RPM_Event * 30) / RPM_Limit)
             Dim P As New Pen(Color.DeepSkyBlue, 2)
             P.DashStyle = Drawing2D.DashStyle.Custom
             P.DashPattern = New Single() {5, 5}
@@ -745,16 +745,16 @@ Next_Driver:
         G = Graphics.FromImage(Base_Layer2)
 
 
-        Dim Pen_GoldenRod As New Pen(Color.Red)
-        Pen_GoldenRod.Width = 2
+        Dim Pen_Red As New Pen(Color.Red)
+        Pen_Red.Width = 2
 
         Dim P1 As Integer = Curve2Point.X
         Dim P2 As Integer = Curve2Point.Y
 
-        G.DrawLine(Pen_GoldenRod, P1, 0, P2, 0)
-        G.DrawLine(Pen_GoldenRod, P1, Curve_Box2.Height, P2, Curve_Box2.Height)
-        G.DrawLine(Pen_GoldenRod, P1, 0, P1, Curve_Box2.Height)
-        G.DrawLine(Pen_GoldenRod, P2, 0, P2, Curve_Box2.Height)
+        G.DrawLine(Pen_Red, P1, 0, P2, 0)
+        G.DrawLine(Pen_Red, P1, Curve_Box2.Height, P2, Curve_Box2.Height)
+        G.DrawLine(Pen_Red, P1, 0, P1, Curve_Box2.Height)
+        G.DrawLine(Pen_Red, P2, 0, P2, Curve_Box2.Height)
         G.Dispose()
     End Sub
 
@@ -894,8 +894,7 @@ Next_Driver:
 
         '################ 有這一段 , 如要秒級 , 就會省略轉換時的資料正確性 
 
-        Dim XT As Double = 86400 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-        XT = Get_Span_Tick() / (Curve_Box.Right - 60)
+        Dim XT As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
         ' Cursor x to second of the day. With a 3600 s span and 890 px, XT is about 4.045 s per
         ' pixel, so x = 475 gives Value + 1800.
         Current_Second = (HScrollBar1.Value) + (e.X - 30) * XT
@@ -1048,8 +1047,7 @@ Next_Driver:
     Private Sub Curve_Box_MouseDown(sender As Object, e As MouseEventArgs) Handles Curve_Box.MouseDown
 
         If e.Button = MouseButtons.Left Then
-            Dim XT As Double = 86400 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-            XT = Get_Span_Tick() / (Curve_Box.Right - 60)
+            Dim XT As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
             Scale_SP = (HScrollBar1.Value) + (e.X - 30) * XT
         End If
     End Sub
@@ -1058,8 +1056,7 @@ Next_Driver:
         If Data Is Nothing OrElse Data.Count = 0 Then Exit Sub
         If e.Y < 0 OrElse e.Y > Curve_Box.Bottom Then Exit Sub
 
-        Dim XT As Double = 86400 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-        XT = Get_Span_Tick() / (Curve_Box.Right - 60)
+        Dim XT As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
         ' This halved second is used only to check that Data has an entry. Draw_Line recomputes
         ' the cursor second without halving.
         Current_Second = ((HScrollBar1.Value) + (e.X - 30) * XT) \ 2
@@ -1459,11 +1456,10 @@ Next_Driver:
     ''' The button text names the action the next click will perform.
     ''' </summary>
     Private Sub Show_Speed_Click(sender As Object, e As EventArgs) Handles Show_Speed.Click
-        Dim OPTTrue As Boolean = True
         Select Case Draw_Speed
             Case False
                 Show_Speed.Text = "隱藏時速曲線"
-            Case OPTTrue
+            Case True
                 Show_Speed.Text = "呈現時速曲線"
         End Select
         Draw_Speed = Not Draw_Speed
@@ -1472,11 +1468,10 @@ Next_Driver:
     End Sub
 
     Private Sub Show_RPM_Click(sender As Object, e As EventArgs) Handles Show_RPM.Click
-        Dim OPTTrue As Boolean = True
         Select Case Draw_RPM
             Case False
                 Show_RPM.Text = "隱藏轉速曲線"
-            Case OPTTrue
+            Case True
                 Show_RPM.Text = "呈現轉速曲線"
         End Select
         Draw_RPM = Not Draw_RPM

@@ -45,10 +45,10 @@ Public Class Draw_Curve2
     Dim Zoom_Value As Int16 = 0
 
     ''' <summary>
-    ''' A is late-bound, so its members are resolved at run time against whatever object the decoder
-    ''' loader returns.
+    ''' Decoder_Object is late-bound, so its members are resolved at run time against whatever object
+    ''' the decoder loader returns.
     ''' </summary>
-    Dim A
+    Dim Decoder_Object
     Dim Top_Offset As Int32 = 20
 
     Dim Title As String = ""
@@ -249,7 +249,7 @@ Public Class Draw_Curve2
 
         Dim Loader As New LocalLoader
         Loader.LoadAssembly(My.Application.Info.DirectoryPath & "\BrisaRel.dll")
-        A = Loader.CreateInstance()
+        Decoder_Object = Loader.CreateInstance()
         Loader.Version()
 
         Dim Curve_Time_Select As New Curve_Time_Select
@@ -298,19 +298,19 @@ Public Class Draw_Curve2
         End If
 
         Try
-            FormatType = A.Decode(File1Path)
+            FormatType = Decoder_Object.Decode(File1Path)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
-            A.Dispose()
-            A = Nothing
+            Decoder_Object.Dispose()
+            Decoder_Object = Nothing
             Loader.Unload()
             Loader = Nothing
             Exit Sub
         End Try
 
-        FileDate = A.Get_Date
-        FileCarEngine = A.Get_CarEngine
-        FileRPM = A.Check_RPM()
+        FileDate = Decoder_Object.Get_Date
+        FileCarEngine = Decoder_Object.Get_CarEngine
+        FileRPM = Decoder_Object.Check_RPM()
 
         ' Station and line come from the first car whose Car_Engine matches the file. A CarID
         ' passed in overrides the looked-up Car_ID, and "NoName" is used when no car matches.
@@ -335,15 +335,15 @@ Public Class Draw_Curve2
 
         ' The first file's drivers and records are copied here, before the same decoder instance
         ' decodes File2Path.
-        Dim Driver As DataTable = A.Get_Driver.Copy
-        Datas1 = A.Get_Data.Clone
+        Dim Driver As DataTable = Decoder_Object.Get_Driver.Copy
+        Datas1 = Decoder_Object.Get_Data.Clone
 
         Try
-            FormatType = A.Decode(File2Path)
+            FormatType = Decoder_Object.Decode(File2Path)
         Catch ex As Exception
             MessageBox.Show("檔案無法判讀, 請通知人員處理.")
-            A.Dispose()
-            A = Nothing
+            Decoder_Object.Dispose()
+            Decoder_Object = Nothing
             Loader.Unload()
             Loader = Nothing
             Exit Sub
@@ -381,8 +381,8 @@ Public Class Draw_Curve2
         Dim Point_Trip_Sum_Speed As Integer = Datas1(86399).Trip_Sum_Speed
         Dim Point_Total_Sum_Speed As Integer = Datas1(86399).Total_Sum_Speed
 
-        Dim Driver2 As DataTable = A.Get_Driver.Copy
-        Datas2 = A.Get_Data.Clone
+        Dim Driver2 As DataTable = Decoder_Object.Get_Driver.Copy
+        Datas2 = Decoder_Object.Get_Data.Clone
 
         ' Datas and Datas1 are the same ArrayList, so appending the second day here makes both
         ' hold 172800 records. The index is the number of seconds since midnight of the first day,
@@ -455,8 +455,8 @@ Public Class Draw_Curve2
         Check_Driver(Driver)
         Set_Driver_Map()
 
-        A.Dispose()
-        A = Nothing
+        Decoder_Object.Dispose()
+        Decoder_Object = Nothing
         Loader.Unload()
         Loader = Nothing
         HaveData = True
@@ -468,8 +468,8 @@ Public Class Draw_Curve2
         ' The loop expects Datas to hold 172800 entries. Records of other drivers are replaced by
         ' blanked copies rather than removed, so each index still equals its second and the curves
         ' show zero there.
-        For A As Integer = 0 To 172799
-            Dim X As BrisaRel.Decoder.Item = Datas(A)
+        For i As Integer = 0 To 172799
+            Dim X As BrisaRel.Decoder.Item = Datas(i)
             If DriverNumber = "All" Then
 
             Else
@@ -699,7 +699,7 @@ Public Class Draw_Curve2
                 ' RPM labels appear only on the lower half. S = 16 gives (15000 - 8000) \ 1000 =
                 ' 7, shown as "7K"; S = 30 gives "0K". Every other tick also gets a dashed grid
                 ' line.
-                If S > 15 Then G.DrawString((15000 - (1000 * S / 2)) \ 1000 & "K", Font10, Brushes.DeepSkyBlue, Curve_Box.Right - 15, 12 + Top_Offset + Span * S \ 1, SF)
+                If S > 15 Then G.DrawString((RPM_Limit - (1000 * S / 2)) \ 1000 & "K", Font10, Brushes.DeepSkyBlue, Curve_Box.Right - 15, 12 + Top_Offset + Span * S \ 1, SF)
                 G.DrawLine(GP2, 30, 20 + Top_Offset + Span * S \ 1, Curve_Box.Right - 30, 20 + Top_Offset + Span * S \ 1)
             End If
 
@@ -922,8 +922,7 @@ Public Class Draw_Curve2
 
         If e.Y < 0 OrElse e.Y > Curve_Box.Bottom Then Exit Sub
 
-        Dim PMS As Double = 172800 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-        PMS = Get_Span_Tick() / (Curve_Box.Right - 60)
+        Dim PMS As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
         ' Seconds per pixel equals span / plot width, the same mapping MouseDown uses. Data is
         ' indexed by that second.
         Current_Second = HScrollBar1.Value + (e.X - 30) * PMS
@@ -1025,8 +1024,7 @@ Public Class Draw_Curve2
 
     Private Sub Curve_Box_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Curve_Box.MouseDown
         If e.Button = MouseButtons.Left Then
-            Dim PMS As Double = 172800 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-            PMS = Get_Span_Tick() / (Curve_Box.Right - 60)
+            Dim PMS As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
             Scale_SP = HScrollBar1.Value + (e.X - 30) * PMS
         End If
     End Sub
@@ -1037,8 +1035,7 @@ Public Class Draw_Curve2
 
         If e.Y < 0 OrElse e.Y > Curve_Box.Bottom Then Exit Sub
 
-        Dim PMS As Double = 172800 / (Zoom_Value + 1) / (Curve_Box.Right - 60)
-        PMS = Get_Span_Tick() / (Curve_Box.Right - 60)
+        Dim PMS As Double = Get_Span_Tick() / (Curve_Box.Right - 60)
         Current_Second = (HScrollBar1.Value + (e.X - 30) * PMS) \ 2
         If Current_Second >= 172800 OrElse Current_Second < 0 Then Exit Sub
         Current_Time = TimeSpan.FromSeconds(Current_Second).ToString
@@ -1284,30 +1281,30 @@ Public Class Draw_Curve2
         ' a midnight record, with or without the ".0".
         Dim TS As String = Replace(Datas(0).Date_Time.ToString, " 00:00:00.0", "")
         TS = Replace(TS, " 00:00:00", "")
-        Dim s_time1 As Date
+        Dim Pick_Start As Date
 
         ' Chb_Start and Chb_End move the chosen time onto the second day.
-        s_time1 = TS & " " & Format(DTP_StartTime.Value, "HH:mm:ss")
-        If Chb_Start.Checked Then s_time1 = s_time1.AddDays(1)
+        Pick_Start = TS & " " & Format(DTP_StartTime.Value, "HH:mm:ss")
+        If Chb_Start.Checked Then Pick_Start = Pick_Start.AddDays(1)
 
-        Dim s_time As Date
-        s_time = TS & " " & Format(DTP_EndTime.Value, "HH:mm:ss")
-        If Chb_End.Checked Then s_time = s_time.AddDays(1)
+        Dim Pick_End As Date
+        Pick_End = TS & " " & Format(DTP_EndTime.Value, "HH:mm:ss")
+        If Chb_End.Checked Then Pick_End = Pick_End.AddDays(1)
 
-        If s_time1 = s_time Then
+        If Pick_Start = Pick_End Then
             MessageBox.Show("請將查詢時間錯開")
             Exit Sub
         End If
 
-        Dim Dates1 As Date
-        Dim Dates2 As Date
-        ' The two times may be picked in either order; Dates2 always holds the earlier one.
-        If s_time1 > s_time Then '比較時間大小
-            Dates2 = s_time
-            Dates1 = s_time1
+        Dim To_Time As Date
+        Dim From_Time As Date
+        ' The two times may be picked in either order; From_Time always holds the earlier one.
+        If Pick_Start > Pick_End Then '比較時間大小
+            From_Time = Pick_End
+            To_Time = Pick_Start
         Else
-            Dates2 = s_time1
-            Dates1 = s_time
+            From_Time = Pick_Start
+            To_Time = Pick_End
         End If
         Dim Dist1 As Integer = -1
         Dim Dist2 As Integer = -1
@@ -1316,17 +1313,17 @@ Public Class Draw_Curve2
         ' Date_Time in Data. The distance is read from Data, so a second blanked by the filter
         ' reads 0. Both the ".0" and plain time formats are tried.
         For I As Integer = 0 To Data.Count - 1
-            If Datas(I).Date_Time.ToString = Format(Dates2, "yyyy-MM-dd HH:mm:ss.0") Then
+            If Datas(I).Date_Time.ToString = Format(From_Time, "yyyy-MM-dd HH:mm:ss.0") Then
                 Dist1 = Data(I).Total_Sum_Speed
             End If
-            If Datas(I).Date_Time.ToString = Format(Dates1, "yyyy-MM-dd HH:mm:ss.0") Then
+            If Datas(I).Date_Time.ToString = Format(To_Time, "yyyy-MM-dd HH:mm:ss.0") Then
                 Dist2 = Data(I).Total_Sum_Speed
             End If
 
-            If Datas(I).Date_Time.ToString = Format(Dates2, "yyyy-MM-dd HH:mm:ss") Then
+            If Datas(I).Date_Time.ToString = Format(From_Time, "yyyy-MM-dd HH:mm:ss") Then
                 Dist1 = Data(I).Total_Sum_Speed
             End If
-            If Datas(I).Date_Time.ToString = Format(Dates1, "yyyy-MM-dd HH:mm:ss") Then
+            If Datas(I).Date_Time.ToString = Format(To_Time, "yyyy-MM-dd HH:mm:ss") Then
                 Dist2 = Data(I).Total_Sum_Speed
             End If
 

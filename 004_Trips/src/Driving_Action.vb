@@ -95,7 +95,6 @@ Public Class Driving_Action
    End Sub
 
    Private Sub Btn_Report_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Btn_Report.Click
-      Target_ID = ""
       Target_ID = Target_ListBox.Text
 
       If Target_ID = "" Then
@@ -126,10 +125,10 @@ Public Class Driving_Action
       ' The decoder runs only when the file differs from the one already loaded. Otherwise the
       ' cached Data is reused for a new time range.
       If SavePath <> Path Then
-         Dim BrisaRel As New Trips_Module.LocalLoader()
-         BrisaRel.LoadAssembly(My.Application.Info.DirectoryPath + "\BrisaRel.dll")
-         Dim Decoder_Object As Object = BrisaRel.CreateInstance()
-         Dim BrisaRel_Version As String = BrisaRel.Version()
+         Dim Loader As New Trips_Module.LocalLoader()
+         Loader.LoadAssembly(My.Application.Info.DirectoryPath + "\BrisaRel.dll")
+         Dim Decoder_Object As Object = Loader.CreateInstance()
+         Loader.Version()
          FormatType = Decoder_Object.Decode(Path)
          Data = Decoder_Object.Get_Data.Clone
          SavePath = Path
@@ -210,12 +209,12 @@ Public Class Driving_Action
 
       Next
 
-      Dim Braking_Sec As Double = 0
+      Dim Braking_Distance As Double = 0
       Dim Braking_Row As Integer = 0
       Dim Braking_Flag As Boolean = False
       Dim Speed As Double
       Dim D7 As String
-      Dim Speed_Sec As Long = 0
+      Dim Braking_Seconds As Long = 0
       With DataGridView1
          ' Walks the rows from last to first. A run opens at a row with D7 ON and speed 0, keeps
          ' adding each earlier row while D7 stays ON, and closes at the first earlier row with D7
@@ -231,18 +230,18 @@ Public Class Driving_Action
             If Braking_Flag = True And D7 = "－" Then
                ' This replaces the distance value in column 11 of the row where the vehicle
                ' stopped. The value is the plain sum of one Speed reading per second.
-               .Rows(Braking_Row).Cells(11).Value = "煞車距離 : " & Format(Braking_Sec, "######0.##") & " 公尺"
+               .Rows(Braking_Row).Cells(11).Value = "煞車距離 : " & Format(Braking_Distance, "######0.##") & " 公尺"
                ' The braking time goes into the row above the stop row, and only when the stop row
                ' index is above 1.
-               If Braking_Row > 1 Then .Rows(Braking_Row - 1).Cells(11).Value = "煞車時間 : " & CStr(Speed_Sec) & " 秒"
-               Speed_Sec = 0
+               If Braking_Row > 1 Then .Rows(Braking_Row - 1).Cells(11).Value = "煞車時間 : " & CStr(Braking_Seconds) & " 秒"
+               Braking_Seconds = 0
                Braking_Flag = False
-               Braking_Sec = 0
+               Braking_Distance = 0
             End If
 
             If Braking_Flag = True Then
-               Braking_Sec += Speed
-               Speed_Sec += 1
+               Braking_Distance += Speed
+               Braking_Seconds += 1
             End If
 
          Next

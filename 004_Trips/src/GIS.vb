@@ -59,13 +59,10 @@ Public Class GIS
     Sub Show_Map()
         Dim NewMap As Bitmap
         Dim g As Graphics
-        Dim p As System.Drawing.Pen
         NewMap = Trip_Box.Image
-        g = System.Drawing.Graphics.FromImage(CType(NewMap, System.Drawing.Image))
-        p = New System.Drawing.Pen(Color.Red, 3)
+        g = System.Drawing.Graphics.FromImage(NewMap)
         ' The map is centred on the current position, so the car is drawn at the box centre.
         g.DrawImage(My.Resources.Car, (Trip_Box.Width \ 2 - My.Resources.Car.Width \ 2), (Trip_Box.Height \ 2 - My.Resources.Car.Height \ 2))
-        p.Dispose()
         g.Dispose()
     End Sub
 
@@ -78,7 +75,7 @@ Public Class GIS
         Dim g As Graphics
         Dim p0 As Drawing.Pen
         NewMap = Trip_Box.Image
-        g = System.Drawing.Graphics.FromImage(CType(NewMap, System.Drawing.Image))
+        g = System.Drawing.Graphics.FromImage(NewMap)
         p0 = New System.Drawing.Pen(Color.Pink)
         ' RP holds at most 86400 points; a trip with more valid points overflows this buffer.
         Dim RP(86400 - 1) As Point, RC_lon, RC_lan As Integer
@@ -118,24 +115,24 @@ Public Class GIS
     Function Draw_Trip() As String
         Show_Map()
 
-        Dim nRtn, _rn, _RN1 As String
+        Dim nRtn, roadName, roadName1 As String
         nRtn = ""
-        _rn = ""
-        _RN1 = ""
+        roadName = ""
+        roadName1 = ""
 
         Dim nRoadDir As String = ""
 
         Dim ScrY, ScrX As Single
         MapObj.CalCoordinate_Gis2Scr(mapCurrentX, mapCurrentY, ScrX, ScrY)
 
-        MapObj.GetRoad_Scr(5, Val(ScrX), Val(ScrY), nRtn, _rn, _RN1, nRoadDir)
+        MapObj.GetRoad_Scr(5, Val(ScrX), Val(ScrY), nRtn, roadName, roadName1, nRoadDir)
 
         ' With no road name returned, the place name at the same screen point is used.
         If nRtn Is Nothing OrElse nRtn.ToString = "" Then
             MapObj.GetWhereString(ScrX, ScrY, nRtn)
-            Return _rn & " " & _RN1 & nRtn
+            Return roadName & " " & roadName1 & nRtn
         Else
-            Return _rn & " " & _RN1 & nRtn
+            Return roadName & " " & roadName1 & nRtn
         End If
 
     End Function
