@@ -289,16 +289,16 @@ Public Class Analysis
             TripEnd = Y2
             Temp_Rows("Car_ID") = CarID
             Temp_Rows("Data_Date") = Format(CDate(Item.Date_Time), "yyyy-MM-dd")
-            Temp_Rows("Driver_Num") = Data(86399).Driver_Num
+            Temp_Rows("Driver_Num") = Data(TripEnd).Driver_Num
             Temp_Rows("Line_ID") = Line_ID
             Temp_Rows("Idle_Time") = Idle_Count
-            Temp_Rows("End_DateTime") = Format(CDate(Data(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
-            Temp_Rows("End_Lon") = Data(86399).Lon
-            Temp_Rows("End_Lan") = Data(86399).Lan
+            Temp_Rows("End_DateTime") = Format(CDate(Data(TripEnd).Date_Time), "yyyy-MM-dd HH:mm:ss")
+            Temp_Rows("End_Lon") = Data(TripEnd).Lon
+            Temp_Rows("End_Lan") = Data(TripEnd).Lan
             If FileType = "JAS201" Then
-                Temp_Rows("Trip_Distance") = Format((Data(86399).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) / 10, "0.##")
+                Temp_Rows("Trip_Distance") = Format((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) / 10, "0.##")
             Else
-                Temp_Rows("Trip_Distance") = Format((((Data(86399).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
+                Temp_Rows("Trip_Distance") = Format((((Data(TripEnd).Total_Sum_Speed - Data(TripStart).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
             End If
             Temp_Rows("Max_Speed") = Max_Speed
             Temp_Rows("Over_Day") = 1
@@ -512,31 +512,31 @@ Public Class Analysis
         Dim Current_Time As DateTime
         Dim Temp_Row As DataRow
         Dim Count_Gap As Integer = 0
-        Dim First_Value As Single = 0
+        Dim Prev_Speed As Single = 0
         Dim Event_Count As Integer = 0
         Dim Value As Single = 0
-        Dim Lon_Ans As Single = 0
+        Dim Max_Change As Single = 0
         Lon_Value = ""
         Lan_Value = ""
 
         For Y3 = SP To EP
             Item = Data.Item(Y3)
             If Y3 = SP Then
-                First_Value = Item.Speed
+                Prev_Speed = Item.Speed
             End If
-            ' Value is the change from the previous reading, because First_Value is reset to the
+            ' Value is the change from the previous reading, because Prev_Speed is reset to the
             ' current speed at the bottom of every pass. On the first reading the change is 0.
             ' Example: 40 then 52 gives 12.
-            Value = Item.Speed - First_Value
+            Value = Item.Speed - Prev_Speed
             If Value > Acc_Config.Check_Value1 Then
                 If Event_Length = 0 Then
                     Start_Time = CDate(Item.Date_Time)
                     Lon_Value = Item.Lon
                     Lan_Value = Item.Lan
-                    Lon_Ans = 0
+                    Max_Change = 0
                 End If
-                If Value > Lon_Ans Then
-                    Lon_Ans = Value
+                If Value > Max_Change Then
+                    Max_Change = Value
                 End If
                 Event_Length += 1
                 If Event_Length > Acc_Config.Endure_Time Then
@@ -554,7 +554,7 @@ Public Class Analysis
                     Temp_Row("Driver_Num") = Item.Driver_Num
 
                     Temp_Row("Event_Type") = "Acc"
-                    Temp_Row("Event_Value") = Format(Lon_Ans, "0.##")
+                    Temp_Row("Event_Value") = Format(Max_Change, "0.##")
                     Temp_Row("Check_Value") = Acc_Config.Check_Value1
                     Temp_Row("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                     Temp_Row("End_DateTime") = Current_Time.AddSeconds(1).ToString("yyyy-MM-dd HH:mm:ss")
@@ -563,7 +563,7 @@ Public Class Analysis
 
                     Event1_Table.Rows.Add(Temp_Row)
                     ' After an event is written, the For loop jumps Interval * 2 readings ahead on
-                    ' top of its own step. First_Value still holds the speed at the writing
+                    ' top of its own step. Prev_Speed still holds the speed at the writing
                     ' reading, so the next change is measured across the skipped stretch. Example:
                     ' with Interval 3, writing at reading i means the next reading compared is i +
                     ' 7, against reading i. A jump past EP ends the loop.
@@ -578,7 +578,7 @@ Public Class Analysis
                 Event_Length = 0
                 Count_Gap = 0
             End If
-            First_Value = Item.Speed
+            Prev_Speed = Item.Speed
 
         Next
         Return Event_Count
@@ -597,31 +597,31 @@ Public Class Analysis
         Dim Current_Time As DateTime
         Dim Temp_Row As DataRow
         Dim Count_Gap As Integer = 0
-        Dim First_Value As Single = 0
+        Dim Prev_Speed As Single = 0
         Dim Event_Count As Integer = 0
         Dim Value As Single = 0
-        Dim Lon_Ans As Single = 0
+        Dim Max_Change As Single = 0
         Lon_Value = ""
         Lan_Value = ""
 
         For Y3 = SP To EP
             Item = Data.Item(Y3)
             If Y3 = SP Then
-                First_Value = Item.Speed
+                Prev_Speed = Item.Speed
             End If
 
             ' Math.Abs makes both rises and drops in speed count here, so any change larger than
             ' the limit is flagged.
-            Value = Math.Abs(Item.Speed - First_Value)
+            Value = Math.Abs(Item.Speed - Prev_Speed)
             If Value > Brake_Config.Check_Value1 Then
                 If Event_Length = 0 Then
                     Start_Time = CDate(Item.Date_Time)
                     Lon_Value = Item.Lon
                     Lan_Value = Item.Lan
-                    Lon_Ans = 0
+                    Max_Change = 0
                 End If
-                If Value > Lon_Ans Then
-                    Lon_Ans = Value
+                If Value > Max_Change Then
+                    Max_Change = Value
                 End If
                 Event_Length += 1
                 If Event_Length > Brake_Config.Endure_Time Then
@@ -636,7 +636,7 @@ Public Class Analysis
                     Temp_Row = Event1_Table.NewRow
                     Temp_Row("Driver_Num") = Item.Driver_Num
                     Temp_Row("Event_Type") = "Brake"
-                    Temp_Row("Event_Value") = Format(Lon_Ans, "0.##")
+                    Temp_Row("Event_Value") = Format(Max_Change, "0.##")
                     Temp_Row("Check_Value") = Brake_Config.Check_Value1
                     Temp_Row("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                     Temp_Row("End_DateTime") = Current_Time.AddSeconds(1).ToString("yyyy-MM-dd HH:mm:ss")
@@ -654,7 +654,7 @@ Public Class Analysis
                 Event_Length = 0
                 Count_Gap = 0
             End If
-            First_Value = Item.Speed
+            Prev_Speed = Item.Speed
         Next
         Return Event_Count
     End Function
@@ -724,7 +724,7 @@ Public Class Analysis
         Dim Real_Rows As DataRow
         Dim Temp_Row As DataRow
         Dim Total_Value As Integer = 0
-        Dim Count_Value As Integer = 0
+        Dim Gap_RPM_Sum As Integer = 0
         Dim Event_Value As Integer
 
         Lon_Value = ""
@@ -742,7 +742,7 @@ Public Class Analysis
                         First_Value = Item.Speed
 
                         Total_Value = 0
-                        Count_Value = 0
+                        Gap_RPM_Sum = 0
                     End If
                     Event_Length += 1
                     If Event_Length > RPM2_Config.Endure_Time Then
@@ -750,17 +750,17 @@ Public Class Analysis
                     End If
                     Current_Time = CDate(Item.Date_Time)
 
-                    ' Count_Value holds the RPM of the gap readings since the condition last held.
+                    ' Gap_RPM_Sum holds the RPM of the gap readings since the condition last held.
                     ' It is folded into Total_Value when the condition returns, so those readings
                     ' are not lost from the average.
-                    Total_Value += Item.RPM + Count_Value
-                    If Count_Value > 0 Then
-                        Count_Value = 0
+                    Total_Value += Item.RPM + Gap_RPM_Sum
+                    If Gap_RPM_Sum > 0 Then
+                        Gap_RPM_Sum = 0
                     End If
                 ElseIf Event_Start = True Then
                     Event_Length += 1
                     Count_Gap += 1
-                    Count_Value += Item.RPM
+                    Gap_RPM_Sum += Item.RPM
                     If Count_Gap >= RPM2_Config.Interval Then
                         ' The average divides by the readings in the event less the trailing gap
                         ' readings. Assigning the Double result to an Integer rounds it.
@@ -783,7 +783,7 @@ Public Class Analysis
                         Count_Gap = 0
                         First_Value = 0
                         Event_Value = 0
-                        Count_Value = 0
+                        Gap_RPM_Sum = 0
                         Event_Start = False
 
 
@@ -794,7 +794,7 @@ Public Class Analysis
                     Count_Gap = 0
                     First_Value = 0
                     Total_Value = 0
-                    Count_Value = 0
+                    Gap_RPM_Sum = 0
                 End If
             ElseIf Event_Start = True Then
                 ' Road speed rising above the ceiling closes an armed event at once, without
@@ -815,7 +815,7 @@ Public Class Analysis
                 Count_Gap = 0
                 First_Value = 0
                 Total_Value = 0
-                Count_Value = 0
+                Gap_RPM_Sum = 0
                 Event_Start = False
                 Event_Count += 1
             Else
@@ -823,7 +823,7 @@ Public Class Analysis
                 Count_Gap = 0
                 First_Value = 0
                 Total_Value = 0
-                Count_Value = 0
+                Gap_RPM_Sum = 0
             End If
         Next
         Return Event_Count

@@ -254,14 +254,14 @@ Public Class Analysis_20121224
 
             tmp_Row("Car_ID") = CarID
             tmp_Row("Data_Date") = Format(CDate(Item.Date_Time), "yyyy-MM-dd")
-            tmp_Row("Driver_Num") = Data.Item(86399).Driver_Num
+            tmp_Row("Driver_Num") = Data.Item(EndCount).Driver_Num
             tmp_Row("Line_ID") = Line_ID
             tmp_Row("Idle_Time") = Idle_Time
-            tmp_Row("End_DateTime") = Format(CDate(Data.Item(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
-            tmp_Row("End_Lon") = Data.Item(86399).Lon
-            tmp_Row("End_Lan") = Data.Item(86399).Lan
+            tmp_Row("End_DateTime") = Format(CDate(Data.Item(EndCount).Date_Time), "yyyy-MM-dd HH:mm:ss")
+            tmp_Row("End_Lon") = Data.Item(EndCount).Lon
+            tmp_Row("End_Lan") = Data.Item(EndCount).Lan
 
-            tmp_Row("Trip_Distance") = Format((((Data.Item(86399).Total_Sum_Speed - Data.Item(Previous_Start_Index).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
+            tmp_Row("Trip_Distance") = Format((((Data.Item(EndCount).Total_Sum_Speed - Data.Item(Previous_Start_Index).Total_Sum_Speed) \ 6) \ 6) / 2000, "0.##")
 
             tmp_Row("Max_Speed") = Max_Speed
             tmp_Row("Over_Day") = 1

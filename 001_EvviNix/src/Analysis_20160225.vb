@@ -294,16 +294,16 @@ Public Class Analysis_20160225
             NewRow("Car_ID") = CarID
             NewRow("Data_Date") = Format(CDate(NowData.Date_Time), "yyyy-MM-dd")
 
-            NewRow("Driver_Num") = Data(86399).Driver_Num
+            NewRow("Driver_Num") = Data(End_index).Driver_Num
             NewRow("Line_ID") = Line_ID
             NewRow("Idle_Time") = NowIdleTime
-            NewRow("End_DateTime") = Format(CDate(Data(86399).Date_Time), "yyyy-MM-dd HH:mm:ss")
-            NewRow("End_Lon") = Data(86399).Lon
-            NewRow("End_Lan") = Data(86399).Lan
+            NewRow("End_DateTime") = Format(CDate(Data(End_index).Date_Time), "yyyy-MM-dd HH:mm:ss")
+            NewRow("End_Lon") = Data(End_index).Lon
+            NewRow("End_Lan") = Data(End_index).Lan
             If FileType = "JAS201" Then
-                NewRow("Trip_Distance") = Format((Data(86399).Total_Sum_Speed - Data(Start_Index).Total_Sum_Speed) / 10, "0.##")
+                NewRow("Trip_Distance") = Format((Data(End_index).Total_Sum_Speed - Data(Start_Index).Total_Sum_Speed) / 10, "0.##")
             Else
-                NewRow("Trip_Distance") = Format(((Data(86399).Total_Sum_Speed - Data(Start_Index).Total_Sum_Speed) \ 6) \ 6 / 2000, "0.##")
+                NewRow("Trip_Distance") = Format(((Data(End_index).Total_Sum_Speed - Data(Start_Index).Total_Sum_Speed) \ 6) \ 6 / 2000, "0.##")
             End If
 
             NewRow("Max_Speed") = MaxSpeed
@@ -724,7 +724,7 @@ Public Class Analysis_20160225
         Dim Event_Lon As String = ""
         Dim Start_Time As Date
         Dim End_Time As Date
-        Dim AvgSpeed As Single = 0
+        Dim Start_Speed As Single = 0
         Dim NewEvent As DataRow
         Dim AvgRPM As Integer
         Dim Total_RPM As Integer = 0
@@ -741,7 +741,7 @@ Public Class Analysis_20160225
                         Start_Time = Now_Data.Date_Time
                         Event_Lon = Now_Data.Lon
                         Event_Lan = Now_Data.Lan
-                        AvgSpeed = Now_Data.Speed
+                        Start_Speed = Now_Data.Speed
                         Total_RPM = 0
                         SaveRPM = 0
                     End If
@@ -776,7 +776,7 @@ Public Class Analysis_20160225
                             NewEvent("Event_Type") = "RPM2"
                             ' Event_Value packs two numbers as "<speed>@@@<rpm>", so readers must
                             ' split on "@@@". The speed is that of the run's first sample.
-                            NewEvent("Event_Value") = CStr(AvgSpeed) & "@@@" & CStr(AvgRPM)
+                            NewEvent("Event_Value") = Start_Speed & "@@@" & AvgRPM
                             NewEvent("Check_Value") = RPM2_Config.Check_Value2
                             NewEvent("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                             NewEvent("End_DateTime") = End_Time.ToString("yyyy-MM-dd HH:mm:ss")
@@ -785,7 +785,7 @@ Public Class Analysis_20160225
                             Event1_Table.Rows.Add(NewEvent)
                             CheckNum = 0
                             IntervalNum = 0
-                            AvgSpeed = 0
+                            Start_Speed = 0
                             AvgRPM = 0
                             SaveRPM = 0
                             OverEnduring = False
@@ -796,7 +796,7 @@ Public Class Analysis_20160225
                     Else
                         CheckNum = 0
                         IntervalNum = 0
-                        AvgSpeed = 0
+                        Start_Speed = 0
                         Total_RPM = 0
                         SaveRPM = 0
                         Continue For
@@ -809,7 +809,7 @@ Public Class Analysis_20160225
                     NewEvent1("Driver_Num") = Now_Data.Driver_Num
                     NewEvent1("Line_ID") = 0
                     NewEvent1("Event_Type") = "RPM2"
-                    NewEvent1("Event_Value") = CStr(AvgSpeed) & "@@@" & CStr(AvgRPM1)
+                    NewEvent1("Event_Value") = Start_Speed & "@@@" & AvgRPM1
                     NewEvent1("Check_Value") = RPM2_Config.Check_Value2
                     NewEvent1("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                     NewEvent1("End_DateTime") = End_Time.ToString("yyyy-MM-dd HH:mm:ss")
@@ -818,7 +818,7 @@ Public Class Analysis_20160225
                     Event1_Table.Rows.Add(NewEvent1)
                     CheckNum = 0
                     IntervalNum = 0
-                    AvgSpeed = 0
+                    Start_Speed = 0
                     Total_RPM = 0
                     SaveRPM = 0
                     OverEnduring = False
@@ -826,7 +826,7 @@ Public Class Analysis_20160225
                 Else
                     CheckNum = 0
                     IntervalNum = 0
-                    AvgSpeed = 0
+                    Start_Speed = 0
                     Total_RPM = 0
                     SaveRPM = 0
                     Continue For
@@ -849,7 +849,7 @@ Public Class Analysis_20160225
         Dim Event_Lon As String = ""
         Dim Start_Time As Date
         Dim End_Time As Date
-        Dim AvgSpeed As Single = 0
+        Dim Start_Speed As Single = 0
         Dim NewEvent, NewEvent1 As DataRow
         For n = SP To EP
             Now_Data = Data(n)
@@ -862,7 +862,7 @@ Public Class Analysis_20160225
                         Start_Time = Now_Data.Date_Time
                         Event_Lon = Now_Data.Lon
                         Event_Lan = Now_Data.Lan
-                        AvgSpeed = Now_Data.Speed
+                        Start_Speed = Now_Data.Speed
                     End If
                     CheckNum += 1
 
@@ -881,7 +881,7 @@ Public Class Analysis_20160225
                             NewEvent("Driver_Num") = Now_Data.Driver_Num
                             NewEvent("Line_ID") = 0
                             NewEvent("Event_Type") = "RPM2_2"
-                            NewEvent("Event_Value") = AvgSpeed
+                            NewEvent("Event_Value") = Start_Speed
                             NewEvent("Check_Value") = RPM2_2_Config.Check_Value2
                             NewEvent("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                             NewEvent("End_DateTime") = End_Time.ToString("yyyy-MM-dd HH:mm:ss")
@@ -890,7 +890,7 @@ Public Class Analysis_20160225
                             Event2_Table.Rows.Add(NewEvent)
                             CheckNum = 0
                             IntervalNum = 0
-                            AvgSpeed = 0
+                            Start_Speed = 0
                             OverEnduring = False
                         Else
                             Continue For
@@ -898,7 +898,7 @@ Public Class Analysis_20160225
                     Else
                         CheckNum = 0
                         IntervalNum = 0
-                        AvgSpeed = 0
+                        Start_Speed = 0
                         Continue For
                     End If
                 End If
@@ -908,7 +908,7 @@ Public Class Analysis_20160225
                     NewEvent1("Driver_Num") = Now_Data.Driver_Num
                     NewEvent1("Line_ID") = 0
                     NewEvent1("Event_Type") = "RPM2_2"
-                    NewEvent1("Event_Value") = AvgSpeed
+                    NewEvent1("Event_Value") = Start_Speed
                     NewEvent1("Check_Value") = RPM2_2_Config.Check_Value2
                     NewEvent1("Start_DateTime") = Start_Time.ToString("yyyy-MM-dd HH:mm:ss")
                     NewEvent1("End_DateTime") = End_Time.ToString("yyyy-MM-dd HH:mm:ss")
@@ -917,12 +917,12 @@ Public Class Analysis_20160225
                     Event2_Table.Rows.Add(NewEvent1)
                     CheckNum = 0
                     IntervalNum = 0
-                    AvgSpeed = 0
+                    Start_Speed = 0
                     OverEnduring = False
                 Else
                     CheckNum = 0
                     IntervalNum = 0
-                    AvgSpeed = 0
+                    Start_Speed = 0
                     Continue For
                 End If
             End If

@@ -478,9 +478,9 @@ Public Class Analysis_Old
         Dim Acc_Interval As Integer = 0
         Dim Has_Acc As Boolean = False
         Dim cItem As Decoder.Item
-        Dim c_Speed As Single = 0 ' 当前速度
-        Dim n_Speed As Single = 0
-        Dim Max_Speed As Single = 0
+        Dim c_Accel As Single = 0
+        Dim Prev_Speed As Single = 0
+        Dim Max_Accel As Single = 0
 
         Dim Event_Lon As String = ""
         Dim Event_Lan As String = ""
@@ -488,22 +488,22 @@ Public Class Analysis_Old
         Dim DR As DataRow
         For i = SP To EP Step 2
             cItem = Data(i)
-            ' n_Speed holds the previous sample's speed, so every c_Speed is measured against the
+            ' Prev_Speed holds the previous sample's speed, so every c_Accel is measured against the
             ' sample before it.
-            If i = SP Then n_Speed = cItem.Speed
-            c_Speed = (cItem.Speed - n_Speed) / 9.6 '2s 秒的加速度 
-            n_Speed = cItem.Speed
-            If c_Speed > Acc_Config.Check_Value Then
+            If i = SP Then Prev_Speed = cItem.Speed
+            c_Accel = (cItem.Speed - Prev_Speed) / 9.6 '2s 秒的加速度 
+            Prev_Speed = cItem.Speed
+            If c_Accel > Acc_Config.Check_Value Then
                 If Not Has_Acc Then
                     Acc_Start_Time = cItem.Date_Time
                     Event_Lon = cItem.Lon
                     Event_Lan = cItem.Lan
                     Has_Acc = True
                     Acc_Interval = 0
-                    Max_Speed = c_Speed
+                    Max_Accel = c_Accel
                 End If
                 Acc_Interval = Acc_Interval + 1
-                If Max_Speed < c_Speed Then Max_Speed = c_Speed
+                If Max_Accel < c_Accel Then Max_Accel = c_Accel
             Else
                 If Has_Acc Then '有加速行为
                     ' The comparison is inclusive here, unlike the strict > in the RPM and speed
@@ -513,7 +513,7 @@ Public Class Analysis_Old
                         DR = Event_Table.NewRow
                         DR.Item("Driver_Num") = cItem.Driver_Num
                         DR.Item("Event_Type") = "Acc"
-                        DR.Item("Event_Value") = Format(Max_Speed, "0.##")
+                        DR.Item("Event_Value") = Format(Max_Accel, "0.##")
                         DR.Item("Check_Value") = Acc_Config.Check_Value
                         DR.Item("Start_DateTime") = Format(Acc_Start_Time, "yyyy-MM-dd HH:mm:ss")
                         DR.Item("End_DateTime") = Format(Acc_End_Time, "yyyy-MM-dd HH:mm:ss")
@@ -540,9 +540,9 @@ Public Class Analysis_Old
         Dim Acc_Interval As Integer = 0 '持续时间
         Dim Has_Brake As Boolean = False ' 是否刹车
         Dim cItem As Decoder.Item
-        Dim c_Speed As Single = 0 ' 当前速度
-        Dim n_Speed As Single = 0 ' 上一个速度
-        Dim Max_Speed As Single = 0 '最大速度
+        Dim c_Accel As Single = 0
+        Dim Prev_Speed As Single = 0 ' 上一个速度
+        Dim Min_Accel As Single = 0
 
         Dim Event_Lon As String = ""
         Dim Event_Lan As String = ""
@@ -550,22 +550,22 @@ Public Class Analysis_Old
         Dim DR As DataRow
         For i = SP To EP Step 2
             cItem = Data(i)
-            If i = SP Then n_Speed = cItem.Speed
-            c_Speed = (cItem.Speed - n_Speed) / 9.6 '2s 秒的加速度 
-            n_Speed = cItem.Speed
-            ' Fires when c_Speed drops below Check_Value. c_Speed is negative only while Speed is
+            If i = SP Then Prev_Speed = cItem.Speed
+            c_Accel = (cItem.Speed - Prev_Speed) / 9.6 '2s 秒的加速度 
+            Prev_Speed = cItem.Speed
+            ' Fires when c_Accel drops below Check_Value. c_Accel is negative only while Speed is
             ' under the previous sample's speed.
-            If c_Speed < Brake_Config.Check_Value Then
+            If c_Accel < Brake_Config.Check_Value Then
                 If Not Has_Brake Then
                     Acc_Start_Time = cItem.Date_Time
                     Event_Lon = cItem.Lon
                     Event_Lan = cItem.Lan
                     Has_Brake = True
                     Acc_Interval = 0
-                    Max_Speed = c_Speed
+                    Min_Accel = c_Accel
                 End If
                 Acc_Interval = Acc_Interval + 1
-                If Max_Speed > c_Speed Then Max_Speed = c_Speed
+                If Min_Accel > c_Accel Then Min_Accel = c_Accel
 
             Else
                 If Has_Brake Then '有刹车行为
@@ -574,7 +574,7 @@ Public Class Analysis_Old
                         DR = Event_Table.NewRow
                         DR.Item("Driver_Num") = cItem.Driver_Num
                         DR.Item("Event_Type") = "Brake"
-                        DR.Item("Event_Value") = Format(Max_Speed, "0.##")
+                        DR.Item("Event_Value") = Format(Min_Accel, "0.##")
                         DR.Item("Check_Value") = Brake_Config.Check_Value
                         DR.Item("Start_DateTime") = Format(Acc_Start_Time, "yyyy-MM-dd HH:mm:ss")
                         DR.Item("End_DateTime") = Format(Acc_End_Time, "yyyy-MM-dd HH:mm:ss")
