@@ -6,7 +6,7 @@
 # Usage: sh stubs/UpdateServer/serve.sh [version] [port]   (defaults 1.0.1, newer than the build, and 8000)
 set -e
 here=$(cd "$(dirname "$0")" && pwd)
-bin="$here/../../004_Trips/src/bin/Debug"
+bin="$here/../../Trips/bin/Debug"
 port=${2:-8000}
 root="${TMPDIR:-/tmp}/trips-update-server-$port"
 mkdir -p "$root/Trips/Bralanor_Trips/update"
