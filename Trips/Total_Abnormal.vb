@@ -632,14 +632,6 @@ Public Class Total_Abnormal
                                         For Each tmpdr1 As DataRow In DRR
                                             ' For the "0" bucket a row is matched by an empty name
                                             ' column, the same test that put it in the bucket.
-                                            Dim Driver_ID1 As String = "0"
-                                            If Group1_ID = "Driver_ID" Then
-                                                Driver_ID1 = ""
-                                            End If
-                                            Dim Line_ID1 As String = "0"
-                                            If Group2_ID = "Driver_ID" Then
-                                                Line_ID1 = ""
-                                            End If
                                             Dim Flag As Boolean = False
                                             If DD = "0" Then
                                                 If DDD = "0" Then
