@@ -86,8 +86,8 @@ Public Class MainJobTests
     End Sub
 
     ' Presses 選取全部 and ＞＞轉檔＞＞ in a new main window, set to move the logs of source to
-    ' archive, and returns its log once done() holds, the run has ended and no summary is open;
-    ' onTick answers the run's windows.
+    ' archive, and returns its log once done() holds, the run has ended and no summary is open
+    ' (failing with the log if that takes over 60 s); onTick answers the run's windows.
     Private Shared Function Transfer(source As String, archive As String, done As Func(Of Boolean), onTick As Action) As String
         Dim settings = Global.Trips.My.MySettings.Default
         Dim saved = {settings.File_OpenPath, settings.File_SavePath, settings.Save_File, settings.Times_Rule}
@@ -109,6 +109,7 @@ Public Class MainJobTests
                           Threading.Thread.Sleep(20)
                       Loop
                       log = CType(GetType(Form_Main).GetProperty("Txt_Log", Flags).GetValue(main), TextBox).Text
+                      If Now > deadline Then Throw New TimeoutException("The transfer did not end within 60 s; its log: " & log)
                   End Sub, onTick:=onTick)
         Finally
             settings.File_OpenPath = saved(0)
