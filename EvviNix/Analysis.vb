@@ -585,7 +585,7 @@ Public Class Analysis
     End Function
 
     ''' <summary>
-    ''' Same scheme as Acc_Analysis, applied to the size of the speed change in either direction.
+    ''' Same scheme as Acc_Analysis, applied to the drop in speed.
     ''' </summary>
     Private Function Brake_Analysis(ByRef Data As ArrayList, ByVal SP As Integer, ByVal EP As Integer) As Integer
         Dim Y3 As Integer = 0
@@ -610,9 +610,8 @@ Public Class Analysis
                 Prev_Speed = Item.Speed
             End If
 
-            ' Math.Abs makes both rises and drops in speed count here, so any change larger than
-            ' the limit is flagged.
-            Value = Math.Abs(Item.Speed - Prev_Speed)
+            ' Braking is the drop in speed from the previous sample, so a rise never counts.
+            Value = Prev_Speed - Item.Speed
             If Value > Brake_Config.Check_Value1 Then
                 If Event_Length = 0 Then
                     Start_Time = CDate(Item.Date_Time)

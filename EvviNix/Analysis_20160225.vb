@@ -605,8 +605,8 @@ Public Class Analysis_20160225
             If n = SP Then
                 PastV = Now_Data.Speed
             End If
-            ' Abs makes a rise in speed of the same size count as well as a drop.
-            NowAcc = Math.Abs(Now_Data.Speed - PastV)
+            ' Braking is the drop in speed from the previous sample, so a rise never counts.
+            NowAcc = PastV - Now_Data.Speed
             If NowAcc > Brake_Config.Check_Value1 Then
                 If CheckNum = 0 Then
                     MaxValue = 0

@@ -27,14 +27,15 @@ Public Class AnalysisTests
         Assert.StartsWith("2024-03-05 08:00:", e!Start_DateTime)
     End Sub
 
-    ' The trip's speed rises and falls by 20 km/h a second: each event holds that change.
+    ' The trip's speed rises and falls by 20 km/h a second: each event holds that change, and only
+    ' the fall is a braking.
     <Fact>
     Public Sub Acceleration_and_braking_events_hold_the_largest_change()
         Dim a = Analyse("D0", Trip(DecoderTests.T0), Sub(x)
                                                           x.Set_Config("Acc", 10, 1, 1)
                                                           x.Set_Config("Brake", 10, 1, 1)
                                                       End Sub)
-        Assert.Equal({"Acc 20", "Brake 20", "Brake 20"},
+        Assert.Equal({"Acc 20", "Brake 20"},
                      a.Event1_Table.Select("Event_Type <> 'Speed'").Select(Function(e) e!Event_Type & " " & e!Event_Value))
     End Sub
 
