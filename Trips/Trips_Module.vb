@@ -15,6 +15,12 @@ Module Trips_Module
         Private _assembly As System.Reflection.Assembly
         Private _type() As Type
 
+        ' No lease: the loader lives until LocalLoader.Unload ends its domain, however long a
+        ' transfer waits between files.
+        Public Overrides Function InitializeLifetimeService() As Object
+            Return Nothing
+        End Function
+
         Public Sub LoadAssembly(ByVal fullName As String)
             _assembly = Reflection.Assembly.LoadFrom(fullName)
         End Sub
