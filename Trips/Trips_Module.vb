@@ -220,13 +220,15 @@ Module Trips_Module
                     If Row_Car.Item("manager").ToString <> "" Then
                         ' Manager goes into the filter unquoted, so it must be a numeric
                         ' Driver_ID.
-                        Dim found() As DataRow = New_Driver_DT.Select("Driver_ID = " & Row_Car.Item("Manager").ToString)
+                        Dim found() As DataRow = Driver_DT.Select("Driver_ID = " & Row_Car.Item("Manager").ToString)
                         If found.Length = 1 Then
                             Row.Item("Driver_Name") = found(0).Item("Driver_Name").ToString
-                            ' Once matched, a driver leaves the copy for all later stations. A
-                            ' second car with the same Manager then finds no match and gets an
-                            ' empty name. The driver loop below also never lists that driver.
-                            New_Driver_DT.Rows.Remove(found(0))
+                            ' Once matched, a driver leaves the copy for all later stations, so the
+                            ' driver loop below never lists that driver. The name is looked up in
+                            ' Driver_DT, so each car of the same Manager shows it.
+                            For Each Matched As DataRow In New_Driver_DT.Select("Driver_ID = " & Row_Car.Item("Manager").ToString)
+                                New_Driver_DT.Rows.Remove(Matched)
+                            Next
                         ElseIf found.Length = 0 Then
                             Row.Item("Driver_Name") = ""
                         Else

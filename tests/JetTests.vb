@@ -243,12 +243,12 @@ Public Class JetTests
     End Sub
 
     <Fact>
-    Public Sub Mapping_lists_a_car_with_its_station_and_driver()
+    Public Sub Mapping_lists_each_car_with_its_station_and_driver()
         RunUI(Sub()
-                  NewDatabase(SeedDepot, SeedDriver, SeedCar)
+                  NewDatabase(SeedDepot, SeedDriver, SeedCar, SeedCar.Replace("ABC-123", "ABC-124").Replace("E100", "E101"))
                   Dim f As New Setting_Mapping
                   f.Show()
-                  Assert.Equal({"Depot A", "ABC-123", "Wang"}, f.Map_ListView.Items.Cast(Of ListViewItem).Single().SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(3).Select(Function(x) x.Text))
+                  Assert.Equal({"Depot A ABC-123 Wang", "Depot A ABC-124 Wang"}, f.Map_ListView.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Take(3).Select(Function(x) x.Text))))
               End Sub)
     End Sub
 
