@@ -545,6 +545,8 @@ Public Class Draw_Curve2
         DriverID = Nothing
         DriverName = Nothing
         DriverNumber = Nothing
+        ' The list the Load handler bound is let go first: a bound combo's Items can't change.
+        Driver_Combo.DataSource = Nothing
         Driver_Combo.Items.Clear()
 
         Dim DID As String = ""
