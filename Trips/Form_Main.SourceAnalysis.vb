@@ -316,7 +316,7 @@ Partial Public Class Form_Main
 
         Dim FileName As String = My.Settings.File_SavePath & "\" & Format(Decoder.Get_Date, "yyyyMMdd") & "_" & Trim(_CarID) & ".sor"
 
-        If FilePath <> FileName Then
+        If System.IO.Path.GetFullPath(FilePath) <> System.IO.Path.GetFullPath(FileName) Then
             My.Computer.FileSystem.CopyFile(FilePath, FileName, True)
         End If
 

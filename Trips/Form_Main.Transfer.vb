@@ -426,13 +426,15 @@ Use_RPM2_Check:                                   JAS_Analysis.Set_Config("RPM2"
                 BeginInvoke(New Del_Show_Data(AddressOf Show_Data), JAS_Analysis.Event1_Table, JAS_Analysis.Trips_Table, 0)
                 '----檔案搬移
                 Dim Archive_Path As String = My.Settings.File_SavePath & "\" & Format(Data.Get_Date, "yyyyMMdd") & "_" & Trim(_CarID) & ".jas"
-                ' When the file already sits at its archive path, the copy is skipped, because
-                ' copying a file onto itself would fail.
-                If File = Archive_Path Then GoTo Remove_Source
+                ' When the file already sits at its archive path, it stays there: copying a file
+                ' onto itself would fail, and deleting it would lose the only copy. Full paths are
+                ' compared, so "/" and "\" name the same folder.
+                If System.IO.Path.GetFullPath(File) = System.IO.Path.GetFullPath(Archive_Path) Then GoTo Archived
                 ' The copy overwrites any earlier archive for the same car and date.
                 My.Computer.FileSystem.CopyFile(File, Archive_Path, True)
 ' The source is deleted only when Save_File is False.
-Remove_Source:                 If My.Settings.Save_File = False Then My.Computer.FileSystem.DeleteFile(File)
+                If My.Settings.Save_File = False Then My.Computer.FileSystem.DeleteFile(File)
+Archived:
 
                 Dim file_trans_sql As String = "Insert Into File_Trans values (?,?,?,?)"
                 file_trans_command = New OleDbCommand(file_trans_sql, Trips_Module.Connection)

@@ -600,11 +600,11 @@ Partial Public Class Form_Main
             If ShowCount >= System.IO.Directory.GetDirectories(My.Settings.File_OpenPath).Length Then
                 List_Files = System.IO.Directory.GetFiles(My.Settings.File_OpenPath)
             Else
-                ' Takes the first ShowCount selected items, so at least that many must be selected
-                ' in the source list.
-                ReDim List_Files(ShowCount - 1)
-                For i As Integer = 0 To ShowCount - 1
-                    List_Files(i) = SourceItems.SelectedItems(i).Tag.ToString
+                ' Takes the first ShowCount files of the source list, or all of them when it
+                ' holds fewer; the selection plays no part once Chk_All is checked.
+                ReDim List_Files(Math.Min(ShowCount, SourceItems.Items.Count) - 1)
+                For i As Integer = 0 To List_Files.Length - 1
+                    List_Files(i) = SourceItems.Items(i).Tag.ToString
                 Next
                 ShowMax = True
             End If

@@ -130,10 +130,69 @@ Public Class MainJobTests
         If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
         Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
         Trips_Module.All_Data()
-        Transfer(source, archive, Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
+        Dim closeSummary As Action = Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close()
+        Transfer(source, archive, Function() True, closeSummary)
         Dim stored = Assert.Single(Sql("select Start_DateTime, Trip_Distance from Trips_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
         Assert.Equal({"2024-03-05 08:00:00", "10"}, {Format(stored(0), "yyyy-MM-dd HH:mm:ss"), CStr(stored(1))})
+        Dim archived = Path.Combine(archive, "20240305_" & car & ".jas"), bytes = File.ReadAllBytes(archived)
+        Assert.Equal({archived}, Directory.GetFiles(archive))
+        ' Analysed again where it is archived, the log stays there whole.
+        Transfer(archive, archive, Function() True, closeSummary)
+        Assert.Equal(bytes, File.ReadAllBytes(archived))
+        Assert.Single(Sql("select * from Trips_Table where Car_ID = ?", car).Rows)
+    End Sub
+
+    ' With 選取全部 and more subfolders in the source folder than DataAnalysisCount, the first
+    ' DataAnalysisCount files of the source list are analysed, though none is selected.
+    <Fact>
+    Public Sub Analyse_all_past_the_subfolder_limit_takes_the_first_files_of_the_list()
+        Dim car = "S" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim source = NewDir(), archive = NewDir()
+        Directory.CreateDirectory(Path.Combine(source, "a"))
+        Directory.CreateDirectory(Path.Combine(source, "b"))
+        WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
+        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+        Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
+        Trips_Module.All_Data()
+        Dim settings = Global.Trips.My.MySettings.Default, limit = settings.DataAnalysisCount
+        settings.DataAnalysisCount = 1
+        Try
+            Transfer(source, archive, Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
+        Finally
+            settings.DataAnalysisCount = limit
+        End Try
         Assert.Equal({Path.Combine(archive, "20240305_" & car & ".jas")}, Directory.GetFiles(archive))
+    End Sub
+
+    ' 明細報表 on a source-list log that already lies at its archive path analyses it and opens the
+    ' car's report, and the log stays whole.
+    <Fact>
+    Public Sub Detail_report_of_a_source_log_at_its_archive_path_keeps_the_log()
+        Dim car = "R" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper(), archive = NewDir()
+        Dim log = Path.Combine(archive, "20240305_" & car & ".sor")
+        WriteD7(log, DecoderTests.Day, Trip(DecoderTests.T0))
+        Dim bytes = File.ReadAllBytes(log)
+        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
+        Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
+        Trips_Module.All_Data()
+        Dim settings = Global.Trips.My.MySettings.Default, saved = {settings.File_OpenPath, settings.File_SavePath}
+        settings.File_OpenPath = archive
+        settings.File_SavePath = archive
+        Try
+            RunUI(Sub()
+                      Dim main As New Form_Main
+                      main.Show()
+                      Dim items = CType(GetType(Form_Main).GetProperty("SourceItems", Flags).GetValue(main), ListView)
+                      items.Items(0).Selected = True
+                      Raise(items, "OnGotFocus", EventArgs.Empty)
+                      main.Btn_DetailReport.PerformClick()
+                      Assert.Equal(car, Application.OpenForms.OfType(Of Detail_Report).Single().TargetID)
+                  End Sub)
+        Finally
+            settings.File_OpenPath = saved(0)
+            settings.File_SavePath = saved(1)
+        End Try
+        Assert.Equal(bytes, File.ReadAllBytes(log))
     End Sub
 
     ' The archived-data list shows only the .sor/.jas files of the chosen day or car; a second click
