@@ -155,9 +155,13 @@ Public Class Draw_Curve2
         Station_Combo.ValueMember = "Station_ID"
         Station_Combo.DataSource = Station_DT
 
-        Driver_Combo.DisplayMember = "Driver_Name"
-        Driver_Combo.ValueMember = "Driver_Number"
-        Driver_Combo.DataSource = Driver_DT
+        ' Initinal_BMPB runs before Show: once it has filled the driver list from the files,
+        ' that list stays, as Driver_Combo_SelectedIndexChanged indexes its arrays.
+        If HaveData = False Then
+            Driver_Combo.DisplayMember = "Driver_Name"
+            Driver_Combo.ValueMember = "Driver_Number"
+            Driver_Combo.DataSource = Driver_DT
+        End If
 
         ' Curve2Point is not a point: X is the left pixel edge and Y the right pixel edge of the
         ' visible span in Curve_Box2. It starts out covering the whole width.

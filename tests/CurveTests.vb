@@ -140,7 +140,7 @@ Public Class CurveTests
 
     ' Under the default rule (Auto: RPM, as the log carries it) the two-day curve (Btn_Curve2)
     ' draws the second day while the car runs on past midnight and blanks it from the first
-    ' stop on; the speed scale holds there too.
+    ' stop on; the speed scale holds there too. The driver list holds the files' one driver.
     <Fact>
     Public Sub Two_day_curve_draws_the_second_day_until_the_car_stops()
         WithTwoDays(Sub(main, items)
@@ -148,6 +148,7 @@ Public Class CurveTests
                         items.Items(1).Selected = True
                         main.Btn_Curve2.PerformClick()
                         Dim f = Application.OpenForms.OfType(Of Draw_Curve2).Single()
+                        Assert.Equal({"00012345 - "}, f.Driver_Combo.Items.Cast(Of Object).Select(AddressOf f.Driver_Combo.GetItemText))
                         Assert.True(Blue_At(f.Curve_Box, 172800, 86400 + 1800, 87))
                         Assert.False(Blue_At(f.Curve_Box, 172800, 86400 + DecoderTests.T0 + 600, 23))
                         Assert.True(Blue_At(f.Curve_Box, 172800, DecoderTests.T0 + 600, 55))
