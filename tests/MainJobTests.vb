@@ -120,24 +120,32 @@ Public Class MainJobTests
         Return log
     End Function
 
-    ' A D7 log takes its date and car from its file name, also in a folder whose name holds "_".
-    <Fact>
-    Public Sub D7_log_in_a_folder_named_with_an_underscore_is_analysed_and_archived()
-        Dim car = "D" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
-        Dim source = Path.Combine(NewDir(), "trip_logs"), archive = NewDir()
-        Directory.CreateDirectory(source)
-        WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
+    ' A car that Setting_Car knows, its ID starting with prefix, loaded into the program's tables.
+    Private Shared Function NewCar(prefix As String) As String
+        Dim car = prefix & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
         If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
         Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
         Trips_Module.All_Data()
-        Dim closeSummary As Action = Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close()
-        Transfer(source, archive, Function() True, closeSummary)
+        Return car
+    End Function
+
+    ' Closes the summary window that a transfer opens.
+    Private Shared ReadOnly CloseSummary As Action = Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close()
+
+    ' A D7 log takes its date and car from its file name, also in a folder whose name holds "_".
+    <Fact>
+    Public Sub D7_log_in_a_folder_named_with_an_underscore_is_analysed_and_archived()
+        Dim car = NewCar("D")
+        Dim source = Path.Combine(NewDir(), "trip_logs"), archive = NewDir()
+        Directory.CreateDirectory(source)
+        WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
+        Transfer(source, archive, Function() True, CloseSummary)
         Dim stored = Assert.Single(Sql("select Start_DateTime, Trip_Distance from Trips_Table where Car_ID = ?", car).Rows.Cast(Of DataRow))
         Assert.Equal({"2024-03-05 08:00:00", "10"}, {Format(stored(0), "yyyy-MM-dd HH:mm:ss"), CStr(stored(1))})
         Dim archived = Path.Combine(archive, "20240305_" & car & ".jas"), bytes = File.ReadAllBytes(archived)
         Assert.Equal({archived}, Directory.GetFiles(archive))
         ' Analysed again where it is archived, the log stays there whole.
-        Transfer(archive, archive, Function() True, closeSummary)
+        Transfer(archive, archive, Function() True, CloseSummary)
         Assert.Equal(bytes, File.ReadAllBytes(archived))
         Assert.Single(Sql("select * from Trips_Table where Car_ID = ?", car).Rows)
     End Sub
@@ -146,18 +154,15 @@ Public Class MainJobTests
     ' DataAnalysisCount files of the source list are analysed, though none is selected.
     <Fact>
     Public Sub Analyse_all_past_the_subfolder_limit_takes_the_first_files_of_the_list()
-        Dim car = "S" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper()
+        Dim car = NewCar("S")
         Dim source = NewDir(), archive = NewDir()
         Directory.CreateDirectory(Path.Combine(source, "a"))
         Directory.CreateDirectory(Path.Combine(source, "b"))
         WriteD7(Path.Combine(source, "20240305_" & car & ".d7"), DecoderTests.Day, Trip(DecoderTests.T0))
-        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
-        Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
-        Trips_Module.All_Data()
         Dim settings = Global.Trips.My.MySettings.Default, limit = settings.DataAnalysisCount
         settings.DataAnalysisCount = 1
         Try
-            Transfer(source, archive, Function() True, Sub() Application.OpenForms.OfType(Of Analysis_Message).FirstOrDefault(Function(f) f.Visible)?.Close())
+            Transfer(source, archive, Function() True, CloseSummary)
         Finally
             settings.DataAnalysisCount = limit
         End Try
@@ -168,13 +173,10 @@ Public Class MainJobTests
     ' car's report, and the log stays whole.
     <Fact>
     Public Sub Detail_report_of_a_source_log_at_its_archive_path_keeps_the_log()
-        Dim car = "R" & Guid.NewGuid().ToString("N").Substring(0, 6).ToUpper(), archive = NewDir()
+        Dim car = NewCar("R"), archive = NewDir()
         Dim log = Path.Combine(archive, "20240305_" & car & ".sor")
         WriteD7(log, DecoderTests.Day, Trip(DecoderTests.T0))
         Dim bytes = File.ReadAllBytes(log)
-        If Trips_Module.Connection Is Nothing Then Trips_Module.OpenSQLConnection()
-        Sql("insert into Information_Car (Car_ID, Car_Engine) values (?, ?)", car, car)
-        Trips_Module.All_Data()
         Dim settings = Global.Trips.My.MySettings.Default, saved = {settings.File_OpenPath, settings.File_SavePath}
         settings.File_OpenPath = archive
         settings.File_SavePath = archive
